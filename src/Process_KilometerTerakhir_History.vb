@@ -497,7 +497,7 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
 	            cmd.Parameters.Add("@pKodeBus", SqlDbType.VarChar)
 				Cmd.Parameters(3).Value = UpdateRow.KodeBus
 	            cmd.Parameters.Add("@pKilometerInput", SqlDbType.Int)
-				Cmd.Parameters(4).Value = IIf (UpdateRow.KilometerInput Is Nothing, DBNull.Value, UpdateRow.KilometerInput)
+				Cmd.Parameters(4).Value = IIf (CObj(UpdateRow.KilometerInput) Is Nothing, DBNull.Value, UpdateRow.KilometerInput)
 	            cmd.Parameters.Add("@pKilometerTerakhir", SqlDbType.Int)
 				Cmd.Parameters(5).Value = UpdateRow.KilometerTerakhir
 	            cmd.Parameters.Add("@pCB", SqlDbType.VarChar)
@@ -516,7 +516,7 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
 	            SqlTransObj.SqlCmd.Parameters.Add("@pKodeBus", SqlDbType.VarChar)
 				SqlTransObj.SqlCmd.Parameters(3).Value = UpdateRow.KodeBus
 	            SqlTransObj.SqlCmd.Parameters.Add("@pKilometerInput", SqlDbType.Int)
-				SqlTransObj.SqlCmd.Parameters(4).Value = IIf (UpdateRow.KilometerInput Is Nothing, DBNull.Value, UpdateRow.KilometerInput)
+				SqlTransObj.SqlCmd.Parameters(4).Value = IIf (CObj(UpdateRow.KilometerInput) Is Nothing, DBNull.Value, UpdateRow.KilometerInput)
 	            SqlTransObj.SqlCmd.Parameters.Add("@pKilometerTerakhir", SqlDbType.Int)
 				SqlTransObj.SqlCmd.Parameters(5).Value = UpdateRow.KilometerTerakhir
 	            SqlTransObj.SqlCmd.Parameters.Add("@pCB", SqlDbType.VarChar)

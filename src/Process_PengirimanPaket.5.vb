@@ -101,9 +101,9 @@ Partial Public Class Process_PengirimanPaket
                 ' Qty and Koli are nullable here. Nothing stores NULL, which is not the same as an
                 ' explicit 0.
                 SQLcmd.Parameters.Add("@pQty", SqlDbType.Int)
-                SQLcmd.Parameters(18).Value = IIf(UpdateRow.Qty Is Nothing, Convert.DBNull, UpdateRow.Qty)
+                SQLcmd.Parameters(18).Value = IIf(CObj(UpdateRow.Qty) Is Nothing, Convert.DBNull, UpdateRow.Qty)
                 SQLcmd.Parameters.Add("@pKoli", SqlDbType.Int)
-                SQLcmd.Parameters(19).Value = IIf(UpdateRow.Koli Is Nothing, Convert.DBNull, UpdateRow.Koli)
+                SQLcmd.Parameters(19).Value = IIf(CObj(UpdateRow.Koli) Is Nothing, Convert.DBNull, UpdateRow.Koli)
                 ' PengaliKoli is the only number bound as SQL float, a double, so it carries
                 ' binary rounding. For example, 0.1 is not stored exactly, unlike the decimal
                 ' fields around it.
@@ -252,9 +252,9 @@ Partial Public Class Process_PengirimanPaket
                 SqlTransObj.SqlCmd.Parameters.Add("@pPaketKonten", SqlDbType.VarChar)
                 SqlTransObj.SqlCmd.Parameters(17).Value = IIf(UpdateRow.PaketKonten Is Nothing, Convert.DBNull, UpdateRow.PaketKonten)
                 SqlTransObj.SqlCmd.Parameters.Add("@pQty", SqlDbType.Int)
-                SqlTransObj.SqlCmd.Parameters(18).Value = IIf(UpdateRow.Qty Is Nothing, Convert.DBNull, UpdateRow.Qty)
+                SqlTransObj.SqlCmd.Parameters(18).Value = IIf(CObj(UpdateRow.Qty) Is Nothing, Convert.DBNull, UpdateRow.Qty)
                 SqlTransObj.SqlCmd.Parameters.Add("@pKoli", SqlDbType.Int)
-                SqlTransObj.SqlCmd.Parameters(19).Value = IIf(UpdateRow.Koli Is Nothing, Convert.DBNull, UpdateRow.Koli)
+                SqlTransObj.SqlCmd.Parameters(19).Value = IIf(CObj(UpdateRow.Koli) Is Nothing, Convert.DBNull, UpdateRow.Koli)
                 SqlTransObj.SqlCmd.Parameters.Add("@pPengaliKoli", SqlDbType.Float)
                 SqlTransObj.SqlCmd.Parameters(20).Value = IIf(UpdateRow.PengaliKoli Is Nothing, Convert.DBNull, UpdateRow.PengaliKoli)
                 SqlTransObj.SqlCmd.Parameters.Add("@pFlagKoli", SqlDbType.VarChar)

@@ -2,12 +2,6 @@ Imports System.Data
 Imports System.Data.SqlClient
 
 Partial Public Class Process_PengirimanPaket
-    Public LastExecutionResult As ExecutionResult = New ExecutionResult
-
-    Public Rows As List(Of Process_PengirimanPaketRow) = New List(Of Process_PengirimanPaketRow)
-    Public UpdateRow As Process_PengirimanPaketRow = New Process_PengirimanPaketRow
-    Public InsertRow As List(Of Process_PengirimanPaketRow) = New List(Of Process_PengirimanPaketRow)
-    Private SubColNameList As List(Of SubsColName) = New List(Of SubsColName)
 
     '-- Constructor
     Public Sub New(ByRef pSqlTransaction As SqlTrans)

@@ -1,11 +1,4 @@
 Partial Public Class Process_Tiket
-    Public CommandBehaviour As CommandBehavior = Data.CommandBehavior.CloseConnection
-    Public LastExecutionResult As ExecutionResult = New ExecutionResult()
-    Public Rows As List(Of Process_TiketRow) = New List(Of Process_TiketRow)()
-    Public UpdateRow As Process_TiketRow = New Process_TiketRow()
-    Public InsertRow As List(Of Process_TiketRow) = New List(Of Process_TiketRow)()
-    Public SqlCmdParamList As List(Of SqlCmdParam) = New List(Of SqlCmdParam)()
-    Private SubColNameList As List(Of SubsColName) = New List(Of SubsColName)()
 
     Public Sub New(ByRef pSqlTransaction As SqlTrans)
         SqlTransObj = pSqlTransaction

@@ -69,7 +69,7 @@ Partial Public Class Process_Tiket
 					cmd.Parameters.Add("@pBookingStatus", SqlDbType.VarChar) : cmd.Parameters(26).Value = IIf(UpdateRow.BookingStatus Is Nothing, DBNull.Value, UpdateRow.BookingStatus)
 					cmd.Parameters.Add("@pIdentityNo", SqlDbType.VarChar) : cmd.Parameters(27).Value = IIf(UpdateRow.IdentityNo Is Nothing, DBNull.Value, UpdateRow.IdentityNo)
 					cmd.Parameters.Add("@pIdentityType", SqlDbType.VarChar) : cmd.Parameters(28).Value = IIf(UpdateRow.IdentityType Is Nothing, DBNull.Value, UpdateRow.IdentityType)
-					cmd.Parameters.Add("@pIdMenuMakanan", SqlDbType.Int) : cmd.Parameters(29).Value = IIf(UpdateRow.IdMenuMakanan Is Nothing, DBNull.Value, UpdateRow.IdMenuMakanan)
+					cmd.Parameters.Add("@pIdMenuMakanan", SqlDbType.Int) : cmd.Parameters(29).Value = IIf(CObj(UpdateRow.IdMenuMakanan) Is Nothing, DBNull.Value, UpdateRow.IdMenuMakanan)
 					cmd.Parameters.Add("@pPaymentNo", SqlDbType.VarChar) : cmd.Parameters(30).Value = IIf(UpdateRow.PaymentNo Is Nothing, DBNull.Value, UpdateRow.PaymentNo)
 					cmd.Parameters.Add("@pPaymentDate", SqlDbType.DateTime) : cmd.Parameters(31).Value = IIf(UpdateRow.PaymentDate Is Nothing, DBNull.Value, UpdateRow.PaymentDate)
 
@@ -108,7 +108,7 @@ Partial Public Class Process_Tiket
 					SqlTransObj.SqlCmd.Parameters.Add("@pBookingStatus", SqlDbType.VarChar) : SqlTransObj.SqlCmd.Parameters(26).Value = IIf(UpdateRow.BookingStatus Is Nothing, DBNull.Value, UpdateRow.BookingStatus)
 					SqlTransObj.SqlCmd.Parameters.Add("@pIdentityNo", SqlDbType.VarChar) : SqlTransObj.SqlCmd.Parameters(27).Value = IIf(UpdateRow.IdentityNo Is Nothing, DBNull.Value, UpdateRow.IdentityNo)
 					SqlTransObj.SqlCmd.Parameters.Add("@pIdentityType", SqlDbType.VarChar) : SqlTransObj.SqlCmd.Parameters(28).Value = IIf(UpdateRow.IdentityType Is Nothing, DBNull.Value, UpdateRow.IdentityType)
-					SqlTransObj.SqlCmd.Parameters.Add("@pIdMenuMakanan", SqlDbType.Int) : SqlTransObj.SqlCmd.Parameters(29).Value = IIf(UpdateRow.IdMenuMakanan Is Nothing, DBNull.Value, UpdateRow.IdMenuMakanan)
+					SqlTransObj.SqlCmd.Parameters.Add("@pIdMenuMakanan", SqlDbType.Int) : SqlTransObj.SqlCmd.Parameters(29).Value = IIf(CObj(UpdateRow.IdMenuMakanan) Is Nothing, DBNull.Value, UpdateRow.IdMenuMakanan)
 					SqlTransObj.SqlCmd.Parameters.Add("@pPaymentNo", SqlDbType.VarChar) : SqlTransObj.SqlCmd.Parameters(30).Value = IIf(UpdateRow.PaymentNo Is Nothing, DBNull.Value, UpdateRow.PaymentNo)
 					SqlTransObj.SqlCmd.Parameters.Add("@pPaymentDate", SqlDbType.DateTime) : SqlTransObj.SqlCmd.Parameters(31).Value = IIf(UpdateRow.PaymentDate Is Nothing, DBNull.Value, UpdateRow.PaymentDate)
 

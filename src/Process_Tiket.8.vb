@@ -83,8 +83,8 @@ Partial Public Class Process_Tiket
             dt.Columns.Add("IdMenuMakanan")
             dt.Columns.Add("PaymentNo")
             dt.Columns.Add("PaymentDate")
-            For Each row In InsertRow
-                dt.Rows.Add(row.RowArray)
+            For Each r As Process_TiketRow In InsertRow
+                dt.Rows.Add(r.RowArray)
             Next
             If SqlTransObj Is Nothing Then
                 Using sqlcon As New SqlConnection(ConnectionString)
@@ -175,17 +175,4 @@ Partial Public Class Process_Tiket
         ' True only when at least one row was read. The reader is left open for the caller.
         If Rows.Count > 0 Then Return True Else Return False
     End Function
-    ''' <summary>
-    ''' Name, SQL type and value for one command parameter. Name defaults to an empty string.
-    ''' </summary>
-    Public Class SqlCmdParam
-        Public Name As String = ""
-        Public DbType As SqlDbType
-        Public Value As Object
-        Public Sub New(Name As String, DbType As SqlDbType, Value As Object)
-            Me.Name = Name
-            Me.DbType = DbType
-            Me.Value = Value
-        End Sub
-    End Class
 End Class

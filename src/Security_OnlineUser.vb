@@ -703,7 +703,7 @@ Public Class Security_OnlineUser
                 Cmd.Parameters.Add("@pLastLogin", SqlDbType.DateTime)
                 Cmd.Parameters(13).Value = IIf(UpdateRow.LastLogin Is Nothing, System.DBNull.Value, UpdateRow.LastLogin)
                 Cmd.Parameters.Add("@pCurrentFailedLoginAttempt", SqlDbType.Int)
-                Cmd.Parameters(14).Value = IIf(UpdateRow.CurrentFailedLoginAttempt Is Nothing, System.DBNull.Value, UpdateRow.CurrentFailedLoginAttempt)
+                Cmd.Parameters(14).Value = IIf(CObj(UpdateRow.CurrentFailedLoginAttempt) Is Nothing, System.DBNull.Value, UpdateRow.CurrentFailedLoginAttempt)
                 Cmd.Parameters.Add("@pCB", SqlDbType.VarChar)
                 Cmd.Parameters(15).Value = UpdateRow.CB
                 Cmd.Parameters.Add("@pCO", SqlDbType.DateTime)
@@ -744,7 +744,7 @@ Public Class Security_OnlineUser
                 SqlTransObj.SqlCmd.Parameters.Add("@pLastLogin", SqlDbType.DateTime)
                 SqlTransObj.SqlCmd.Parameters(13).Value = IIf(UpdateRow.LastLogin Is Nothing, System.DBNull.Value, UpdateRow.LastLogin)
                 SqlTransObj.SqlCmd.Parameters.Add("@pCurrentFailedLoginAttempt", SqlDbType.Int)
-                SqlTransObj.SqlCmd.Parameters(14).Value = IIf(UpdateRow.CurrentFailedLoginAttempt Is Nothing, System.DBNull.Value, UpdateRow.CurrentFailedLoginAttempt)
+                SqlTransObj.SqlCmd.Parameters(14).Value = IIf(CObj(UpdateRow.CurrentFailedLoginAttempt) Is Nothing, System.DBNull.Value, UpdateRow.CurrentFailedLoginAttempt)
                 SqlTransObj.SqlCmd.Parameters.Add("@pCB", SqlDbType.VarChar)
                 SqlTransObj.SqlCmd.Parameters(15).Value = UpdateRow.CB
                 SqlTransObj.SqlCmd.Parameters.Add("@pCO", SqlDbType.DateTime)

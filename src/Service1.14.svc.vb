@@ -36,13 +36,13 @@ Partial Public Class Service1
                             Bus.KodePerjalanan = row.KodePerjalanan
                             Bus.NoPlat = IIf(row.NoPlatKendaraanIsNull = True, "-", row.NoPlatKendaraan)
                             Bus.Rute = row.ServiceRoute
-                            If EmployeeData.GetDataByKey(row.KodeDriver).Result = ResultStatus.Success Then
+                            If EmployeeData.GetDataByKey(row.KodeDriver).Result = RESULTTYPE.SUCCESS Then
                                 Bus.NamaDriver = EmployeeData.Row.Nama
                             Else
                                 Bus.NamaDriver = "-"
                             End If
 
-                            If EmployeeData.GetDataByKey(row.KodeKenek).Result = ResultStatus.Success Then
+                            If EmployeeData.GetDataByKey(row.KodeKenek).Result = RESULTTYPE.SUCCESS Then
                                 Bus.NamaKenek = EmployeeData.Row.Nama
                             Else
                                 Bus.NamaKenek = "-"
@@ -230,7 +230,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey Then
             If SecurityUser.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = SecurityUser.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) Then
                 If SecurityUser.Row.Suspended = CommonCode._No And SecurityUser.Row.Active = CommonCode._Yes Then
-                    If ProcessClaimBonDS.Insert(p_.UserId, Common.GetDateNow(), Nothing, Nothing, p_.UserId, p_.Tanggal, p_.Latitude, p_.Longitude, "Upload", Nothing, Nothing, p_.Nominal, p_.Keterangan).Result = ResultStatus.Success Then
+                    If ProcessClaimBonDS.Insert(p_.UserId, Common.GetDateNow(), Nothing, Nothing, p_.UserId, p_.Tanggal, p_.Latitude, p_.Longitude, "Upload", Nothing, Nothing, p_.Nominal, p_.Keterangan).Result = RESULTTYPE.SUCCESS Then
                         Ret.Result = CommonCode._Success
                         Idx = ProcessClaimBonDS.Row.Idx
                     End If
@@ -348,7 +348,7 @@ Partial Public Class Service1
                     seatNo &= rowTicket.NomorBangku.Substring(1)
                 Next
 
-                If TiketDS.UpdateFilter(String.Format("BookingId='{0}' AND BookingStatus='BOOKED'", bookingId.Replace("'", "''")), String.Format("BookingStatus='ISSUED', PaymentNo='{0}', PaymentDate='{1}'", If(paymentNo, "").Replace("'", "''"), paymentDate)).Result = ResultStatus.Success Then
+                If TiketDS.UpdateFilter(String.Format("BookingId='{0}' AND BookingStatus='BOOKED'", bookingId.Replace("'", "''")), String.Format("BookingStatus='ISSUED', PaymentNo='{0}', PaymentDate='{1}'", If(paymentNo, "").Replace("'", "''"), paymentDate)).Result = RESULTTYPE.SUCCESS Then
                     VADS.UpdateFilter(String.Format("KodeBooking='{0}'", bookingId.Replace("'", "''")), "VAStatus='DONE'")
 
                     Dim body As String = String.Format(CommonAppConfig.GetConfig("Email Confirmation", ""), nameBookingBy, bookingId, DataTicket.Rows(0).ServiceRoute, Convert.ToDateTime(DataTicket.Rows(0).WaktuKeberangkatan).ToString("dd MMMM yyyy HH:mm"), Convert.ToDateTime(DataTicket.Rows(0).WaktuSampai).ToString("dd MMMM yyyy HH:mm"), seatNo, "Transfer by Virtual Account " & VADS.Row.Bank, paymentDate.ToString("dd MMMM yyyy HH:mm"), "Rp. " & strPrice.ToString("N0"))

@@ -41,8 +41,8 @@ Partial Public Class Service1
                             lo_NoDestination = lo_NoDestination + 1
                         Next
                     End If
-                    Dim lo_EnterPickup As Integer = (From x In lo_PassSeat Where x.NoPickup = p_.KodePickup Select x.No).FirstOrDefault
-                    Dim lo_ExitPickup As Integer = (From x In lo_PassSeat Where x.NoPickup = p_.KodeDestinasi Select x.No).FirstOrDefault
+                    Dim lo_EnterPickup As Integer = (From x In lo_PassSeat Where x.PointCode = p_.KodePickup Select x.No).FirstOrDefault
+                    Dim lo_ExitPickup As Integer = (From x In lo_PassSeat Where x.PointCode = p_.KodeDestinasi Select x.No).FirstOrDefault
                     Dim ld_GoSeat As New List(Of String)
                     Dim lc_ShortBus As String = GetKodeBangkuBus(lc_KodeBus)
                     For i As Integer = 1 To ld_FullSeat.Count
@@ -50,8 +50,8 @@ Partial Public Class Service1
                         lo_Tiket.AddParam("Seat", SqlDbType.VarChar, lc_ShortBus & i.ToString)
                         If lo_Tiket.GetDataByParam("KodePerjalanan = @Trip And NomorBangku like @Seat + '%' and NomorBangku <> KodeTiket").IsHasResult Then
                             For Each lo_BindTiket As Process_TiketRow In lo_Tiket.Rows
-                                Dim lo_EnterPnp As Integer = (From x In lo_PassSeat Where x.NoPickup = lo_BindTiket.KodePickup Select x.No).FirstOrDefault
-                                Dim lo_ExitPnp As Integer = (From x In lo_PassSeat Where x.NoPickup = lo_BindTiket.KodeTujuan Select x.No).FirstOrDefault
+                                Dim lo_EnterPnp As Integer = (From x In lo_PassSeat Where x.PointCode = lo_BindTiket.KodePickup Select x.No).FirstOrDefault
+                                Dim lo_ExitPnp As Integer = (From x In lo_PassSeat Where x.PointCode = lo_BindTiket.KodeDestinasi Select x.No).FirstOrDefault
                                 If lo_EnterPickup = -1 And lo_EnterPickup = lo_EnterPnp Then
                                     If lc_KodeBus = "EDD-36" Or lc_KodeBus = "EXE-20" Then
                                         ld_GoSeat.Add(GetNoBangkuBus(lc_KodeBus, lo_BindTiket.NomorBangku, False))
@@ -165,14 +165,14 @@ Partial Public Class Service1
                             lo_NoDestination = lo_NoDestination + 1
                         Next
                     End If
-                    Dim lo_EnterPickup As Integer = (From x In lo_PassSeat Where x.NoPickup = p_.KodePickup Select x.No).FirstOrDefault
-                    Dim lo_ExitPickup As Integer = (From x In lo_PassSeat Where x.NoPickup = p_.KodeDestinasi Select x.No).FirstOrDefault
+                    Dim lo_EnterPickup As Integer = (From x In lo_PassSeat Where x.PointCode = p_.KodePickup Select x.No).FirstOrDefault
+                    Dim lo_ExitPickup As Integer = (From x In lo_PassSeat Where x.PointCode = p_.KodeDestinasi Select x.No).FirstOrDefault
 
                     lo_Tiket.AddParam("Trip", SqlDbType.VarChar, p_.KodePerjalanan)
                     lo_Tiket.AddParam("Seat", SqlDbType.VarChar, lo_NoBangku)
                     If lo_Tiket.GetDataByParam("KodePerjalanan = @Trip And NomorBangku like @Seat + '%' and NomorBangku <> KodeTiket").IsHasResult Then
-                        Dim lo_EnterPnp As Integer = (From x In lo_PassSeat Where x.NoPickup = lo_Tiket.Row.KodePickup Select x.No).FirstOrDefault
-                        Dim lo_ExitPnp As Integer = (From x In lo_PassSeat Where x.NoPickup = lo_Tiket.Row.KodeTujuan Select x.No).FirstOrDefault
+                        Dim lo_EnterPnp As Integer = (From x In lo_PassSeat Where x.PointCode = lo_Tiket.Row.KodePickup Select x.No).FirstOrDefault
+                        Dim lo_ExitPnp As Integer = (From x In lo_PassSeat Where x.PointCode = lo_Tiket.Row.KodeDestinasi Select x.No).FirstOrDefault
                         If lo_EnterPickup = -1 And lo_EnterPickup = lo_EnterPnp Then
                             If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
                                 result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_Tiket.Row.NomorBangku, False))

@@ -243,7 +243,7 @@ Partial Public Class Service1
                         End If
                     End If
 
-                    If __execResult.Result = ExecutionResultEnum.Success Then
+                    If __execResult.Result = RESULTTYPE.SUCCESS Then
                         _logCounter += 1
 
                         If p_.NoHPList(i) <> _StringKosong And p_.NoHPList(i) <> _Strip And p_.NoHPList(i) <> _NolString _

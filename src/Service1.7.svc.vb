@@ -11,7 +11,7 @@ Partial Public Class Service1
     Public Function GetDriverReportImageUrl() As String Implements I_BRIVETROService.GetDriverReportImageUrl
         Dim result As String = _StringKosong
 
-        Dim vAppConfig As New Data.Security_AppConfig(Common.ConnectionString)
+        Dim vAppConfig As New Security_AppConfig(Common.ConnectionString)
         If vAppConfig.GetDataByKey("DriverReportImageUrl").IsHasResult Then
             result = vAppConfig.Row.ConfigValue
         End If
@@ -24,13 +24,13 @@ Partial Public Class Service1
         result.Result = _Failed
         result.Message = "Tidak memiliki akses"
 
-        Dim vUser As New Data.Security_WebUser(Common.ConnectionString)
+        Dim vUser As New Security_WebUser(Common.ConnectionString)
         If Code = _ApiKey AndAlso vUser.GetDataByKey(UserId).IsHasResult AndAlso
             Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
             vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
             Dim vIndoCulture As New System.Globalization.CultureInfo("id-ID")
 
-            Dim vProcess As New Data.Process_Tiket(Common.ConnectionString)
+            Dim vProcess As New Process_Tiket(Common.ConnectionString)
             If Not vProcess.GetDataFilterTopN($"KodeTiket = '{Replace(KodeTiket, "'", "''")}'", 1).IsHasResult Then
                 result.Result = _Failed
                 result.Message = "No Tiket tidak ditemukan. Silahkan periksa kembali"
@@ -78,12 +78,12 @@ Partial Public Class Service1
     Public Function CustomerB2BList(ByVal KodeAgen As String, ByVal UserId As String, ByVal Authentication As String, ByVal Code As String) As List(Of CustomerB2BList) Implements I_BRIVETROService.CustomerB2BList
         Dim result As New List(Of CustomerB2BList)
 
-        Dim vUser As New Data.Security_WebUser(Common.ConnectionString)
+        Dim vUser As New Security_WebUser(Common.ConnectionString)
         If Code = _ApiKey AndAlso vUser.GetDataByKey(UserId).IsHasResult AndAlso
             Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
             vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
 
-            Dim vCustomer As New Data.Administration_CustomerB2B(Common.ConnectionString)
+            Dim vCustomer As New Administration_CustomerB2B(Common.ConnectionString)
             If vCustomer.GetDataFilter($"KodeAgen = '{Replace(KodeAgen, "'", "''")}' and Status = '{_Aktif}' order by CO desc").IsHasResult Then
                 For Each vData In vCustomer.Rows
                     Dim vAddData As New CustomerB2BList
@@ -108,7 +108,7 @@ Partial Public Class Service1
         Dim result As New InsertCustomerB2B_Execution
         result.Result = _Failed
 
-        Dim vUser As New Data.Security_WebUser(Common.ConnectionString)
+        Dim vUser As New Security_WebUser(Common.ConnectionString)
         If p_.Code = _ApiKey AndAlso vUser.GetDataByKey(p_.UserId).IsHasResult AndAlso
             p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
             vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
@@ -116,7 +116,7 @@ Partial Public Class Service1
             Dim vEmployeeCode = vUser.Row.EmployeeCode
             Dim vKode = $"CS{vEmployeeCode}"
             Dim vNewKode As String = Nothing
-            Dim vMaster As New Data.Administration_CustomerB2B(Common.ConnectionString)
+            Dim vMaster As New Administration_CustomerB2B(Common.ConnectionString)
             If vMaster.GetDataFilterTopN($"KodeCustomer like '{vKode}%' order by KodeCustomer desc", 1).IsHasResult Then
                 vNewKode = vKode & (CInt(Right(vMaster.Row.KodeCustomer, 4)) + 1).ToString().PadLeft(4, "0"c)
             Else
@@ -125,7 +125,7 @@ Partial Public Class Service1
 
             If p_.PIC = Nothing Then p_.PIC = String.Empty
 
-            If vMaster.Insert(vNewKode, p_.Nama, p_.Alamat, p_.Telp, p_.Email, vEmployeeCode, p_.Tag, _Aktif, p_.PIC, p_.UserId, Date.Now, Nothing, Nothing).Result = Data.ResultValue.Success Then
+            If vMaster.Insert(vNewKode, p_.Nama, p_.Alamat, p_.Telp, p_.Email, vEmployeeCode, p_.Tag, _Aktif, p_.PIC, p_.UserId, Date.Now, Nothing, Nothing).Result = RESULTTYPE.SUCCESS Then
                 result.Result = _Success
                 result.Message = String.Empty
                 result.KodeCustomer = vNewKode
@@ -146,19 +146,19 @@ Partial Public Class Service1
         Dim result As New EditCustomerB2B_Execution
         result.Result = _Failed
 
-        Dim vUser As New Data.Security_WebUser(Common.ConnectionString)
+        Dim vUser As New Security_WebUser(Common.ConnectionString)
         If p_.Code = _ApiKey AndAlso vUser.GetDataByKey(p_.UserId).IsHasResult AndAlso
             p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
             vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
 
-            Dim vOwner As New Data.Administration_CustomerB2B(Common.ConnectionString)
+            Dim vOwner As New Administration_CustomerB2B(Common.ConnectionString)
             If Not vOwner.GetDataByKey(p_.KodeCustomer).IsHasResult OrElse vOwner.Row.KodeAgen <> vUser.Row.EmployeeCode Then
                 result.Result = _Failed
                 result.Message = "Gagal perbaharui data Customer. Periksa kembali isi data"
                 Return result
             End If
 
-            Dim vMaster As New Data.Administration_CustomerB2B(Common.ConnectionString)
+            Dim vMaster As New Administration_CustomerB2B(Common.ConnectionString)
             If p_.PIC = Nothing Then p_.PIC = String.Empty
             vMaster.BeginUpdate(p_.KodeCustomer)
             vMaster.UpdateRow.Nama = p_.Nama
@@ -169,7 +169,7 @@ Partial Public Class Service1
             vMaster.UpdateRow.PIC = p_.PIC
             vMaster.UpdateRow.MB = p_.UserId
             vMaster.UpdateRow.MO = Date.Now
-            If vMaster.Update().Result = Data.ResultValue.Success Then
+            If vMaster.Update().Result = RESULTTYPE.SUCCESS Then
                 result.Result = _Success
                 result.Message = String.Empty
             Else
@@ -188,22 +188,22 @@ Partial Public Class Service1
         Dim result As New DeleteCustomerB2B_Execution
         result.Result = _Failed
 
-        Dim vUser As New Data.Security_WebUser(Common.ConnectionString)
+        Dim vUser As New Security_WebUser(Common.ConnectionString)
         If p_.Code = _ApiKey AndAlso vUser.GetDataByKey(p_.UserId).IsHasResult AndAlso
             p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
             vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
 
-            Dim vOwner As New Data.Administration_CustomerB2B(Common.ConnectionString)
+            Dim vOwner As New Administration_CustomerB2B(Common.ConnectionString)
             If Not vOwner.GetDataByKey(p_.KodeCustomer).IsHasResult OrElse vOwner.Row.KodeAgen <> vUser.Row.EmployeeCode Then
                 result.Result = _Failed
                 result.Message = "Gagal hapus data Customer. Periksa kembali isi data"
                 Return result
             End If
 
-            Dim vMaster As New Data.Administration_CustomerB2B(Common.ConnectionString)
+            Dim vMaster As New Administration_CustomerB2B(Common.ConnectionString)
             vMaster.BeginUpdate(p_.KodeCustomer)
             vMaster.UpdateRow.Status = "Non Aktif"
-            If vMaster.Update().Result = Data.ResultValue.Success Then
+            If vMaster.Update().Result = RESULTTYPE.SUCCESS Then
                 result.Result = _Success
                 result.Message = String.Empty
             Else
@@ -218,16 +218,16 @@ Partial Public Class Service1
 
     End Function
 
-    Private Function GetPickupPointInformation(KodePickup As String) As Data.Administration_PickupPointRow
-        Dim vMaster As New Data.Administration_PickupPoint(Common.ConnectionString)
+    Private Function GetPickupPointInformation(KodePickup As String) As Administration_PickupPointRow
+        Dim vMaster As New Administration_PickupPoint(Common.ConnectionString)
         If vMaster.GetDataByKey(KodePickup).IsHasResult Then
             Return vMaster.Row
         End If
         Return Nothing
     End Function
 
-    Private Function GetDestinationPointInformation(KodeDestinasi As String) As Data.Administration_DestinationPointRow
-        Dim vMaster As New Data.Administration_DestinationPoint(Common.ConnectionString)
+    Private Function GetDestinationPointInformation(KodeDestinasi As String) As Administration_DestinationPointRow
+        Dim vMaster As New Administration_DestinationPoint(Common.ConnectionString)
         If vMaster.GetDataByKey(KodeDestinasi).IsHasResult Then
             Return vMaster.Row
         End If
@@ -237,7 +237,7 @@ Partial Public Class Service1
     Public Function PengirimanPaketSetting(ByVal UserId As String, ByVal Authentication As String, ByVal Code As String) As PengirimanPaketSetting Implements I_BRIVETROService.PengirimanPaketSetting
         Dim result As New PengirimanPaketSetting
 
-        Dim vUser As New Data.Security_WebUser(Common.ConnectionString)
+        Dim vUser As New Security_WebUser(Common.ConnectionString)
         If Code = _ApiKey AndAlso vUser.GetDataByKey(UserId).IsHasResult AndAlso
             Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
             vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
@@ -245,7 +245,7 @@ Partial Public Class Service1
             Dim vEmployee_Code As String = vUser.Row.EmployeeCode
             result.KodeAgen = vEmployee_Code
 
-            Dim vMasterAgen As New Data.Administration_Agent(Common.ConnectionString)
+            Dim vMasterAgen As New Administration_Agent(Common.ConnectionString)
             result.KodePickupDefault = String.Empty
             result.PickupDefault = String.Empty
             If vMasterAgen.GetDataByKey(vEmployee_Code).IsHasResult AndAlso Not vMasterAgen.Row.KodePickupIsNull Then
@@ -257,7 +257,7 @@ Partial Public Class Service1
             End If
 
             Dim vProdukList As New List(Of ProdukList)
-            Dim vDataProduk As New Data.Administration_Produk(Common.ConnectionString)
+            Dim vDataProduk As New Administration_Produk(Common.ConnectionString)
             If vDataProduk.GetDataFilter($"Flag = '{"P"}'").IsHasResult Then
                 For Each vProduk In vDataProduk.Rows
                     Dim vPB As New ProdukList
@@ -305,7 +305,7 @@ Partial Public Class Service1
     Private Function GetAppConfig(ConfigKey As String) As Object
         Dim result As Object = Nothing
 
-        Dim vAppConfig As New Data.Security_AppConfig(Common.ConnectionString)
+        Dim vAppConfig As New Security_AppConfig(Common.ConnectionString)
         If vAppConfig.GetDataByKey(ConfigKey).IsHasResult Then
             result = vAppConfig.Row.ConfigValue
         End If

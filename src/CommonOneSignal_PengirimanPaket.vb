@@ -1,0 +1,42 @@
+Imports System.Web.Script.Serialization
+Imports System.Configuration
+Imports System.Text
+Imports System.IO
+Imports System.Net
+
+''' <summary>
+''' Push notifications to the parcel app of an agent's users through the push service at Web.config's
+''' "OneSignalApiUrl" (app "OneSignalAppId", key "OneSignalApiKey"). A failed send does not stop the caller.
+''' </summary>
+Public Class CommonOneSignal_PengirimanPaket
+
+    Public LastResponse As String = ""
+
+    Public Sub SendNotification_By_KodeAgenAndUserProfileAgent(pKodeAgen As String, pHeading As String, pContent As String, pType As String, pKey As String, pExtra As String)
+        Try
+            Dim Body As New Dictionary(Of String, Object) From {
+                {"app_id", ConfigurationManager.AppSettings("OneSignalAppId")},
+                {"headings", New Dictionary(Of String, String) From {{"en", pHeading}}},
+                {"contents", New Dictionary(Of String, String) From {{"en", pContent}}},
+                {"data", New Dictionary(Of String, String) From {{"type", pType}, {"key", pKey}, {"extra", pExtra}}},
+                {"filters", New Object() {
+                    New Dictionary(Of String, String) From {{"field", "tag"}, {"key", "KodeAgen"}, {"relation", "="}, {"value", pKodeAgen}},
+                    New Dictionary(Of String, String) From {{"operator", "AND"}},
+                    New Dictionary(Of String, String) From {{"field", "tag"}, {"key", "UserProfile"}, {"relation", "="}, {"value", "Agent"}}}}}
+            Dim request As HttpWebRequest = WebRequest.Create(New Uri(ConfigurationManager.AppSettings("OneSignalApiUrl").TrimEnd("/"c) & "/notifications"))
+            request.Method = "POST"
+            request.ContentType = "application/json; charset=utf-8"
+            request.Headers.Add("Authorization", "Basic " & ConfigurationManager.AppSettings("OneSignalApiKey"))
+            Dim data As Byte() = Encoding.UTF8.GetBytes(New JavaScriptSerializer().Serialize(Body))
+            Using dataStream As Stream = request.GetRequestStream()
+                dataStream.Write(data, 0, data.Length)
+            End Using
+            Using reader As New StreamReader(request.GetResponse().GetResponseStream(), Encoding.UTF8)
+                LastResponse = reader.ReadToEnd()
+            End Using
+        Catch ex As Exception
+            LastResponse = ex.Message
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,117 @@
+Imports System.Data.SqlClient
+
+''' <summary>
+''' Seats of one plotting, one row per (KodePlotting, NoBangku).
+''' </summary>
+Public Class Process_PlottingSeat
+
+    Public ConnectionString As String = ""
+    Public CommandBehaviour As CommandBehavior = CommandBehavior.CloseConnection
+    Public LastExecutionResult As ExecutionResult = New ExecutionResult
+    Public Rows As List(Of Process_PlottingSeatRow) = New List(Of Process_PlottingSeatRow)
+    Public UpdateRow As Process_PlottingSeatRow = New Process_PlottingSeatRow
+    Public InsertRow As List(Of Process_PlottingSeatRow) = New List(Of Process_PlottingSeatRow)
+    Private SqlTransObj As SqlTrans
+    Private FProcess_PlottingSeatSAF As String = "SELECT [KodePlotting], [NoBangku] FROM [Process_PlottingSeat] WHERE {0};"
+
+    ReadOnly Property Row() As Process_PlottingSeatRow
+        Get
+            Return Rows(0)
+        End Get
+    End Property
+
+    ReadOnly Property RowCount() As Integer
+        Get
+            Return Rows.Count
+        End Get
+    End Property
+
+    Public Sub New(pConnectionString As String)
+        ConnectionString = pConnectionString
+    End Sub
+
+    Public Sub New(ByRef pSqlTransaction As SqlTrans)
+        SqlTransObj = pSqlTransaction
+    End Sub
+
+    Public Function GetDataFilter(Filter As String) As ExecutionResult
+
+        Dim Result As New ExecutionResult
+        Dim Cmd As SqlCommand = Nothing
+        Dim Reader As SqlDataReader = Nothing
+
+        If (SqlTransObj Is Nothing) Then
+
+            Cmd = New SqlCommand
+            Cmd.Connection = New SqlConnection(ConnectionString)
+            Cmd.CommandType = CommandType.Text
+            Cmd.CommandTimeout = Common.CommandTimeout
+            Cmd.CommandText = String.Format(FProcess_PlottingSeatSAF, Filter)
+            Cmd.Connection.Open()
+
+        Else
+
+            SqlTransObj.SqlCmd.CommandType = CommandType.Text
+            SqlTransObj.SqlCmd.CommandTimeout = Common.CommandTimeout
+            SqlTransObj.SqlCmd.CommandText = String.Format(FProcess_PlottingSeatSAF, Filter)
+
+        End If
+
+        Try
+
+            If (SqlTransObj Is Nothing) Then
+                Reader = Cmd.ExecuteReader(Me.CommandBehaviour)
+            Else
+                SqlTransObj.SqlCmd.Parameters.Clear()
+                Reader = SqlTransObj.SqlCmd.ExecuteReader()
+            End If
+
+            'Assing Result
+            Result.IsHasResult = AssignResult(Reader)
+
+            Reader.Close()
+            Reader = Nothing
+
+            If (Rows.Count = 0) Then
+                Result.Result = RESULTTYPE.EMPTY
+            Else
+                Result.Result = RESULTTYPE.SUCCESS
+            End If
+
+        Catch ex As Exception
+            Result.MessageException = ex.Message
+            Result.Result = RESULTTYPE.FAILED
+        End Try
+
+        If (SqlTransObj Is Nothing) Then
+            Cmd.Dispose()
+        End If
+
+        LastExecutionResult = Result
+
+        Return Result
+
+    End Function
+
+    Public Function AssignResult(Dr As SqlClient.SqlDataReader) As Boolean
+
+        Rows.Clear()
+
+        While Dr.Read
+
+            Dim R As Process_PlottingSeatRow = New Process_PlottingSeatRow
+            R.KodePlotting = Dr(0)
+            R.NoBangku = Dr(1)
+            Rows.Add(R)
+
+        End While
+
+        If (Rows.Count > 0) Then
+            Return True
+        Else
+            Return False
+        End If
+
+    End Function
+
+End Class
