@@ -293,7 +293,7 @@ Partial Public Class Service1
             End If
 
             Dim Process_Tracking_ As New Process_Tracking(Common.ConnectionString)
-            If Not Process_Tracking_.GetDataFilterTopN(String.Format("NomorPengiriman = '{0}' and KodeStatus = '{1}'", NoPengiriman, CommonCode._Status_01), 1).IsHasResult Then
+            If Not Process_Tracking_.GetDataFilterTopN(String.Format("NoPengiriman = '{0}' and KodeStatus = '{1}'", NoPengiriman, CommonCode._Status_01), 1).IsHasResult Then
                 Process_Tracking_.Insert(NoPengiriman, CommonCode._Status_01, p_.Lintang, p_.Bujur, String.Format("Diterima Agen {0}", NamaAgen), KodeAgen, DateTime.Now, Nothing, Nothing)
             Else
                 Dim _Id As Object = Process_Tracking_.Row.Id

@@ -72,7 +72,7 @@ Partial Public Class Service1
                                                       p_.NamaCustomer, p_.AlamatCustomer, p_.TelpCustomer, p_.Email,
                                                       String.Empty, p_.NamaCustomer, String.Empty, p_.TelpCustomer,
                                                       p_.KodePickup, p_.KodeDestinasi, p_.KodeProduk, p_.KodeLayanan,
-                                                      p_.PaketKonten, rQty, rNilaiBarang, rPersenDiskon, rDiskon, rPersenDiskonSpesial, rDiskonSpesial, rBeratOrder, rMitraAsal, rHargaKoli, rKodeAgenAsal,
+                                                      p_.PaketKonten, rQty, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
                                                       p_.Asuransi, p_.NilaiBarang, p_.BiayaAsuransi, p_.PersenDiskon, p_.Diskon, p_.PersenDiskonSpesial, p_.DiskonSpesial, p_.BiayaKirimDasar, p_.TotalBiayaTanpaAsuransi, p_.TotalBiayaKirim, CommonCode._Status_01, rUserId, rPersenPengirimanPaket, rOngkosPengirimanPaket,
                                                       rUserId, System.DateTime.Now, Nothing, Nothing,
                                                       p_.KodeAgenPenerima, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
