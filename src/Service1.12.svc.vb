@@ -234,7 +234,7 @@ Partial Public Class Service1
             _userController.Row.Suspended = CommonCode._No And _userController.Row.Active = CommonCode._Yes Then
 
             Dim ctlTracking As New Process_Tracking(Common.ConnectionString)
-            If ctlTracking.GetDataFilterTopN(String.Format("NoPengiriman = '{0}' and Status = '{1}'", _
+            If ctlTracking.GetDataFilterTopN(String.Format("NoPengiriman = '{0}' and KodeStatus = '{1}'", _
                                                             Replace(p_.NoPengiriman, "'", "''"), CommonCode._Status_05), 1).IsHasResult Then
                 _result.Result = CommonCode._Failed
                 _result.Message = String.Format("Paket sudah diterima sebelumnya pada ({0})", _

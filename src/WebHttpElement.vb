@@ -56,6 +56,45 @@ Public Class WrappedJsonWebHttpBehavior
         Return New WrappedJsonRequestFormatter(Inner, operationDescription)
     End Function
 
+    Protected Overrides Function GetReplyDispatchFormatter(operationDescription As OperationDescription, endpoint As ServiceEndpoint) As IDispatchMessageFormatter
+        Dim Inner As IDispatchMessageFormatter = MyBase.GetReplyDispatchFormatter(operationDescription, endpoint)
+        If DefaultBodyStyle <> WebMessageBodyStyle.Wrapped OrElse DefaultOutgoingResponseFormat <> WebMessageFormat.Json OrElse operationDescription.Messages.Count < 2 OrElse operationDescription.Messages(1).Body.Parts.Count = 0 Then Return Inner
+        Return New WrappedJsonReplyFormatter(Inner, operationDescription)
+    End Function
+
+    ''' <summary>
+    ''' Mono's wrapped JSON reply holds the result only; this one adds the ByRef parameters next to it,
+    ''' each under its own name, as .NET's does.
+    ''' </summary>
+    Private Class WrappedJsonReplyFormatter
+        Implements IDispatchMessageFormatter
+
+        Private ReadOnly _inner As IDispatchMessageFormatter
+        Private ReadOnly _operation As OperationDescription
+
+        Public Sub New(inner As IDispatchMessageFormatter, operation As OperationDescription)
+            _inner = inner
+            _operation = operation
+        End Sub
+
+        Public Sub DeserializeRequest(message As Message, parameters() As Object) Implements IDispatchMessageFormatter.DeserializeRequest
+            _inner.DeserializeRequest(message, parameters)
+        End Sub
+
+        Public Function SerializeReply(messageVersion As MessageVersion, parameters() As Object, result As Object) As Message Implements IDispatchMessageFormatter.SerializeReply
+            Dim Reply As Message = _inner.SerializeReply(messageVersion, parameters, result)
+            Dim Body As XElement = XElement.Load(Reply.GetReaderAtBodyContents())
+            For Each Part As MessagePartDescription In _operation.Messages(1).Body.Parts
+                Using Writer As Xml.XmlWriter = Body.CreateWriter()
+                    Call New DataContractJsonSerializer(Part.Type, Part.Name).WriteObject(Writer, parameters(Part.Index))
+                End Using
+            Next
+            Dim Merged As Message = Message.CreateMessage(Reply.Version, Reply.Headers.Action, Body.CreateReader())
+            Merged.Properties.CopyProperties(Reply.Properties)
+            Return Merged
+        End Function
+    End Class
+
     Private Class WrappedJsonRequestFormatter
         Implements IDispatchMessageFormatter
 
