@@ -258,7 +258,7 @@ Partial Public Class Service1
         Dim N As New List(Of DaftarTitipUangReferensi)
         Dim oSecUser As New Security_WebUser(ConnectionString)
 
-        If Code = _ApiKey AndAlso oSecUser.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No And oSecUser.Row.Active = _Yes Then
+        If Code = _ApiKey AndAlso oSecUser.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No AndAlso oSecUser.Row.Active = _Yes Then
             Dim KodePetugas As String = oSecUser.Row.EmployeeCode
             Dim oSqlEngine As New SqlRunnerEngine(ConnectionString)
             oSqlEngine.SelectScript(String.Format(My.Resources.QueryDaftarTUReferensi, KodePetugas))
@@ -286,7 +286,7 @@ Partial Public Class Service1
         N.KodeTitip = _Failed
         Dim oSecUser As New Security_WebUser(ConnectionString)
 
-        If p_.Code = _ApiKey AndAlso oSecUser.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No And oSecUser.Row.Active = _Yes Then
+        If p_.Code = _ApiKey AndAlso oSecUser.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No AndAlso oSecUser.Row.Active = _Yes Then
             Dim KodePetugas As String = oSecUser.Row.EmployeeCode
 
             Dim oProcess_TitipUang As New Process_TitipUang(ConnectionString)
