@@ -15,7 +15,7 @@ Partial Public Class Service1
         If p_.Code = _ApiKey _
         AndAlso __User.GetDataByKey(p_.UserId).IsHasResult _
         AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = __User.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) _
-        AndAlso __User.Row.Suspended = _No And __User.Row.Active = _Yes Then
+        AndAlso (__User.Row.Suspended = _No And __User.Row.Active = _Yes) Then
 
             Dim _idIDCulture As New CultureInfo("id-ID")
             Dim _userEmployee As String = __User.Row.EmployeeCode
@@ -333,7 +333,7 @@ Partial Public Class Service1
         If p_.Code = _ApiKey _
             AndAlso __User.GetDataByKey(p_.UserId).IsHasResult _
             AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = __User.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) _
-            AndAlso __User.Row.Suspended = _No And __User.Row.Active = _Yes Then
+            AndAlso (__User.Row.Suspended = _No And __User.Row.Active = _Yes) Then
 
             Dim __Process_Tiket As New Process_Tiket(ConnectionString)
 
@@ -384,7 +384,7 @@ Partial Public Class Service1
         If p_.Code = _ApiKey _
             AndAlso __User.GetDataByKey(p_.UserId).IsHasResult _
             AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = __User.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) _
-            AndAlso __User.Row.Suspended = _No And __User.Row.Active = _Yes Then
+            AndAlso (__User.Row.Suspended = _No And __User.Row.Active = _Yes) Then
 
             Dim __Process_Tiket As New Process_Tiket(ConnectionString)
 

@@ -20,7 +20,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey _
             AndAlso u.GetDataByKey(p_.UserId).IsHasResult _
             AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = u.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-            AndAlso u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes _
+            AndAlso (u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes) _
             Then
             Dim r As New Process_Tiket(Common.ConnectionString)
             If r.GetDataFilterTopN(String.Format("KodeTiket = '{0}'", EscapeSqlValue(p_.KodeTiket)), 1).IsHasResult Then
@@ -54,7 +54,7 @@ Partial Public Class Service1
         If Code = CommonCode._ApiKey _
                             AndAlso u.GetDataByKey(UserId).IsHasResult _
                             AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = u.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-            AndAlso u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes _
+            AndAlso (u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes) _
                             Then
             Dim culture As New CultureInfo("id-ID")
             Dim r As New Process_Tiket(Common.ConnectionString)
@@ -130,7 +130,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey _
             AndAlso u.GetDataByKey(p_.UserId).IsHasResult _
             AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = u.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-            AndAlso u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes _
+            AndAlso (u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes) _
             Then
             Dim p As New Process_Tiket(Common.ConnectionString)
             Dim pr As New Process_Refund(Common.ConnectionString)

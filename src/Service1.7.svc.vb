@@ -27,7 +27,7 @@ Partial Public Class Service1
         Dim vUser As New Security_WebUser(Common.ConnectionString)
         If Code = _ApiKey AndAlso vUser.GetDataByKey(UserId).IsHasResult AndAlso
             Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
-            vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
+            (vUser.Row.Suspended = _No And vUser.Row.Active = _Yes) Then
             Dim vIndoCulture As New System.Globalization.CultureInfo("id-ID")
 
             Dim vProcess As New Process_Tiket(Common.ConnectionString)
