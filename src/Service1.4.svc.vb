@@ -20,7 +20,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey _
             AndAlso u.GetDataByKey(p_.UserId).IsHasResult _
             AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = u.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-            AndAlso u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes _
+            AndAlso (u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes) _
             Then
             Dim r As New Process_Tiket(Common.ConnectionString)
             If r.GetDataFilterTopN(String.Format("KodeTiket = '{0}'", EscapeSqlValue(p_.KodeTiket)), 1).IsHasResult Then
@@ -54,7 +54,7 @@ Partial Public Class Service1
         If Code = CommonCode._ApiKey _
                             AndAlso u.GetDataByKey(UserId).IsHasResult _
                             AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = u.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-            AndAlso u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes _
+            AndAlso (u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes) _
                             Then
             Dim culture As New CultureInfo("id-ID")
             Dim r As New Process_Tiket(Common.ConnectionString)
@@ -130,7 +130,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey _
             AndAlso u.GetDataByKey(p_.UserId).IsHasResult _
             AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = u.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-            AndAlso u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes _
+            AndAlso (u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes) _
             Then
             Dim p As New Process_Tiket(Common.ConnectionString)
             Dim pr As New Process_Refund(Common.ConnectionString)
@@ -258,7 +258,7 @@ Partial Public Class Service1
                 Try
                     Dim xmlDoc As New XmlDocument()
                     xmlDoc.XmlResolver = Nothing
-                    Dim requestUri As String = "https://maps.googleapis.com/maps/api/geocode/xml?latlng=" & _koordinat & "&location_type=ROOFTOP&result_type=street_address&key=YOUR_GOOGLE_MAPS_API_KEY"
+                    Dim requestUri As String = System.Configuration.ConfigurationManager.AppSettings("GeocodingApiUrl") & "/maps/api/geocode/xml?latlng=" & _koordinat & "&location_type=ROOFTOP&result_type=street_address&key=YOUR_GOOGLE_MAPS_API_KEY"
                     xmlDoc.Load(requestUri)
                     Dim resultNode As XmlNode = xmlDoc.GetElementsByTagName("result").Item(0)
                     If resultNode IsNot Nothing Then
