@@ -13,7 +13,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey AndAlso _
             _userController.GetDataByKey(p_.UserId).IsHasResult AndAlso _
             p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = _userController.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso _
-            _userController.Row.Suspended = CommonCode._No And _userController.Row.Active = CommonCode._Yes Then
+            _userController.Row.Suspended = CommonCode._No AndAlso _userController.Row.Active = CommonCode._Yes Then
 
             Dim _kodeAgen As String = _userController.Row.EmployeeCode
             Dim _noKonfirmasiSuratJalan As String = String.Empty
@@ -79,7 +79,7 @@ Partial Public Class Service1
         If Code = CommonCode._ApiKey AndAlso _
             _userController.GetDataByKey(UserId).IsHasResult AndAlso _
             Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = _userController.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso _
-            _userController.Row.Suspended = CommonCode._No And _userController.Row.Active = CommonCode._Yes Then
+            _userController.Row.Suspended = CommonCode._No AndAlso _userController.Row.Active = CommonCode._Yes Then
 
             Dim _listOfData As New List(Of DaftarPengambilanPaket)
             Dim ctlPaket As New ViewTrackingPengirimanPaket(Common.ConnectionString)
@@ -129,7 +129,7 @@ Partial Public Class Service1
         If Code = CommonCode._ApiKey AndAlso _
             _userController.GetDataByKey(UserId).IsHasResult AndAlso _
             Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = _userController.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso _
-            _userController.Row.Suspended = CommonCode._No And _userController.Row.Active = CommonCode._Yes Then
+            _userController.Row.Suspended = CommonCode._No AndAlso _userController.Row.Active = CommonCode._Yes Then
             Dim _kodeAgen As String = _userController.Row.EmployeeCode
             Dim _dataDetailPaket As New PaketDetail
 
@@ -231,7 +231,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey AndAlso _
             _userController.GetDataByKey(p_.UserId).IsHasResult AndAlso _
             p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = _userController.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso _
-            _userController.Row.Suspended = CommonCode._No And _userController.Row.Active = CommonCode._Yes Then
+            _userController.Row.Suspended = CommonCode._No AndAlso _userController.Row.Active = CommonCode._Yes Then
 
             Dim ctlTracking As New Process_Tracking(Common.ConnectionString)
             If ctlTracking.GetDataFilterTopN(String.Format("NoPengiriman = '{0}' and KodeStatus = '{1}'", _
@@ -313,7 +313,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey AndAlso _
             _userController.GetDataByKey(p_.UserId).IsHasResult AndAlso _
             p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = _userController.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso _
-            _userController.Row.Suspended = CommonCode._No And _userController.Row.Active = CommonCode._Yes Then
+            _userController.Row.Suspended = CommonCode._No AndAlso _userController.Row.Active = CommonCode._Yes Then
             Dim _kodeAgen As String = _userController.Row.EmployeeCode
 
             If p_.NoPengiriman = String.Empty And p_.TglPengiriman = String.Empty And _

@@ -230,7 +230,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey _
             AndAlso u.GetDataByKey(p_.UserId).IsHasResult _
             AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = u.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-            AndAlso u.Row.Suspended = CommonCode._No And u.Row.Active = CommonCode._Yes _
+            AndAlso u.Row.Suspended = CommonCode._No AndAlso u.Row.Active = CommonCode._Yes _
             Then
             Dim s As New Security_AbsensiDriver(Common.ConnectionString)
 

@@ -81,7 +81,7 @@ Partial Public Class Service1
         Dim vUser As New Security_WebUser(Common.ConnectionString)
         If Code = _ApiKey AndAlso vUser.GetDataByKey(UserId).IsHasResult AndAlso
             Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
-            vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
+            vUser.Row.Suspended = _No AndAlso vUser.Row.Active = _Yes Then
 
             Dim vCustomer As New Administration_CustomerB2B(Common.ConnectionString)
             If vCustomer.GetDataFilter($"KodeAgen = '{Replace(KodeAgen, "'", "''")}' and Status = '{_Aktif}' order by CO desc").IsHasResult Then
@@ -111,7 +111,7 @@ Partial Public Class Service1
         Dim vUser As New Security_WebUser(Common.ConnectionString)
         If p_.Code = _ApiKey AndAlso vUser.GetDataByKey(p_.UserId).IsHasResult AndAlso
             p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
-            vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
+            vUser.Row.Suspended = _No AndAlso vUser.Row.Active = _Yes Then
 
             Dim vEmployeeCode = vUser.Row.EmployeeCode
             Dim vKode = $"CS{vEmployeeCode}"
@@ -149,7 +149,7 @@ Partial Public Class Service1
         Dim vUser As New Security_WebUser(Common.ConnectionString)
         If p_.Code = _ApiKey AndAlso vUser.GetDataByKey(p_.UserId).IsHasResult AndAlso
             p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
-            vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
+            vUser.Row.Suspended = _No AndAlso vUser.Row.Active = _Yes Then
 
             Dim vOwner As New Administration_CustomerB2B(Common.ConnectionString)
             If Not vOwner.GetDataByKey(p_.KodeCustomer).IsHasResult OrElse vOwner.Row.KodeAgen <> vUser.Row.EmployeeCode Then
@@ -191,7 +191,7 @@ Partial Public Class Service1
         Dim vUser As New Security_WebUser(Common.ConnectionString)
         If p_.Code = _ApiKey AndAlso vUser.GetDataByKey(p_.UserId).IsHasResult AndAlso
             p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
-            vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
+            vUser.Row.Suspended = _No AndAlso vUser.Row.Active = _Yes Then
 
             Dim vOwner As New Administration_CustomerB2B(Common.ConnectionString)
             If Not vOwner.GetDataByKey(p_.KodeCustomer).IsHasResult OrElse vOwner.Row.KodeAgen <> vUser.Row.EmployeeCode Then
@@ -240,7 +240,7 @@ Partial Public Class Service1
         Dim vUser As New Security_WebUser(Common.ConnectionString)
         If Code = _ApiKey AndAlso vUser.GetDataByKey(UserId).IsHasResult AndAlso
             Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = vUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso
-            vUser.Row.Suspended = _No And vUser.Row.Active = _Yes Then
+            vUser.Row.Suspended = _No AndAlso vUser.Row.Active = _Yes Then
 
             Dim vEmployee_Code As String = vUser.Row.EmployeeCode
             result.KodeAgen = vEmployee_Code

@@ -13,7 +13,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey AndAlso
            SecurityPOs.GetDataByKey(p_.UserId).IsHasResult AndAlso
            p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = SecurityPOs.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso
-           SecurityPOs.Row.Suspended = CommonCode._No And SecurityPOs.Row.Active = CommonCode._Yes Then
+           SecurityPOs.Row.Suspended = CommonCode._No AndAlso SecurityPOs.Row.Active = CommonCode._Yes Then
 
             Dim rQty As Object = 1
             If p_.Qty <> 0 Then
@@ -121,7 +121,7 @@ Partial Public Class Service1
         If Code = CommonCode._ApiKey AndAlso
            SecurityPOs.GetDataByKey(UserId).IsHasResult AndAlso
            Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = SecurityPOs.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso
-           SecurityPOs.Row.Suspended = CommonCode._No And SecurityPOs.Row.Active = CommonCode._Yes Then
+           SecurityPOs.Row.Suspended = CommonCode._No AndAlso SecurityPOs.Row.Active = CommonCode._Yes Then
 
             Dim Result As New List(Of DestinasiSuratJalan)
 
@@ -155,7 +155,7 @@ Partial Public Class Service1
         If Code = CommonCode._ApiKey AndAlso
            SecurityPOs.GetDataByKey(UserId).IsHasResult AndAlso
            Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = SecurityPOs.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso
-           SecurityPOs.Row.Suspended = CommonCode._No And SecurityPOs.Row.Active = CommonCode._Yes AndAlso
+           SecurityPOs.Row.Suspended = CommonCode._No AndAlso SecurityPOs.Row.Active = CommonCode._Yes AndAlso
            Agen.GetDataByKey(KodeAgen).IsHasResult Then
 
             Dim Result As New List(Of JadwalTersediaSuratJalan)
@@ -201,7 +201,7 @@ Partial Public Class Service1
         If Code = CommonCode._ApiKey AndAlso
            SecurityPOs.GetDataByKey(UserId).IsHasResult AndAlso
            Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = SecurityPOs.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso
-           SecurityPOs.Row.Suspended = CommonCode._No And SecurityPOs.Row.Active = CommonCode._Yes Then
+           SecurityPOs.Row.Suspended = CommonCode._No AndAlso SecurityPOs.Row.Active = CommonCode._Yes Then
 
             Dim Result As New List(Of DataPengirimanTersediaSuratJalan)
 
@@ -247,7 +247,7 @@ Partial Public Class Service1
         If p_.Code = CommonCode._ApiKey AndAlso
            SecurityPOs.GetDataByKey(p_.UserId).IsHasResult AndAlso
            p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = SecurityPOs.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso
-           SecurityPOs.Row.Suspended = CommonCode._No And SecurityPOs.Row.Active = CommonCode._Yes Then
+           SecurityPOs.Row.Suspended = CommonCode._No AndAlso SecurityPOs.Row.Active = CommonCode._Yes Then
 
             Dim rUserId As String = SecurityPOs.Row.EmployeeCode
 
@@ -316,7 +316,7 @@ Partial Public Class Service1
         If Code = CommonCode._ApiKey AndAlso
            SecurityPOs.GetDataByKey(UserId).IsHasResult AndAlso
            Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = SecurityPOs.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso
-           SecurityPOs.Row.Suspended = CommonCode._No And SecurityPOs.Row.Active = CommonCode._Yes Then
+           SecurityPOs.Row.Suspended = CommonCode._No AndAlso SecurityPOs.Row.Active = CommonCode._Yes Then
 
             Dim SuratJalans As New ViewSuratJalan(Common.ConnectionString)
             If Not SuratJalans.GetDataFilterTopN("NoSuratJalan = '" & Replace(NoSuratJalan, "'", "''") & "'", 1).IsHasResult Then

@@ -63,7 +63,7 @@ Partial Public Class Service1
         N.KodeLaporan = _Failed
         Dim oSecUser As New Security_WebUser(ConnectionString)
 
-        If p_.Code = _ApiKey AndAlso oSecUser.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No And oSecUser.Row.Active = _Yes Then
+        If p_.Code = _ApiKey AndAlso oSecUser.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No AndAlso oSecUser.Row.Active = _Yes Then
             ' Insert Into table
             Dim oProcess_DriverReport As New Process_DriverReport(ConnectionString)
             Dim oView_Jadwal As New View_Jadwal(ConnectionString)
@@ -134,7 +134,7 @@ Partial Public Class Service1
         Dim N As New List(Of DaftarDriverReport)
         Dim oSecUser As New Security_WebUser(ConnectionString)
 
-        If Code = _ApiKey AndAlso oSecUser.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No And oSecUser.Row.Active = _Yes Then
+        If Code = _ApiKey AndAlso oSecUser.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No AndAlso oSecUser.Row.Active = _Yes Then
             Dim KodeKaryawan As String = oSecUser.Row.EmployeeCode
             Dim tStart As String = Date.Now.AddMonths(-2).ToString("yyyy-MM-dd")
 
@@ -204,7 +204,7 @@ Partial Public Class Service1
         N.KodeLog = _Failed
         Dim oSecUser As New Security_WebUser(ConnectionString)
 
-        If p_.Code = _ApiKey AndAlso oSecUser.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No And oSecUser.Row.Active = _Yes Then
+        If p_.Code = _ApiKey AndAlso oSecUser.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No AndAlso oSecUser.Row.Active = _Yes Then
             Dim KodeKaryawan As String = oSecUser.Row.EmployeeCode
 
             ' Insert Into table
@@ -232,7 +232,7 @@ Partial Public Class Service1
         Dim N As New List(Of DaftarNamaDriver)
         Dim oSecUser As New Security_WebUser(ConnectionString)
 
-        If Code = _ApiKey AndAlso oSecUser.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No And oSecUser.Row.Active = _Yes Then
+        If Code = _ApiKey AndAlso oSecUser.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) = oSecUser.Row.Password.Replace(_Tambah, _StringKosong).Replace(_Spasi, _StringKosong) AndAlso oSecUser.Row.Suspended = _No AndAlso oSecUser.Row.Active = _Yes Then
             Dim oAdministration_Driver As New Administration_Employee(ConnectionString)
             Dim oSecUser2 As New Security_WebUser(ConnectionString)
 

@@ -138,15 +138,14 @@ Public Class DriverAppTests
     End Sub
 
     <Fact>
-    Public Sub WrongAuthenticationGetsTheFailureResultAndAWrongCodeAFault()
+    Public Sub WrongAuthenticationOrCodeGetsTheFailureResult()
         Using db As New TestDb()
             Dim svc As New Service1()
             Assert.Equal(CommonCode._Failed, svc.LogPenumpang(New LogPenumpang With {.UserId = "u1", .Authentication = "bad", .Code = TestDb.Code}).KodeLog)
             Assert.Null(svc.ReminderServiceBus("u1", "bad", TestDb.Code))
             Assert.Null(svc.ManifestPerjalananDriver("u1", "bad", TestDb.Code).BusId)
             Assert.Empty(svc.DaftarDriverReport("u1", "bad", TestDb.Code))
-            ' The condition ends in "And Row.Active" (no short-circuit), so with a wrong Code Row is read on an empty table.
-            Assert.Throws(Of ArgumentOutOfRangeException)(Function() svc.DriverReport(New DriverReport With {.UserId = "u1", .Authentication = TestDb.Auth, .Code = "bad"}))
+            Assert.Equal(CommonCode._Failed, svc.DriverReport(New DriverReport With {.UserId = "u1", .Authentication = TestDb.Auth, .Code = "bad"}).Result)
         End Using
     End Sub
 

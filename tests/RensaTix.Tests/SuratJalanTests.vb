@@ -150,7 +150,7 @@ Public Class SuratJalanTests
     End Sub
 
     <Fact>
-    Public Sub WrongAuthenticationGetsTheEmptyOrFailedResultAndWrongCodeThrows()
+    Public Sub WrongAuthenticationOrCodeGetsTheEmptyOrFailedResult()
         Using db As New TestDb()
             SuratJalanSeed.Base(db)
             SuratJalanSeed.Paket(db, "P1", "AG01", "DP02", Date.Now)
@@ -161,8 +161,7 @@ Public Class SuratJalanTests
             Assert.Equal({CommonCode._Failed, Nothing}, {r.Result, r.NoSuratJalan})
             Assert.Equal(0L, db.Scalar("SELECT COUNT(*) FROM Process_SuratJalan"))
             Assert.Null(svc.DaftarSuratJalanMasukKeluar("u1", "bad", TestDb.Code).SuratJalanKeluar)
-            ' The auth test ends with a non-short-circuit And on SecurityPOs.Row: without the user's row it throws.
-            Assert.Throws(Of ArgumentOutOfRangeException)(Function() svc.PrintSuratJalanPengiriman("SJ1", "u1", TestDb.Auth, "wrong"))
+            Assert.Equal(CommonCode._Failed, svc.PrintSuratJalanPengiriman("SJ1", "u1", TestDb.Auth, "wrong").Result)
         End Using
     End Sub
 
