@@ -10,6 +10,16 @@ Public Module Common
 
     Public Const CommandTimeout As Integer = 30
 
+    ' The outside hosts' base URLs and keys, read once: under Mono the appSettings read back empty
+    ' once an HTTP request has loaded System.Net's configuration.
+    Public ReadOnly TtpgApiUrl As String = ConfigurationManager.AppSettings("TtpgApiUrl")
+    Public ReadOnly GeocodingApiUrl As String = ConfigurationManager.AppSettings("GeocodingApiUrl")
+    Public ReadOnly DipassApiUrl As String = ConfigurationManager.AppSettings("DipassApiUrl")
+    Public ReadOnly DipassApiKey As String = ConfigurationManager.AppSettings("DipassApiKey")
+    Public ReadOnly OneSignalApiUrl As String = ConfigurationManager.AppSettings("OneSignalApiUrl")
+    Public ReadOnly OneSignalAppId As String = ConfigurationManager.AppSettings("OneSignalAppId")
+    Public ReadOnly OneSignalApiKey As String = ConfigurationManager.AppSettings("OneSignalApiKey")
+
     Private Function ReadConnectionString() As String
         Dim Setting As ConnectionStringSettings = ConfigurationManager.ConnectionStrings("RensaTix")
         If Setting Is Nothing Then Return ""

@@ -1,5 +1,4 @@
 Imports System.Web.Script.Serialization
-Imports System.Configuration
 Imports System.Text
 Imports System.IO
 Imports System.Net
@@ -15,7 +14,7 @@ Public Class CommonOneSignal_PengirimanPaket
     Public Sub SendNotification_By_KodeAgenAndUserProfileAgent(pKodeAgen As String, pHeading As String, pContent As String, pType As String, pKey As String, pExtra As String)
         Try
             Dim Body As New Dictionary(Of String, Object) From {
-                {"app_id", ConfigurationManager.AppSettings("OneSignalAppId")},
+                {"app_id", Common.OneSignalAppId},
                 {"headings", New Dictionary(Of String, String) From {{"en", pHeading}}},
                 {"contents", New Dictionary(Of String, String) From {{"en", pContent}}},
                 {"data", New Dictionary(Of String, String) From {{"type", pType}, {"key", pKey}, {"extra", pExtra}}},
@@ -23,10 +22,10 @@ Public Class CommonOneSignal_PengirimanPaket
                     New Dictionary(Of String, String) From {{"field", "tag"}, {"key", "KodeAgen"}, {"relation", "="}, {"value", pKodeAgen}},
                     New Dictionary(Of String, String) From {{"operator", "AND"}},
                     New Dictionary(Of String, String) From {{"field", "tag"}, {"key", "UserProfile"}, {"relation", "="}, {"value", "Agent"}}}}}
-            Dim request As HttpWebRequest = WebRequest.Create(New Uri(ConfigurationManager.AppSettings("OneSignalApiUrl").TrimEnd("/"c) & "/notifications"))
+            Dim request As HttpWebRequest = WebRequest.Create(New Uri(Common.OneSignalApiUrl.TrimEnd("/"c) & "/notifications"))
             request.Method = "POST"
             request.ContentType = "application/json; charset=utf-8"
-            request.Headers.Add("Authorization", "Basic " & ConfigurationManager.AppSettings("OneSignalApiKey"))
+            request.Headers.Add("Authorization", "Basic " & Common.OneSignalApiKey)
             Dim data As Byte() = Encoding.UTF8.GetBytes(New JavaScriptSerializer().Serialize(Body))
             Using dataStream As Stream = request.GetRequestStream()
                 dataStream.Write(data, 0, data.Length)

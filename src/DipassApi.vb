@@ -1,5 +1,4 @@
 Imports System.Web.Script.Serialization
-Imports System.Configuration
 Imports System.Text
 Imports System.IO
 Imports System.Net
@@ -11,11 +10,11 @@ Imports System.Net
 Module DipassApi
 
     Public Function PostDipass(Pnr As String, Nik As String, Nama As String, Jekel As String, Phone As String, WaktuAsal As String, Jam As String, Kursi As String, KotaAsal As String, KotaTiba As String, Umur As String) As String
-        Return DipassTicketReservation(ConfigurationManager.AppSettings("DipassApiKey"), New List(Of DipassPenumpang) From {NewPenumpang(Pnr, Nik, Nama, Jekel, Phone, WaktuAsal, Jam, Kursi, KotaAsal, KotaTiba, Umur)})
+        Return DipassTicketReservation(Common.DipassApiKey, New List(Of DipassPenumpang) From {NewPenumpang(Pnr, Nik, Nama, Jekel, Phone, WaktuAsal, Jam, Kursi, KotaAsal, KotaTiba, Umur)})
     End Function
 
     Public Function PostDipassRefund(Pnr As String, Nik As String, Nama As String, Jekel As String, Phone As String, WaktuAsal As String, Jam As String, Kursi As String, KotaAsal As String, KotaTiba As String, Umur As String) As String
-        Return Send("refund", ConfigurationManager.AppSettings("DipassApiKey"), New List(Of DipassPenumpang) From {NewPenumpang(Pnr, Nik, Nama, Jekel, Phone, WaktuAsal, Jam, Kursi, KotaAsal, KotaTiba, Umur)})
+        Return Send("refund", Common.DipassApiKey, New List(Of DipassPenumpang) From {NewPenumpang(Pnr, Nik, Nama, Jekel, Phone, WaktuAsal, Jam, Kursi, KotaAsal, KotaTiba, Umur)})
     End Function
 
     Public Function DipassTicketReservation(key As String, penumpang As List(Of DipassPenumpang)) As String
@@ -28,7 +27,7 @@ Module DipassApi
 
     Private Function Send(action As String, key As String, penumpang As List(Of DipassPenumpang)) As String
         Try
-            Dim request As HttpWebRequest = WebRequest.Create(New Uri(ConfigurationManager.AppSettings("DipassApiUrl").TrimEnd("/"c) & "/" & action))
+            Dim request As HttpWebRequest = WebRequest.Create(New Uri(Common.DipassApiUrl.TrimEnd("/"c) & "/" & action))
             request.Method = "POST"
             request.ContentType = "application/json; charset=utf-8"
             request.Headers.Add("X-DIPASS-KEY", key)

@@ -258,7 +258,7 @@ Partial Public Class Service1
                 Try
                     Dim xmlDoc As New XmlDocument()
                     xmlDoc.XmlResolver = Nothing
-                    Dim requestUri As String = System.Configuration.ConfigurationManager.AppSettings("GeocodingApiUrl") & "/maps/api/geocode/xml?latlng=" & _koordinat & "&location_type=ROOFTOP&result_type=street_address&key=YOUR_GOOGLE_MAPS_API_KEY"
+                    Dim requestUri As String = Common.GeocodingApiUrl & "/maps/api/geocode/xml?latlng=" & _koordinat & "&location_type=ROOFTOP&result_type=street_address&key=YOUR_GOOGLE_MAPS_API_KEY"
                     xmlDoc.Load(requestUri)
                     Dim resultNode As XmlNode = xmlDoc.GetElementsByTagName("result").Item(0)
                     If resultNode IsNot Nothing Then

@@ -20,7 +20,7 @@ Module TtpgApi
             Dim username As String = "YOUR_USERNAME"
             Dim password As String = "YOUR_PASSWORD"
 
-            Dim request As HttpWebRequest = WebRequest.Create(New Uri(System.Configuration.ConfigurationManager.AppSettings("TtpgApiUrl") & "/authentication"))
+            Dim request As HttpWebRequest = WebRequest.Create(New Uri(Common.TtpgApiUrl & "/authentication"))
             Dim data As Byte() = Encoding.UTF8.GetBytes(String.Format("username={0}&password={1}", username, password))
 
             request.Method = "POST"
@@ -67,7 +67,7 @@ Module TtpgApi
     Public Function GetDestinationId(ByVal key As String, ByVal city As String)
         System.Net.ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
         Try
-            Dim request As HttpWebRequest = WebRequest.Create(New Uri(System.Configuration.ConfigurationManager.AppSettings("TtpgApiUrl") & "/tujuan?city=" & city))
+            Dim request As HttpWebRequest = WebRequest.Create(New Uri(Common.TtpgApiUrl & "/tujuan?city=" & city))
             request.Method = "GET"
             request.ContentType = "application/json; charset=utf-8"
             request.PreAuthenticate = True
@@ -104,7 +104,7 @@ Module TtpgApi
     End Function
     Public Function PostGatePuloGebang(key As String, ticketId As String, destId As String, dateDepart As String, timeDepart As String, name As String) As String
         Try
-            Dim request As HttpWebRequest = WebRequest.Create(New Uri(System.Configuration.ConfigurationManager.AppSettings("TtpgApiUrl") & "/boarding"))
+            Dim request As HttpWebRequest = WebRequest.Create(New Uri(Common.TtpgApiUrl & "/boarding"))
             request.Method = "POST"
             request.ContentType = "application/json; charset=utf-8"
             request.PreAuthenticate = True

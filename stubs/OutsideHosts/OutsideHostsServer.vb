@@ -24,10 +24,6 @@ Public Class OutsideHostsServer
         _listener.BeginGetContext(AddressOf OnContext, Nothing)
     End Sub
 
-    Public Sub [Stop]()
-        _listener.Close()
-    End Sub
-
     Private Sub OnContext(ar As IAsyncResult)
         Dim context As HttpListenerContext
         Try
