@@ -8,7 +8,6 @@ Namespace Global.System.Data.SqlClient
         Implements IDisposable
 
         Public Property Connection As SqlConnection
-        Public Property Transaction As SqlTransaction
         Public Property CommandType As CommandType = CommandType.Text
         Public Property CommandTimeout As Integer = 30
         Public Property CommandText As String
@@ -45,7 +44,6 @@ Namespace Global.System.Data.SqlClient
             For Each Statement As String In SqlDialect.Translate(CommandText)
                 Using Cmd As New SqliteCommand(Statement, Connection.Inner)
                     If CommandTimeout > 0 Then Cmd.CommandTimeout = CommandTimeout
-                    If Transaction IsNot Nothing Then Cmd.Transaction = Transaction.Inner
                     For Each P As SqlParameter In Parameters.Items
                         Cmd.Parameters.AddWithValue(P.ParameterName, SqlDialect.ToDbValue(P.Value, P.SqlDbType))
                     Next

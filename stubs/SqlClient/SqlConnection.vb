@@ -38,10 +38,6 @@ Namespace Global.System.Data.SqlClient
             Inner.Close()
         End Sub
 
-        Public Function BeginTransaction() As SqlTransaction
-            Return New SqlTransaction(Me, Inner.BeginTransaction())
-        End Function
-
         Public Sub Dispose() Implements IDisposable.Dispose
             Inner.Dispose()
         End Sub
