@@ -33,19 +33,15 @@ Public Class TestDb
     End Sub
 
     Public Sub Exec(sql As String, ParamArray values() As Object)
-        Using cn As New SqliteConnection("Data Source=" & File)
-            cn.Open()
-            Using cmd As SqliteCommand = cn.CreateCommand()
-                cmd.CommandText = sql
-                For i As Integer = 0 To values.Length - 1
-                    cmd.Parameters.AddWithValue("@p" & i, If(TypeOf values(i) Is Date, CDate(values(i)).ToString("yyyy-MM-dd HH:mm:ss"), values(i)))
-                Next
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Run(sql, values, Function(cmd) cmd.ExecuteNonQuery())
     End Sub
 
     Public Function Scalar(sql As String, ParamArray values() As Object) As Object
+        Return Run(sql, values, Function(cmd) cmd.ExecuteScalar())
+    End Function
+
+    ' The values go in as @p0, @p1, ..; dates as the stand-in stores them.
+    Private Function Run(sql As String, values() As Object, execute As Func(Of SqliteCommand, Object)) As Object
         Using cn As New SqliteConnection("Data Source=" & File)
             cn.Open()
             Using cmd As SqliteCommand = cn.CreateCommand()
@@ -53,7 +49,7 @@ Public Class TestDb
                 For i As Integer = 0 To values.Length - 1
                     cmd.Parameters.AddWithValue("@p" & i, If(TypeOf values(i) Is Date, CDate(values(i)).ToString("yyyy-MM-dd HH:mm:ss"), values(i)))
                 Next
-                Return cmd.ExecuteScalar()
+                Return execute(cmd)
             End Using
         End Using
     End Function
