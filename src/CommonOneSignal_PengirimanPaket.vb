@@ -9,8 +9,6 @@ Imports System.Net
 ''' </summary>
 Public Class CommonOneSignal_PengirimanPaket
 
-    Public LastResponse As String = ""
-
     Public Sub SendNotification_By_KodeAgenAndUserProfileAgent(pKodeAgen As String, pHeading As String, pContent As String, pType As String, pKey As String, pExtra As String)
         Try
             Dim Body As New Dictionary(Of String, Object) From {
@@ -30,11 +28,8 @@ Public Class CommonOneSignal_PengirimanPaket
             Using dataStream As Stream = request.GetRequestStream()
                 dataStream.Write(data, 0, data.Length)
             End Using
-            Using reader As New StreamReader(request.GetResponse().GetResponseStream(), Encoding.UTF8)
-                LastResponse = reader.ReadToEnd()
-            End Using
+            request.GetResponse().Close()
         Catch ex As Exception
-            LastResponse = ex.Message
         End Try
     End Sub
 

@@ -6,7 +6,7 @@ Partial Public Class Service1
         Dim hasil As New DaftarSuratJalanMasukKeluar
 
         Dim secUsr As New Security_WebUser(Common.ConnectionString)
-        If Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) And secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
+        If Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
 
             Dim kodeAgen As String = secUsr.Row.EmployeeCode
 
@@ -84,7 +84,7 @@ Partial Public Class Service1
         Dim hasil As New List(Of DaftarKonfirmasiSuratJalanKenek)
 
         Dim secUsr As New Security_WebUser(Common.ConnectionString)
-        If Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) And secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
+        If Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
 
             Dim listKonfirmasiSuratJalan As New List(Of DaftarKonfirmasiSuratJalanKenek)
             Dim viewKonfirmasiSuratJalanKenek As New ViewKonfirmasiSuratJalanKenek(Common.ConnectionString)
@@ -133,7 +133,7 @@ Partial Public Class Service1
         hasil.Result = CommonCode._Failed
 
         Dim secUsr As New Security_WebUser(Common.ConnectionString)
-        If Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) And secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
+        If Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
 
             Dim userProfileId As String = secUsr.Row.UserProfileId
             Dim kodeAgenUser As String = secUsr.Row.EmployeeCode
@@ -224,7 +224,7 @@ Partial Public Class Service1
         hasil.Result = CommonCode._Failed
 
         Dim secUsr As New Security_WebUser(Common.ConnectionString)
-        If p_.Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) And secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
+        If p_.Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
 
             Dim kodeKenek As String = secUsr.Row.EmployeeCode
 
@@ -295,7 +295,7 @@ Partial Public Class Service1
         hasil.Result = CommonCode._Failed
 
         Dim secUsr As New Security_WebUser(Common.ConnectionString)
-        If p_.Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) And secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
+        If p_.Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(p_.UserId).IsHasResult AndAlso p_.Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
 
             Dim ctrSuratJalan As New Process_SuratJalan(Common.ConnectionString)
             If Not ctrSuratJalan.GetDataByKey(p_.NoSuratJalan).IsHasResult Then
@@ -360,7 +360,7 @@ Partial Public Class Service1
         Dim hasil As New List(Of DaftarKonfirmasiSuratJalanAgen)
 
         Dim secUsr As New Security_WebUser(Common.ConnectionString)
-        If Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) And secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
+        If Code = CommonCode._ApiKey AndAlso secUsr.GetDataByKey(UserId).IsHasResult AndAlso Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = secUsr.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) AndAlso secUsr.Row.Suspended = CommonCode._No AndAlso secUsr.Row.Active = CommonCode._Yes Then
 
             Dim listKonfirmasiSuratJalan As New List(Of DaftarKonfirmasiSuratJalanAgen)
             Dim viewKonfirmasiSuratJalanAgen As New ViewKonfirmasiSuratJalanAgen(Common.ConnectionString)

@@ -21,7 +21,7 @@ Partial Public Class Service1
     ' result is returned.
     If Code = CommonCode._ApiKey AndAlso l_security.GetDataByKey(UserId).IsHasResult AndAlso
       Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = l_security.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-     And l_security.Row.Suspended = CommonCode._No AndAlso l_security.Row.Active = CommonCode._Yes Then
+     AndAlso l_security.Row.Suspended = CommonCode._No AndAlso l_security.Row.Active = CommonCode._Yes Then
       '********************************************
       'Get data SPJ
       fromSpj.SelectScript(String.Format(My.Resources.Resources.QuerySPJ_1, Replace(KodePerjalanan, "'", "''")))
@@ -211,7 +211,7 @@ Partial Public Class Service1
 
     If Code = CommonCode._ApiKey AndAlso l_security.GetDataByKey(UserId).IsHasResult AndAlso
       Authentication.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) = l_security.Row.Password.Replace(CommonCode._Tambah, CommonCode._StringKosong).Replace(CommonCode._Spasi, CommonCode._StringKosong) _
-     And l_security.Row.Suspended = CommonCode._No AndAlso l_security.Row.Active = CommonCode._Yes Then
+     AndAlso l_security.Row.Suspended = CommonCode._No AndAlso l_security.Row.Active = CommonCode._Yes Then
 
       ' The agent code comes from the logged-in user, so a caller only sees their own sales.
       Dim KodeAgen As String = l_security.Row.EmployeeCode

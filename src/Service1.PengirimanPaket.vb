@@ -85,7 +85,7 @@ Partial Public Class Service1
                 Return hasil
             Else
                 Dim Trackings As New Process_Tracking(Common.ConnectionString)
-                If Trackings.GetDataFilterTopN("NomorPengiriman = '" & NomorPengiriman & "' and KodeStatus = '" & CommonCode._Status_01 & "'", 1).IsHasResult = False Then
+                If Trackings.GetDataFilterTopN("NoPengiriman = '" & NomorPengiriman & "' and KodeStatus = '" & CommonCode._Status_01 & "'", 1).IsHasResult = False Then
                     Trackings.Insert(NomorPengiriman, CommonCode._Status_01, p_.Lintang, p_.Bujur, "Diterima Agen " & rNamaAgenAsal, rUserId, System.DateTime.Now, Nothing, Nothing)
                 Else
                     With Trackings

@@ -145,6 +145,8 @@ Public Class CommissionTests
     Public Sub WrongAuthenticationOrCodeGetsTheEmptyResult()
         Using db = NewDb()
             Assert.Empty(New Service1().KomisiAgen("2024-03-31", "2024-03-01", "u1", "wrong", TestDb.Code))
+            Assert.Empty(New Service1().KomisiAgen("2024-03-31", "2024-03-01", "u1", TestDb.Auth, "wrong"))
+            Assert.Empty(New Service1().KomisiAgen("2024-03-31", "2024-03-01", "nobody", TestDb.Auth, TestDb.Code))
             Assert.Null(New Service1().KomisiPaketKenek("K1", "u1", TestDb.Auth, "wrong").KodeKenek)
             Assert.Null(New Service1().KomisiPaketAgen("AG01", "2024-03-01", "2024-03-31", "u1", "wrong", TestDb.Code).KodeAgen)
         End Using

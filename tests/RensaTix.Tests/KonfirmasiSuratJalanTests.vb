@@ -168,6 +168,15 @@ Public Class KonfirmasiSuratJalanTests
             Assert.Equal({CommonCode._Failed, Nothing}, {r.Result, r.NoKonfirmasiKenek})
             Assert.Equal(CommonCode._Failed, svc.SuratJalanInformation("SJ1", "u1", "bad", TestDb.Code).Result)
             Assert.Empty(svc.DaftarKonfirmasiSuratJalanKenek("KN01", "u1", "bad", TestDb.Code))
+            For Each who In {({"u1", "wrong"}), ({"nobody", TestDb.Code})}
+                Dim k = Kenek("SJ1", who(0))
+                k.Code = who(1)
+                Assert.Equal(CommonCode._Failed, svc.InputKonfirmasiSuratJalanKenek(k).Result)
+                Assert.Equal(CommonCode._Failed, svc.SuratJalanInformation("SJ1", who(0), TestDb.Auth, who(1)).Result)
+                Assert.Equal(CommonCode._Failed, svc.PemindahanSuratJalanKenek(New PemindahanSuratJalanKenek With {.NoSuratJalan = "SJ1", .KodeKenekAwal = "KN01", .KodeKenekBaru = "KN02", .UserId = who(0), .Authentication = TestDb.Auth, .Code = who(1)}).Result)
+                Assert.Empty(svc.DaftarKonfirmasiSuratJalanKenek("KN01", who(0), TestDb.Auth, who(1)))
+                Assert.Empty(svc.DaftarKonfirmasiSuratJalanAgen("AG02", who(0), TestDb.Auth, who(1)))
+            Next
             Assert.Equal(0L, db.Scalar("SELECT COUNT(*) FROM Process_KonfirmasiSuratJalan_Kenek"))
             Assert.Equal("01", db.Scalar("SELECT KodeStatus FROM Process_PengirimanPaket WHERE NoPengiriman='P1'"))
         End Using

@@ -68,8 +68,10 @@ Public Class SuratJalanTests
             SuratJalanSeed.Paket(db, "P3", "AG01", "DP02", Date.Now, "SJ1")
             SuratJalanSeed.Paket(db, "P4", "AG01", "DP03", Date.Now)
             SuratJalanSeed.Paket(db, "P5", "AG03", "DP02", Date.Now)
+            SuratJalanSeed.Paket(db, "M1", "AG01", "DP02", Date.Now.AddHours(-3))
+            db.Exec("UPDATE Process_PengirimanPaket SET BeratFinal = NULL WHERE NoPengiriman = 'M1'")
             Dim r = New Service1().DataPengirimanTersediaSuratJalan("AG01", "DP02", "u1", TestDb.Auth, TestDb.Code)
-            Assert.Equal({"P2", "P1"}, r.Select(Function(x) x.NoPengiriman).ToArray())
+            Assert.Equal({"P2", "P1", "M1"}, r.Select(Function(x) x.NoPengiriman).ToArray())
             Assert.Equal({"Siti P2", "Solo", "55000", "1"}, {r(0).NamaPenerima, r(0).DestinationPoint, CStr(r(0).TotalBiayaKirim), CStr(r(0).KoliAkhir)})
         End Using
     End Sub
@@ -161,6 +163,8 @@ Public Class SuratJalanTests
             Assert.Equal({CommonCode._Failed, Nothing}, {r.Result, r.NoSuratJalan})
             Assert.Equal(0L, db.Scalar("SELECT COUNT(*) FROM Process_SuratJalan"))
             Assert.Null(svc.DaftarSuratJalanMasukKeluar("u1", "bad", TestDb.Code).SuratJalanKeluar)
+            Assert.Null(svc.DaftarSuratJalanMasukKeluar("u1", TestDb.Auth, "wrong").SuratJalanKeluar)
+            Assert.Null(svc.DaftarSuratJalanMasukKeluar("nobody", TestDb.Auth, TestDb.Code).SuratJalanKeluar)
             Assert.Equal(CommonCode._Failed, svc.PrintSuratJalanPengiriman("SJ1", "u1", TestDb.Auth, "wrong").Result)
         End Using
     End Sub
