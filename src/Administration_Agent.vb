@@ -164,11 +164,13 @@ Public Class Administration_Agent
             End If
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -227,11 +229,13 @@ Public Class Administration_Agent
             End If
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -286,11 +290,13 @@ Public Class Administration_Agent
             End If
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -345,11 +351,13 @@ Public Class Administration_Agent
             End If
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -517,11 +525,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -689,11 +699,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -748,11 +760,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -803,11 +817,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -858,11 +874,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -950,11 +968,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -1132,11 +1152,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -1314,11 +1336,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
@@ -1369,11 +1393,13 @@ Public Class Administration_Agent
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (Reader IsNot Nothing) Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Dispose()
             Cmd.Dispose()
         End If
 
