@@ -24,7 +24,7 @@ Public Class Administration_AgentFee
 	Dim FAdministration_AgentFeeD As String = "SELECT [KodeAgen], [TipeBusHelper], [Komisi], [PotonganMakanan], [Sales] FROM [Administration_AgentFee] WHERE [KodeAgen] = @pKodeAgen AND [TipeBusHelper] = @pTipeBusHelper; DELETE FROM [Administration_AgentFee] WHERE [KodeAgen] = @pKodeAgen AND [TipeBusHelper] = @pTipeBusHelper;"
 	Dim FAdministration_AgentFeeDF As String = "SELECT [KodeAgen], [TipeBusHelper], [Komisi], [PotonganMakanan], [Sales] FROM [Administration_AgentFee] WHERE {0}; DELETE FROM [Administration_AgentFee] WHERE {0};"
 	Dim FAdministration_AgentFeeT As String = "TRUNCATE TABLE [Administration_AgentFee];"
-	Dim FAdministration_AgentFeeU As String = "UPDATE [Administration_AgentFee] SET [KodeAgen] = @ppkKodeAgen, [TipeBusHelper] = @ppkTipeBusHelper, [Komisi] = @pKomisi, [PotonganMakanan] = @pPotonganMakanan, [Sales] = @pSales WHERE [KodeAgen] = @pkKodeAgen AND [TipeBusHelper] = @pkTipeBusHelper; SELECT [KodeAgen], [TipeBusHelper], [Komisi], [PotonganMakanan], [Sales] FROM [Administration_AgentFee] WHERE [KodeAgen] = @pkKodeAgen AND [TipeBusHelper] = @pkTipeBusHelper;"
+	Dim FAdministration_AgentFeeU As String = "UPDATE [Administration_AgentFee] SET [KodeAgen] = @ppkKodeAgen, [TipeBusHelper] = @ppkTipeBusHelper, [Komisi] = @pKomisi, [PotonganMakanan] = @pPotonganMakanan, [Sales] = @pSales WHERE [KodeAgen] = @pkKodeAgen AND [TipeBusHelper] = @pkTipeBusHelper; SELECT [KodeAgen], [TipeBusHelper], [Komisi], [PotonganMakanan], [Sales] FROM [Administration_AgentFee] WHERE [KodeAgen] = @ppkKodeAgen AND [TipeBusHelper] = @ppkTipeBusHelper;"
 	Dim FAdministration_AgentFeeU_NS As String = "UPDATE [Administration_AgentFee] SET [KodeAgen] = @ppkKodeAgen, [TipeBusHelper] = @ppkTipeBusHelper, [Komisi] = @pKomisi, [PotonganMakanan] = @pPotonganMakanan, [Sales] = @pSales WHERE [KodeAgen] = @pkKodeAgen AND [TipeBusHelper] = @pkTipeBusHelper;"
 	Dim FAdministration_AgentFeeUF As String = "SELECT [KodeAgen], [TipeBusHelper], [Komisi], [PotonganMakanan], [Sales] FROM [Administration_AgentFee] WHERE {0}; UPDATE [Administration_AgentFee] SET {1} WHERE {0};"
 
@@ -81,11 +81,13 @@ Public Class Administration_AgentFee
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close() : SqlDr = Nothing
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
