@@ -134,6 +134,7 @@ Public Class Administration_AgentRoute
             End If
         Catch ex As Exception
             ExResult.MessageException = ex.Message
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
@@ -381,6 +382,8 @@ Public Class Administration_AgentRoute
             ExResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             ExResult.MessageException = ex.Message
+            If Dr IsNot Nothing Then Dr.Close()
+            If SqlTransObj Is Nothing Then SqlCom.Connection.Close()
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
@@ -445,6 +448,7 @@ Public Class Administration_AgentRoute
             ExResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             ExResult.MessageException = ex.Message
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
@@ -613,13 +617,15 @@ Public Class Administration_AgentRoute
             End If
 
             Rows.Clear()
+            UpdateRow = New Administration_AgentRouteRow()
+            ExResult.Result = RESULTTYPE.EMPTY
             While Dr.Read()
                 UpdateRow.KodeAgen = CType(Dr(0), [String])
                 UpdateRow.KodeRute = CType(Dr(1), [String])
+                ExResult.Result = RESULTTYPE.SUCCESS
             End While
             Dr.Close()
             Dr = Nothing
-            ExResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
