@@ -567,10 +567,11 @@ Public Class Administration_Bus
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -593,15 +594,19 @@ Public Class Administration_Bus
         End If
 
         Try
+            Dim ParamCmd As SqlClient.SqlCommand = Cmd
+            If SqlTransObj IsNot Nothing Then
+                ParamCmd = SqlTransObj.SqlCmd
+                ParamCmd.Parameters.Clear()
+            End If
             For Each sqlcmdPar As SqlCmdParam In SqlCmdParamList
-                Cmd.Parameters.Add(sqlcmdPar.Name, sqlcmdPar.DbType)
-                Cmd.Parameters(Cmd.Parameters.Count - 1).Value = sqlcmdPar.Value
+                ParamCmd.Parameters.Add(sqlcmdPar.Name, sqlcmdPar.DbType)
+                ParamCmd.Parameters(ParamCmd.Parameters.Count - 1).Value = sqlcmdPar.Value
             Next
 
             If SqlTransObj Is Nothing Then
                 Dr = Cmd.ExecuteReader(CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear()
                 Dr = SqlTransObj.SqlCmd.ExecuteReader
             End If
             ExecResult.IsHasResult = AssignResult(Dr)
@@ -687,15 +692,19 @@ Public Class Administration_Bus
         End If
 
         Try
+            Dim ParamCmd As SqlClient.SqlCommand = Cmd
+            If SqlTransObj IsNot Nothing Then
+                ParamCmd = SqlTransObj.SqlCmd
+                ParamCmd.Parameters.Clear()
+            End If
             For Each sqlcmdPar As SqlCmdParam In SqlCmdParamList
-                Cmd.Parameters.Add(sqlcmdPar.Name, sqlcmdPar.DbType)
-                Cmd.Parameters(Cmd.Parameters.Count - 1).Value = sqlcmdPar.Value
+                ParamCmd.Parameters.Add(sqlcmdPar.Name, sqlcmdPar.DbType)
+                ParamCmd.Parameters(ParamCmd.Parameters.Count - 1).Value = sqlcmdPar.Value
             Next
 
             If SqlTransObj Is Nothing Then
                 Dr = Cmd.ExecuteReader(CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear()
                 Dr = SqlTransObj.SqlCmd.ExecuteReader
             End If
             ExecResult.IsHasResult = AssignResult(Dr)
