@@ -76,7 +76,7 @@ Public Class Administration_Customer
     Private FAdministration_CustomerD As String = "SELECT [NoKTP], [NamaPenumpang], [NoHP], [CB], [CO], [MB], [MO] FROM [Administration_Customer] WHERE [NoHP] = @pNoHP; DELETE FROM [Administration_Customer] WHERE [NoHP] = @pNoHP;"
     Private FAdministration_CustomerDF As String = "SELECT [NoKTP], [NamaPenumpang], [NoHP], [CB], [CO], [MB], [MO] FROM [Administration_Customer] WHERE {0}; DELETE FROM [Administration_Customer] WHERE {0};"
     Private FAdministration_CustomerT As String = "TRUNCATE TABLE [Administration_Customer];"
-    Private FAdministration_CustomerU As String = "UPDATE [Administration_Customer] SET [NoKTP] = @pNoKTP, [NamaPenumpang] = @pNamaPenumpang, [NoHP] = @ppkNoHP, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [NoHP] = @pkNoHP; SELECT [NoKTP], [NamaPenumpang], [NoHP], [CB], [CO], [MB], [MO] FROM [Administration_Customer] WHERE [NoHP] = @pkNoHP;"
+    Private FAdministration_CustomerU As String = "UPDATE [Administration_Customer] SET [NoKTP] = @pNoKTP, [NamaPenumpang] = @pNamaPenumpang, [NoHP] = @ppkNoHP, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [NoHP] = @pkNoHP; SELECT [NoKTP], [NamaPenumpang], [NoHP], [CB], [CO], [MB], [MO] FROM [Administration_Customer] WHERE [NoHP] = @ppkNoHP;"
     Private FAdministration_CustomerUF As String = "SELECT [NoKTP], [NamaPenumpang], [NoHP], [CB], [CO], [MB], [MO] FROM [Administration_Customer] WHERE {0}; UPDATE [Administration_Customer] SET {1} WHERE {0};"
 
     Public Function GetData() As ExecutionResult
@@ -118,7 +118,7 @@ Public Class Administration_Customer
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -337,7 +337,7 @@ Public Class Administration_Customer
         End Try
 
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
 
         Return Result
@@ -600,7 +600,7 @@ Public Class Administration_Customer
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
