@@ -69,7 +69,7 @@ Public Class Administration_CustomerB2B
     Private FAdministration_CustomerB2BU As String = "UPDATE [Administration_CustomerB2B] SET [KodeCustomer] = @ppkKodeCustomer, [Nama] = @pNama, [Alamat] = @pAlamat, [Telp] = @pTelp, [Email] = @pEmail, [KodeAgen] = @pKodeAgen, [Tag] = @pTag, [Status] = @pStatus, [PIC] = @pPIC, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO" & _
          " WHERE [KodeCustomer] = @pkKodeCustomer;" & _
          " SELECT [KodeCustomer], [Nama], [Alamat], [Telp], [Email], [KodeAgen], [Tag], [Status], [PIC], [CB], [CO], [MB], [MO]" & _
-         " FROM [Administration_CustomerB2B] WHERE [KodeCustomer] = @pkKodeCustomer;"
+         " FROM [Administration_CustomerB2B] WHERE [KodeCustomer] = @ppkKodeCustomer;"
     Private FAdministration_CustomerB2BUF As String = "SELECT [KodeCustomer], [Nama], [Alamat], [Telp], [Email], [KodeAgen], [Tag], [Status], [PIC], [CB], [CO], [MB], [MO]" & _
          " FROM [Administration_CustomerB2B] WHERE {0};" & _
          " UPDATE [Administration_CustomerB2B] SET {1} WHERE {0};"
@@ -330,6 +330,7 @@ Public Class Administration_CustomerB2B
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -821,6 +822,7 @@ Public Class Administration_CustomerB2B
               rExecResult.IsHasResult = AssignResult(Dr)
               Dr.Close()
               Dr = Nothing
+              pkKodeCustomer = UpdateRow.KodeCustomer
 
               rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
@@ -962,7 +964,7 @@ Public Class Administration_CustomerB2B
               End If
               Return False
          Catch ex As Exception
-              Return False
+              Throw
          End Try
     End Function
 
