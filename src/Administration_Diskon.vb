@@ -103,7 +103,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -149,7 +151,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -191,7 +195,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -233,7 +239,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -299,7 +307,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -341,7 +351,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -379,7 +391,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -417,7 +431,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -453,7 +469,9 @@ Public Class Administration_Diskon
         Dr = SqlTransObj.SqlCmd.ExecuteReader
       End If
       Rows.Clear()
+      UpdateRow = New Administration_DiskonRow
       Do While Dr.Read
+        ExecResult.IsHasResult = True
         If Dr.IsDBNull(0) Then
           UpdateRow.Id = Nothing
         Else
@@ -473,12 +491,18 @@ Public Class Administration_Diskon
       Loop
       Dr.Close()
       Dr = Nothing
-      ExecResult.Result = RESULTTYPE.SUCCESS
+      If ExecResult.IsHasResult Then
+        ExecResult.Result = RESULTTYPE.SUCCESS
+      Else
+        ExecResult.Result = RESULTTYPE.EMPTY
+      End If
     Catch ex As Exception
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -556,7 +580,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
@@ -594,7 +620,9 @@ Public Class Administration_Diskon
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED
     End Try
+    If Dr IsNot Nothing Then Dr.Close()
     If SqlTransObj Is Nothing Then
+      scmd.Connection.Dispose()
       scmd.Dispose()
     End If
     LastExecutionResult = ExecResult
