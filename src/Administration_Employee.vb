@@ -147,6 +147,8 @@ Public Class Administration_Employee
             End If
 
        Catch ex As Exception
+           If SqlDr IsNot Nothing Then SqlDr.Close()
+           If SqlTransObj Is Nothing Then SqlCmd.Connection.Close()
            Res.MessageException = ex.Message
            Res.Result = RESULTTYPE.FAILED
        End Try
@@ -251,6 +253,7 @@ Public Class Administration_Employee
             End If
 
        Catch ex As Exception
+           If SqlDr IsNot Nothing Then SqlDr.Close()
            Res.MessageException = ex.Message
            Res.Result = RESULTTYPE.FAILED
        End Try
@@ -786,6 +789,8 @@ Public Class Administration_Employee
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
+            If SqlTransObj Is Nothing Then SqlCmd.Connection.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
