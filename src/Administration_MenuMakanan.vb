@@ -110,7 +110,8 @@ Public Class Administration_MenuMakanan
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -152,7 +153,8 @@ Public Class Administration_MenuMakanan
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -190,7 +192,8 @@ Public Class Administration_MenuMakanan
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -228,7 +231,8 @@ Public Class Administration_MenuMakanan
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -303,7 +307,8 @@ ByVal pMO As Object) As ExecutionResult
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -345,7 +350,8 @@ ByVal pMO As Object) As ExecutionResult
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -383,7 +389,8 @@ ByVal pMO As Object) As ExecutionResult
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -421,7 +428,8 @@ ByVal pMO As Object) As ExecutionResult
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -476,7 +484,8 @@ ByVal pMO As Object) As ExecutionResult
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -560,7 +569,8 @@ ByVal pMO As Object) As ExecutionResult
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -598,7 +608,8 @@ ByVal pMO As Object) As ExecutionResult
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlDR IsNot Nothing Then SqlDR.Close()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
