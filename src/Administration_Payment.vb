@@ -109,6 +109,9 @@ Public Class Administration_Payment
         Catch ex As Exception
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            If SqlTransObj Is Nothing Then cmd.Connection.Close()
         End Try
 
         If SqlTransObj Is Nothing Then cmd.Dispose()
@@ -569,7 +572,10 @@ Public Class Administration_Payment
                 dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Administration_PaymentRow
+            Dim xFound As Boolean = False
             Do While dr.Read()
+                xFound = True
                 UpdateRow.PaymentCode = dr(0)
                 UpdateRow.PaymentDesc = IIf(dr.IsDBNull(1), Nothing, dr(1))
                 UpdateRow.PaymentVendor = IIf(dr.IsDBNull(2), Nothing, dr(2))
@@ -583,7 +589,12 @@ Public Class Administration_Payment
 			
             dr.Close() : dr = Nothing
 			
-            xRes.Result = RESULTTYPE.SUCCESS
+            xRes.IsHasResult = xFound
+            If xFound Then
+                xRes.Result = RESULTTYPE.SUCCESS
+            Else
+                xRes.Result = RESULTTYPE.EMPTY
+            End If
         Catch ex As Exception
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
@@ -878,7 +889,7 @@ Public Class Administration_Payment
     Dim FAdministration_PaymentD As String = "SELECT [PaymentCode], [PaymentDesc], [PaymentVendor], [PaymentBank], [PaymentHtml], [Active], [VACode], [VAStartNumber], [VAEndNumber] FROM [Administration_Payment] WHERE [PaymentCode] = @pPaymentCode; DELETE FROM [Administration_Payment] WHERE [PaymentCode] = @pPaymentCode;"
     Dim FAdministration_PaymentDF As String = "SELECT [PaymentCode], [PaymentDesc], [PaymentVendor], [PaymentBank], [PaymentHtml], [Active], [VACode], [VAStartNumber], [VAEndNumber] FROM [Administration_Payment] WHERE {0}; DELETE FROM [Administration_Payment] WHERE {0};"
     Dim FAdministration_PaymentT As String = "TRUNCATE TABLE [Administration_Payment];"
-    Dim FAdministration_PaymentU As String = "UPDATE [Administration_Payment] SET [PaymentCode] = @ppkPaymentCode, [PaymentDesc] = @pPaymentDesc, [PaymentVendor] = @pPaymentVendor, [PaymentBank] = @pPaymentBank, [PaymentHtml] = @pPaymentHtml, [Active] = @pActive, [VACode] = @pVACode, [VAStartNumber] = @pVAStartNumber, [VAEndNumber] = @pVAEndNumber WHERE [PaymentCode] = @pkPaymentCode; SELECT [PaymentCode], [PaymentDesc], [PaymentVendor], [PaymentBank], [PaymentHtml], [Active], [VACode], [VAStartNumber], [VAEndNumber] FROM [Administration_Payment] WHERE [PaymentCode] = @pkPaymentCode;"
+    Dim FAdministration_PaymentU As String = "UPDATE [Administration_Payment] SET [PaymentCode] = @ppkPaymentCode, [PaymentDesc] = @pPaymentDesc, [PaymentVendor] = @pPaymentVendor, [PaymentBank] = @pPaymentBank, [PaymentHtml] = @pPaymentHtml, [Active] = @pActive, [VACode] = @pVACode, [VAStartNumber] = @pVAStartNumber, [VAEndNumber] = @pVAEndNumber WHERE [PaymentCode] = @pkPaymentCode; SELECT [PaymentCode], [PaymentDesc], [PaymentVendor], [PaymentBank], [PaymentHtml], [Active], [VACode], [VAStartNumber], [VAEndNumber] FROM [Administration_Payment] WHERE [PaymentCode] = @ppkPaymentCode;"
     Dim FAdministration_PaymentU_NS As String = "UPDATE [Administration_Payment] SET [PaymentCode] = @ppkPaymentCode, [PaymentDesc] = @pPaymentDesc, [PaymentVendor] = @pPaymentVendor, [PaymentBank] = @pPaymentBank, [PaymentHtml] = @pPaymentHtml, [Active] = @pActive, [VACode] = @pVACode, [VAStartNumber] = @pVAStartNumber, [VAEndNumber] = @pVAEndNumber WHERE [PaymentCode] = @pkPaymentCode;"
     Dim FAdministration_PaymentUF As String = "SELECT [PaymentCode], [PaymentDesc], [PaymentVendor], [PaymentBank], [PaymentHtml], [Active], [VACode], [VAStartNumber], [VAEndNumber] FROM [Administration_Payment] WHERE {0}; UPDATE [Administration_Payment] SET {1} WHERE {0};"
 End Class
