@@ -162,6 +162,7 @@ Public Class Administration_PickupPoint
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -190,15 +191,16 @@ Public Class Administration_PickupPoint
 
         Try
 
+            Dim ParCmd As SqlCommand = If(SqlTransObj Is Nothing, Sqlc, SqlTransObj.SqlCmd)
+            ParCmd.Parameters.Clear()
             For Each par As SqlCmdParam In SqlCmdParamList
-                Sqlc.Parameters.Add(par.Name, par.DbType)
-                Sqlc.Parameters(Sqlc.Parameters.Count - 1).Value = par.Value
+                ParCmd.Parameters.Add(par.Name, par.DbType)
+                ParCmd.Parameters(ParCmd.Parameters.Count - 1).Value = par.Value
             Next
 
             If SqlTransObj Is Nothing Then
                 SqlDtr = Sqlc.ExecuteReader(CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear()
                 SqlDtr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
 
@@ -299,15 +301,16 @@ Public Class Administration_PickupPoint
 
         Try
 
+            Dim ParCmd As SqlCommand = If(SqlTransObj Is Nothing, Sqlc, SqlTransObj.SqlCmd)
+            ParCmd.Parameters.Clear()
             For Each par As SqlCmdParam In SqlCmdParamList
-                Sqlc.Parameters.Add(par.Name, par.DbType)
-                Sqlc.Parameters(Sqlc.Parameters.Count - 1).Value = par.Value
+                ParCmd.Parameters.Add(par.Name, par.DbType)
+                ParCmd.Parameters(ParCmd.Parameters.Count - 1).Value = par.Value
             Next
 
             If SqlTransObj Is Nothing Then
                 SqlDtr = Sqlc.ExecuteReader(CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear()
                 SqlDtr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
 
