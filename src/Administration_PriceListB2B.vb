@@ -240,6 +240,7 @@ Public Class Administration_PriceListB2B
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -374,6 +375,7 @@ Public Class Administration_PriceListB2B
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -685,6 +687,7 @@ Public Class Administration_PriceListB2B
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
