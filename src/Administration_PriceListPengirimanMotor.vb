@@ -139,7 +139,7 @@ Public Class Administration_PriceListPengirimanMotor
 		End Try
 
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -236,7 +236,7 @@ Public Class Administration_PriceListPengirimanMotor
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -707,7 +707,7 @@ Public Class Administration_PriceListPengirimanMotor
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
