@@ -141,6 +141,8 @@ Public Class Administration_PriceListRetail
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      If Dr IsNot Nothing Then Dr.Close()
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -229,6 +231,7 @@ Public Class Administration_PriceListRetail
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -673,6 +676,7 @@ Public Class Administration_PriceListRetail
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
