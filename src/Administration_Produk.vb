@@ -124,6 +124,8 @@ Public Function GetData() As ExecutionResult
     End Try
 
     If SqlTransObj Is Nothing Then
+        If Dr IsNot Nothing Then Dr.Close()
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
@@ -340,6 +342,8 @@ Public Function Insert(pKodeProduk As Object, pNamaProduk As Object, pFlag As Ob
     End Try
 
     If SqlTransObj Is Nothing Then
+        If Dr IsNot Nothing Then Dr.Close()
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
@@ -610,6 +614,8 @@ Public Function Update() As ExecutionResult
     End Try
 
     If SqlTransObj Is Nothing Then
+        If Dr IsNot Nothing Then Dr.Close()
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
