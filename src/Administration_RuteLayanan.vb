@@ -155,6 +155,8 @@ Public Class Administration_RuteLayanan
     Catch Ex As Exception
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
+      If Dr IsNot Nothing Then Dr.Close()
+      If SqlTransObj Is Nothing Then Cmd.Connection.Close()
     End Try
 
     If SqlTransObj is Nothing Then
