@@ -137,6 +137,7 @@ Public Class Administration_RuteLayanan_Destination
             Result.Result = RESULTTYPE.FAILED
         End Try
          If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -162,15 +163,21 @@ Public Class Administration_RuteLayanan_Destination
         End If
          
         Try
-            For Each p As SqlCmdParam In SqlCmdParamList
-                cmd.Parameters.Add(p.Name, p.DbType)
-                cmd.Parameters(cmd.Parameters.Count - 1).Value = p.Value
-            Next
+            If SqlTransObj Is Nothing Then
+                For Each p As SqlCmdParam In SqlCmdParamList
+                    cmd.Parameters.Add(p.Name, p.DbType)
+                    cmd.Parameters(cmd.Parameters.Count - 1).Value = p.Value
+                Next
+            End If
           
             If SqlTransObj Is Nothing Then
                 dr = cmd.ExecuteReader(CommandBehaviour)
             Else
                 SqlTransObj.SqlCmd.Parameters.Clear()
+                For Each p As SqlCmdParam In SqlCmdParamList
+                    SqlTransObj.SqlCmd.Parameters.Add(p.Name, p.DbType)
+                    SqlTransObj.SqlCmd.Parameters(SqlTransObj.SqlCmd.Parameters.Count - 1).Value = p.Value
+                Next
                 dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
 
@@ -274,15 +281,21 @@ Public Class Administration_RuteLayanan_Destination
 
         Try
            
-            For Each p As SqlCmdParam In SqlCmdParamList
-                cmd.Parameters.Add(p.Name, p.DbType)
-                cmd.Parameters(cmd.Parameters.Count - 1).Value = p.Value
-            Next
+            If SqlTransObj Is Nothing Then
+                For Each p As SqlCmdParam In SqlCmdParamList
+                    cmd.Parameters.Add(p.Name, p.DbType)
+                    cmd.Parameters(cmd.Parameters.Count - 1).Value = p.Value
+                Next
+            End If
 
              If SqlTransObj Is Nothing Then
                 dr = cmd.ExecuteReader(CommandBehaviour)
             Else
                 SqlTransObj.SqlCmd.Parameters.Clear()
+                For Each p As SqlCmdParam In SqlCmdParamList
+                    SqlTransObj.SqlCmd.Parameters.Add(p.Name, p.DbType)
+                    SqlTransObj.SqlCmd.Parameters(SqlTransObj.SqlCmd.Parameters.Count - 1).Value = p.Value
+                Next
                 dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
 
@@ -871,6 +884,7 @@ Public Class Administration_RuteLayanan_Destination
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -1086,6 +1100,7 @@ Public Class Administration_RuteLayanan_Destination
                 tbl.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
