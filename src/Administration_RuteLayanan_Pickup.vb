@@ -135,11 +135,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
             If (Rows.Count = 0) Then ExecResult.Result = RESULTTYPE.EMPTY Else ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -167,15 +169,16 @@ Partial Public Class Administration_RuteLayanan_Pickup
         
         Try
 
+            Dim Cmd As SqlClient.SqlCommand = If(SqlTransObj Is Nothing, Cn, SqlTransObj.SqlCmd)
+            Cmd.Parameters.Clear()
             For Each Param As SqlCmdParam In SqlCmdParamList
-                Cn.Parameters.Add(Param.Name, Param.DbType)
-                Cn.Parameters(Cn.Parameters.Count - 1).Value = Param.Value
+                Cmd.Parameters.Add(Param.Name, Param.DbType)
+                Cmd.Parameters(Cmd.Parameters.Count - 1).Value = Param.Value
             Next
             
             If (SqlTransObj Is Nothing) Then
                 Dr = Cn.ExecuteReader(CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear()
                 Dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             
@@ -275,15 +278,16 @@ Partial Public Class Administration_RuteLayanan_Pickup
         End If
         
         Try
+            Dim Cmd As SqlClient.SqlCommand = If(SqlTransObj Is Nothing, Cn, SqlTransObj.SqlCmd)
+            Cmd.Parameters.Clear()
             For Each Param As SqlCmdParam In SqlCmdParamList
-                Cn.Parameters.Add(Param.Name, Param.DbType)
-                Cn.Parameters(Cn.Parameters.Count - 1).Value = Param.Value
+                Cmd.Parameters.Add(Param.Name, Param.DbType)
+                Cmd.Parameters(Cmd.Parameters.Count - 1).Value = Param.Value
             Next
             
             If (SqlTransObj Is Nothing) Then
                 Dr = Cn.ExecuteReader(CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear()
                 Dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             
