@@ -229,6 +229,7 @@ Public Class Administration_Status
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -344,6 +345,7 @@ Public Class Administration_Status
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -439,6 +441,7 @@ Public Class Administration_Status
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -669,6 +672,7 @@ Public Class Administration_Status
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
