@@ -27,9 +27,13 @@ Partial Module CoreSP
         ' CommandTimeout is in seconds: 900000 is about 10.4 days.
         cmd.CommandTimeout = 900000
         cmd.CommandText = psSQL
-        Conn.Open()
-        cmd.ExecuteNonQuery()
-        Conn.Close()
+        Try
+            Conn.Open()
+            cmd.ExecuteNonQuery()
+        Finally
+            Conn.Close()
+            cmd.Dispose()
+        End Try
     End Sub
 
 #End Region
