@@ -106,7 +106,7 @@ Public Class Helper_SPJ
 	Private FHelper_SPJD As String = "SELECT [KodeJalan], [KodePerjalanan], [JumlahPenumpang], [TotalPenjualan], [TitipanUangJKT], [Catatan], [UangBekal], [NoPlatKendaraan], [Asal], [Tujuan], [Rute], [TanggalJalan], [Supir], [Kenek], [CB], [CO], [MB], [MO] FROM [Helper_SPJ] WHERE [KodeJalan] = @pKodeJalan; DELETE FROM [Helper_SPJ] WHERE [KodeJalan] = @pKodeJalan;"
 	Private FHelper_SPJDF As String = "SELECT [KodeJalan], [KodePerjalanan], [JumlahPenumpang], [TotalPenjualan], [TitipanUangJKT], [Catatan], [UangBekal], [NoPlatKendaraan], [Asal], [Tujuan], [Rute], [TanggalJalan], [Supir], [Kenek], [CB], [CO], [MB], [MO] FROM [Helper_SPJ] WHERE {0}; DELETE FROM [Helper_SPJ] WHERE {0};"
 	Private FHelper_SPJT As String = "TRUNCATE TABLE [Helper_SPJ];"
-	Private FHelper_SPJU As String = "UPDATE [Helper_SPJ] SET [KodeJalan] = @ppkKodeJalan, [KodePerjalanan] = @pKodePerjalanan, [JumlahPenumpang] = @pJumlahPenumpang, [TotalPenjualan] = @pTotalPenjualan, [TitipanUangJKT] = @pTitipanUangJKT, [Catatan] = @pCatatan, [UangBekal] = @pUangBekal, [NoPlatKendaraan] = @pNoPlatKendaraan, [Asal] = @pAsal, [Tujuan] = @pTujuan, [Rute] = @pRute, [TanggalJalan] = @pTanggalJalan, [Supir] = @pSupir, [Kenek] = @pKenek, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeJalan] = @pkKodeJalan; SELECT [KodeJalan], [KodePerjalanan], [JumlahPenumpang], [TotalPenjualan], [TitipanUangJKT], [Catatan], [UangBekal], [NoPlatKendaraan], [Asal], [Tujuan], [Rute], [TanggalJalan], [Supir], [Kenek], [CB], [CO], [MB], [MO] FROM [Helper_SPJ] WHERE [KodeJalan] = @pkKodeJalan;"
+	Private FHelper_SPJU As String = "UPDATE [Helper_SPJ] SET [KodeJalan] = @ppkKodeJalan, [KodePerjalanan] = @pKodePerjalanan, [JumlahPenumpang] = @pJumlahPenumpang, [TotalPenjualan] = @pTotalPenjualan, [TitipanUangJKT] = @pTitipanUangJKT, [Catatan] = @pCatatan, [UangBekal] = @pUangBekal, [NoPlatKendaraan] = @pNoPlatKendaraan, [Asal] = @pAsal, [Tujuan] = @pTujuan, [Rute] = @pRute, [TanggalJalan] = @pTanggalJalan, [Supir] = @pSupir, [Kenek] = @pKenek, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeJalan] = @pkKodeJalan; SELECT [KodeJalan], [KodePerjalanan], [JumlahPenumpang], [TotalPenjualan], [TitipanUangJKT], [Catatan], [UangBekal], [NoPlatKendaraan], [Asal], [Tujuan], [Rute], [TanggalJalan], [Supir], [Kenek], [CB], [CO], [MB], [MO] FROM [Helper_SPJ] WHERE [KodeJalan] = @ppkKodeJalan;"
 	Private FHelper_SPJUF As String = "SELECT [KodeJalan], [KodePerjalanan], [JumlahPenumpang], [TotalPenjualan], [TitipanUangJKT], [Catatan], [UangBekal], [NoPlatKendaraan], [Asal], [Tujuan], [Rute], [TanggalJalan], [Supir], [Kenek], [CB], [CO], [MB], [MO] FROM [Helper_SPJ] WHERE {0}; UPDATE [Helper_SPJ] SET {1} WHERE {0};"
 
 	'GetData
@@ -145,7 +145,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -192,7 +194,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -235,7 +239,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -278,7 +284,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -409,7 +417,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -452,7 +462,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -491,7 +503,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -530,7 +544,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -610,7 +626,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -725,11 +743,14 @@ Public Class Helper_SPJ
 			Dr.Close()
 			Dr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
+			pkKodeJalan = UpdateRow.KodeJalan
 		Catch ex As Exception
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -768,7 +789,9 @@ Public Class Helper_SPJ
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
+		If Dr IsNot Nothing Then Dr.Close()
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Dispose()
 			Cmd.Dispose()
 		End If
 		LastExecutionResult = Result
