@@ -217,7 +217,9 @@ Public Class Process_ClaimBon
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
+        If dr IsNot Nothing Then dr.Close()
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -363,7 +365,9 @@ Public Class Process_ClaimBon
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
+        If dr IsNot Nothing Then dr.Close()
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -760,7 +764,9 @@ Public Class Process_ClaimBon
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
+        If dr IsNot Nothing Then dr.Close()
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
