@@ -20,7 +20,7 @@ Public Class Process_DailyWork
     Private FProcess_DailyWorkD As String = "SELECT [KodeKerjaHarian], [TanggalKerja], [KodeMekanik], [KodeBus], [Kilometer], [JamMulai], [JamSelesai], [CB], [CO], [MB], [MO] FROM [Process_DailyWork] WHERE [KodeKerjaHarian] = @pKodeKerjaHarian; DELETE FROM [Process_DailyWork] WHERE [KodeKerjaHarian] = @pKodeKerjaHarian;"
     Private FProcess_DailyWorkDF As String = "SELECT [KodeKerjaHarian], [TanggalKerja], [KodeMekanik], [KodeBus], [Kilometer], [JamMulai], [JamSelesai], [CB], [CO], [MB], [MO] FROM [Process_DailyWork] WHERE {0}; DELETE FROM [Process_DailyWork] WHERE {0};"
     Private FProcess_DailyWorkT As String = "TRUNCATE TABLE [Process_DailyWork];"
-    Private FProcess_DailyWorkU As String = "UPDATE [Process_DailyWork] SET [KodeKerjaHarian] = @ppkKodeKerjaHarian, [TanggalKerja] = @pTanggalKerja, [KodeMekanik] = @pKodeMekanik, [KodeBus] = @pKodeBus, [Kilometer] = @pKilometer, [JamMulai] = @pJamMulai, [JamSelesai] = @pJamSelesai, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeKerjaHarian] = @pkKodeKerjaHarian; SELECT [KodeKerjaHarian], [TanggalKerja], [KodeMekanik], [KodeBus], [Kilometer], [JamMulai], [JamSelesai], [CB], [CO], [MB], [MO] FROM [Process_DailyWork] WHERE [KodeKerjaHarian] = @pkKodeKerjaHarian;"
+    Private FProcess_DailyWorkU As String = "UPDATE [Process_DailyWork] SET [KodeKerjaHarian] = @ppkKodeKerjaHarian, [TanggalKerja] = @pTanggalKerja, [KodeMekanik] = @pKodeMekanik, [KodeBus] = @pKodeBus, [Kilometer] = @pKilometer, [JamMulai] = @pJamMulai, [JamSelesai] = @pJamSelesai, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeKerjaHarian] = @pkKodeKerjaHarian; SELECT [KodeKerjaHarian], [TanggalKerja], [KodeMekanik], [KodeBus], [Kilometer], [JamMulai], [JamSelesai], [CB], [CO], [MB], [MO] FROM [Process_DailyWork] WHERE [KodeKerjaHarian] = @ppkKodeKerjaHarian;"
     Private FProcess_DailyWorkUF As String = "SELECT [KodeKerjaHarian], [TanggalKerja], [KodeMekanik], [KodeBus], [Kilometer], [JamMulai], [JamSelesai], [CB], [CO], [MB], [MO] FROM [Process_DailyWork] WHERE {0}; UPDATE [Process_DailyWork] SET {1} WHERE {0};"
     Public ReadOnly Property Row() As Process_DailyWorkRow
         Get
@@ -106,6 +106,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -145,6 +146,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -182,6 +184,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -219,6 +222,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -278,6 +282,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -317,6 +322,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -354,6 +360,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -391,6 +398,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -448,6 +456,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -511,6 +520,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -548,6 +558,7 @@ Public Class Process_DailyWork
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Dispose()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Result
