@@ -114,11 +114,13 @@ Public Class Process_DailyWork_Desc
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -316,11 +318,13 @@ Public Class Process_DailyWork_Desc
 			DtReader = Nothing 	
 			Result.Result = RESULTTYPE.SUCCESS 
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If Me.SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
