@@ -126,11 +126,13 @@ Public Class Process_DriverReport
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -395,6 +397,7 @@ Public Class Process_DriverReport
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -724,6 +727,7 @@ Public Class Process_DriverReport
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
