@@ -320,6 +320,7 @@ Public Class Process_DriverReportResponse
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            InsertCommand.Connection.Close()
             InsertCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -363,6 +364,7 @@ Public Class Process_DriverReportResponse
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            DeleteCommand.Connection.Close()
             DeleteCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -476,7 +478,10 @@ Public Class Process_DriverReportResponse
                 Dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Process_DriverReportResponseRow
+            Dim Found As Boolean = False
             While Dr.Read
+                Found = True
                 UpdateRow.KodeRespon = Dr(0)
                 UpdateRow.TanggalRespon = Dr(1)
                 UpdateRow.KodeLaporan = Dr(2)
@@ -493,7 +498,11 @@ Public Class Process_DriverReportResponse
             End While
             Dr.Close()
             Dr = Nothing
-            ReturnData.Result = RESULTTYPE.SUCCESS
+            If Found Then
+                ReturnData.Result = RESULTTYPE.SUCCESS
+            Else
+                ReturnData.Result = RESULTTYPE.EMPTY
+            End If
         Catch ex As Exception
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
@@ -582,6 +591,7 @@ Public Class Process_DriverReportResponse
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            UpdateCommand.Connection.Close()
             UpdateCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
