@@ -120,8 +120,9 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
+            If Dr IsNot Nothing Then Dr.Close()
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function
@@ -461,8 +462,9 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
+            If Dr IsNot Nothing Then Dr.Close()
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function
