@@ -111,6 +111,7 @@ Public Class Process_KonfirmasiSuratJalan
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -215,6 +216,7 @@ Public Class Process_KonfirmasiSuratJalan
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -349,6 +351,7 @@ Public Class Process_KonfirmasiSuratJalan
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -400,6 +403,7 @@ Public Class Process_KonfirmasiSuratJalan
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -658,6 +662,7 @@ Public Class Process_KonfirmasiSuratJalan
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
