@@ -116,7 +116,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -162,7 +162,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -204,7 +204,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -246,7 +246,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -323,7 +323,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -364,7 +364,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -402,7 +402,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -439,7 +439,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -474,6 +474,8 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 Dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Process_KonfirmasiSuratJalan_KenekRow
+            ExecResult.IsHasResult = Dr.HasRows
             While Dr.Read
                 UpdateRow.NoKonfirmasiKenek = CType(Dr(0), System.String)
                 UpdateRow.TglKonfirmasiKenek = CType(IIf(Dr.IsDBNull(1), Nothing, Dr(1)), System.Nullable(Of System.DateTime))
@@ -491,13 +493,17 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 UpdateRow.MO = CType(IIf(Dr.IsDBNull(9), Nothing, Dr(9)), System.Nullable(Of System.DateTime))
             End While
             Dr.Close() : Dr = Nothing
-            ExecResult.Result = RESULTTYPE.SUCCESS
+            If ExecResult.IsHasResult Then
+                ExecResult.Result = RESULTTYPE.SUCCESS
+            Else
+                ExecResult.Result = RESULTTYPE.EMPTY
+            End If
         Catch ex As Exception
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -580,7 +586,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult
@@ -619,7 +625,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
-            SqlCmd.Dispose()
+            SqlCmd.Connection.Dispose() : SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
         Return ExecResult

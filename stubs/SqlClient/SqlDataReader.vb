@@ -28,6 +28,12 @@ Namespace Global.System.Data.SqlClient
             End Get
         End Property
 
+        Public ReadOnly Property HasRows As Boolean
+            Get
+                Return Rows.Count > 0
+            End Get
+        End Property
+
         Public Function IsDBNull(ByVal i As Integer) As Boolean
             Return TypeOf Current(i) Is DBNull
         End Function
