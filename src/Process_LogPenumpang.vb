@@ -436,6 +436,7 @@ Public Class Process_LogPenumpang
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -599,7 +600,7 @@ Public Class Process_LogPenumpang
         Return Result
     End Function
 
-    Private FProcess_LogPenumpangU As String = "UPDATE [Process_LogPenumpang] SET [KodeLog] = @ppkKodeLog, [TanggalLog] = @pTanggalLog, [KodeAgen] = @pKodeAgen, [KodeBus] = @pKodeBus, [KodePerjalanan] = @pKodePerjalanan, [JumlahPenumpang] = @pJumlahPenumpang, [Asal] = @pAsal, [Tujuan] = @pTujuan, [Note] = @pNote, [Lintang] = @pLintang, [Bujur] = @pBujur, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeLog] = @pkKodeLog; SELECT [KodeLog], [TanggalLog], [KodeAgen], [KodeBus], [KodePerjalanan], [JumlahPenumpang], [Asal], [Tujuan], [Note], [Lintang], [Bujur], [CB], [CO], [MB], [MO] FROM [Process_LogPenumpang] WHERE [KodeLog] = @pkKodeLog;"
+    Private FProcess_LogPenumpangU As String = "UPDATE [Process_LogPenumpang] SET [KodeLog] = @ppkKodeLog, [TanggalLog] = @pTanggalLog, [KodeAgen] = @pKodeAgen, [KodeBus] = @pKodeBus, [KodePerjalanan] = @pKodePerjalanan, [JumlahPenumpang] = @pJumlahPenumpang, [Asal] = @pAsal, [Tujuan] = @pTujuan, [Note] = @pNote, [Lintang] = @pLintang, [Bujur] = @pBujur, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeLog] = @pkKodeLog; SELECT [KodeLog], [TanggalLog], [KodeAgen], [KodeBus], [KodePerjalanan], [JumlahPenumpang], [Asal], [Tujuan], [Note], [Lintang], [Bujur], [CB], [CO], [MB], [MO] FROM [Process_LogPenumpang] WHERE [KodeLog] = @ppkKodeLog;"
 
     Public Function BeginUpdate(ByVal pKodeLog As String) As ExecutionResult
         pkKodeLog = pKodeLog
@@ -720,7 +721,7 @@ Public Class Process_LogPenumpang
                 Cmd.Parameters.Add("@pKodePerjalanan", SqlDbType.VarChar)
                 Cmd.Parameters(5).Value = IIf(UpdateRow.KodePerjalanan Is Nothing, DBNull.Value, UpdateRow.KodePerjalanan)
                 Cmd.Parameters.Add("@pJumlahPenumpang", SqlDbType.Int)
-                Cmd.Parameters(6).Value = UpdateRow.JumlahPenumpang
+                Cmd.Parameters(6).Value = IIf(CObj(UpdateRow.JumlahPenumpang) Is Nothing, DBNull.Value, UpdateRow.JumlahPenumpang)
                 Cmd.Parameters.Add("@pAsal", SqlDbType.VarChar)
                 Cmd.Parameters(7).Value = IIf(UpdateRow.Asal Is Nothing, DBNull.Value, UpdateRow.Asal)
                 Cmd.Parameters.Add("@pTujuan", SqlDbType.VarChar)
@@ -756,7 +757,7 @@ Public Class Process_LogPenumpang
                 SqlTransObj.SqlCmd.Parameters.Add("@pKodePerjalanan", SqlDbType.VarChar)
                 SqlTransObj.SqlCmd.Parameters(5).Value = IIf(UpdateRow.KodePerjalanan Is Nothing, DBNull.Value, UpdateRow.KodePerjalanan)
                 SqlTransObj.SqlCmd.Parameters.Add("@pJumlahPenumpang", SqlDbType.Int)
-                SqlTransObj.SqlCmd.Parameters(6).Value = UpdateRow.JumlahPenumpang
+                SqlTransObj.SqlCmd.Parameters(6).Value = IIf(CObj(UpdateRow.JumlahPenumpang) Is Nothing, DBNull.Value, UpdateRow.JumlahPenumpang)
                 SqlTransObj.SqlCmd.Parameters.Add("@pAsal", SqlDbType.VarChar)
                 SqlTransObj.SqlCmd.Parameters(7).Value = IIf(UpdateRow.Asal Is Nothing, DBNull.Value, UpdateRow.Asal)
                 SqlTransObj.SqlCmd.Parameters.Add("@pTujuan", SqlDbType.VarChar)
