@@ -35,10 +35,12 @@ Partial Public Class Process_PengirimanPaket
             Rdr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Rdr IsNot Nothing Then Rdr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -73,10 +75,12 @@ Partial Public Class Process_PengirimanPaket
             Rdr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Rdr IsNot Nothing Then Rdr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -111,10 +115,12 @@ Partial Public Class Process_PengirimanPaket
             Rdr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Rdr IsNot Nothing Then Rdr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -315,10 +321,12 @@ Partial Public Class Process_PengirimanPaket
             Rdr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Rdr IsNot Nothing Then Rdr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
