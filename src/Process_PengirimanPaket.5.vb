@@ -360,9 +360,14 @@ Partial Public Class Process_PengirimanPaket
             x.Result = RESULTTYPE.FAILED
         End Try
 
-        ' Only the command this method created is disposed. The caller's command is left for the
-        ' caller.
+        If SQLResult IsNot Nothing Then
+            SQLResult.Close()
+        End If
+
+        ' Only the command and connection this method created are closed and disposed. The
+        ' caller's command is left for the caller.
         If SqlTransObj Is Nothing Then
+            SQLcmd.Connection.Close()
             SQLcmd.Dispose()
         End If
 
