@@ -44,6 +44,7 @@ Partial Public Class Process_PengirimanPaket
             Hasil.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             Hasil.MessageException = ex.Message
+            If drProcess_PengirimanPaket IsNot Nothing Then drProcess_PengirimanPaket.Close()
             Hasil.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing = True Then
