@@ -692,6 +692,8 @@ Public Class Administration_AgentFee
 
 			Result.IsHasResult = AssignResult(SqlDr)
 			SqlDr.Close() : SqlDr = Nothing
+			pkKodeAgen = UpdateRow.KodeAgen
+			pkTipeBusHelper = UpdateRow.TipeBusHelper
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
 			Result.MessageException = ex.Message
@@ -774,6 +776,8 @@ Public Class Administration_AgentFee
 
 			Result.IsHasResult = AssignResult(SqlDr)
 			SqlDr.Close() : SqlDr = Nothing
+			pkKodeAgen = UpdateRow.KodeAgen
+			pkTipeBusHelper = UpdateRow.TipeBusHelper
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
 			Result.MessageException = ex.Message

@@ -34,7 +34,7 @@ Public Class Administration_AgentRoute
     'SQL Command delete All
     Private FAdministration_AgentRouteT        As String = "TRUNCATE TABLE [Administration_AgentRoute];"
     'SQL Command update 
-    Private FAdministration_AgentRouteU        As String = "UPDATE [Administration_AgentRoute] SET [KodeAgen] = @ppkKodeAgen, [KodeRute] = @ppkKodeRute WHERE [KodeAgen] = @pkKodeAgen AND [KodeRute] = @pkKodeRute; SELECT [KodeAgen], [KodeRute] FROM [Administration_AgentRoute] WHERE [KodeAgen] = @pkKodeAgen AND [KodeRute] = @pkKodeRute;"
+    Private FAdministration_AgentRouteU        As String = "UPDATE [Administration_AgentRoute] SET [KodeAgen] = @ppkKodeAgen, [KodeRute] = @ppkKodeRute WHERE [KodeAgen] = @pkKodeAgen AND [KodeRute] = @pkKodeRute; SELECT [KodeAgen], [KodeRute] FROM [Administration_AgentRoute] WHERE [KodeAgen] = @ppkKodeAgen AND [KodeRute] = @ppkKodeRute;"
      'SQL Command update by filter
     Private FAdministration_AgentRouteUF       As String = "SELECT [KodeAgen], [KodeRute] FROM [Administration_AgentRoute] WHERE {0}; UPDATE [Administration_AgentRoute] SET {1} WHERE {0};"
 
@@ -715,6 +715,8 @@ Public Class Administration_AgentRoute
             ExResult.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkKodeAgen = UpdateRow.KodeAgen
+            pkKodeRute = UpdateRow.KodeRute
 
             ExResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

@@ -372,7 +372,7 @@ Public Class Administration_Bus
 				"[SkemaBiayaPerjalanan], " & _
 				"[PPDitambah], " & _
 				"[TipeBus] " & _
-			"FROM [Administration_Bus] WHERE [KodeBus] = @pkKodeBus;"
+			"FROM [Administration_Bus] WHERE [KodeBus] = @ppkKodeBus;"
 
     Private FAdministration_BusU_NS As String = _
 			"UPDATE [Administration_Bus] SET " & _
@@ -1351,6 +1351,7 @@ Public Class Administration_Bus
             ExecResult.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkKodeBus = UpdateRow.KodeBus
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             ExecResult.MessageException = ex.Message
@@ -1478,6 +1479,7 @@ Public Class Administration_Bus
             ExecResult.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkKodeBus = UpdateRow.KodeBus
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             ExecResult.MessageException = ex.Message

@@ -593,6 +593,7 @@ Public Class Administration_Customer
             Result.IsHasResult = AssignResult(dr)
             dr.Close()
             dr = Nothing
+            pkNoHP = UpdateRow.NoHP
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

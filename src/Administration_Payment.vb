@@ -657,6 +657,7 @@ Public Class Administration_Payment
             xRes.IsHasResult = AssignResult(dr)
 			
             dr.Close() : dr = Nothing
+            pkPaymentCode = UpdateRow.PaymentCode
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
@@ -721,6 +722,7 @@ Public Class Administration_Payment
             xRes.IsHasResult = AssignResult(dr)
 			
             dr.Close() : dr = Nothing
+            pkPaymentCode = UpdateRow.PaymentCode
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

@@ -106,7 +106,7 @@ Public Class Administration_PickupPoint
     Private FAdministration_PickupPointDF As String = "SELECT [KodePickup], [PickupPoint], [AlamatPickupPoint], [DetailKontak], [NamaPIC], [CB], [CO], [MB], [MO], [TargetPenumpang], [TargetOccRate], [HandlerFee] FROM [Administration_PickupPoint] WHERE {0}; DELETE FROM [Administration_PickupPoint] WHERE {0};"
     Private FAdministration_PickupPointT As String = "TRUNCATE TABLE [Administration_PickupPoint];"
 
-    Private FAdministration_PickupPointU As String = "UPDATE [Administration_PickupPoint] SET [KodePickup] = @ppkKodePickup, [PickupPoint] = @pPickupPoint, [AlamatPickupPoint] = @pAlamatPickupPoint, [DetailKontak] = @pDetailKontak, [NamaPIC] = @pNamaPIC, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [TargetPenumpang] = @pTargetPenumpang, [TargetOccRate] = @pTargetOccRate, [HandlerFee] = @pHandlerFee WHERE [KodePickup] = @pkKodePickup; SELECT [KodePickup], [PickupPoint], [AlamatPickupPoint], [DetailKontak], [NamaPIC], [CB], [CO], [MB], [MO], [TargetPenumpang], [TargetOccRate], [HandlerFee] FROM [Administration_PickupPoint] WHERE [KodePickup] = @pkKodePickup;"
+    Private FAdministration_PickupPointU As String = "UPDATE [Administration_PickupPoint] SET [KodePickup] = @ppkKodePickup, [PickupPoint] = @pPickupPoint, [AlamatPickupPoint] = @pAlamatPickupPoint, [DetailKontak] = @pDetailKontak, [NamaPIC] = @pNamaPIC, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [TargetPenumpang] = @pTargetPenumpang, [TargetOccRate] = @pTargetOccRate, [HandlerFee] = @pHandlerFee WHERE [KodePickup] = @pkKodePickup; SELECT [KodePickup], [PickupPoint], [AlamatPickupPoint], [DetailKontak], [NamaPIC], [CB], [CO], [MB], [MO], [TargetPenumpang], [TargetOccRate], [HandlerFee] FROM [Administration_PickupPoint] WHERE [KodePickup] = @ppkKodePickup;"
     Private FAdministration_PickupPointU_NS As String = "UPDATE [Administration_PickupPoint] SET [KodePickup] = @ppkKodePickup, [PickupPoint] = @pPickupPoint, [AlamatPickupPoint] = @pAlamatPickupPoint, [DetailKontak] = @pDetailKontak, [NamaPIC] = @pNamaPIC, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [TargetPenumpang] = @pTargetPenumpang, [TargetOccRate] = @pTargetOccRate, [HandlerFee] = @pHandlerFee WHERE [KodePickup] = @pkKodePickup;"
     Private FAdministration_PickupPointUF As String = "SELECT [KodePickup], [PickupPoint], [AlamatPickupPoint], [DetailKontak], [NamaPIC], [CB], [CO], [MB], [MO], [TargetPenumpang], [TargetOccRate], [HandlerFee] FROM [Administration_PickupPoint] WHERE {0}; UPDATE [Administration_PickupPoint] SET {1} WHERE {0};"
 
@@ -852,6 +852,7 @@ Public Class Administration_PickupPoint
             ExecResult.IsHasResult = AssignResult(SqlDtr)
             SqlDtr.Close()
             SqlDtr = Nothing
+            pkKodePickup = UpdateRow.KodePickup
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
@@ -929,6 +930,7 @@ Public Class Administration_PickupPoint
             ExecResult.IsHasResult = AssignResult(SqlDtr)
             SqlDtr.Close()
             SqlDtr = Nothing
+            pkKodePickup = UpdateRow.KodePickup
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception

@@ -23,7 +23,7 @@ End Sub
     Private FAdministration_ProdukDF As String = "SELECT [KodeProduk], [NamaProduk], [Flag], [CB], [CO], [MB], [MO] FROM [Administration_Produk] WHERE {0}; DELETE FROM [Administration_Produk] WHERE {0};"
     Private FAdministration_ProdukT As String = "TRUNCATE TABLE [Administration_Produk];"
     
-    Private FAdministration_ProdukU As String = "UPDATE [Administration_Produk] SET [KodeProduk] = @ppkKodeProduk, [NamaProduk] = @pNamaProduk, [Flag] = @pFlag, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeProduk] = @pkKodeProduk; SELECT [KodeProduk], [NamaProduk], [Flag], [CB], [CO], [MB], [MO] FROM [Administration_Produk] WHERE [KodeProduk] = @pkKodeProduk;"
+    Private FAdministration_ProdukU As String = "UPDATE [Administration_Produk] SET [KodeProduk] = @ppkKodeProduk, [NamaProduk] = @pNamaProduk, [Flag] = @pFlag, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeProduk] = @pkKodeProduk; SELECT [KodeProduk], [NamaProduk], [Flag], [CB], [CO], [MB], [MO] FROM [Administration_Produk] WHERE [KodeProduk] = @ppkKodeProduk;"
     Private FAdministration_ProdukUF As String = "SELECT [KodeProduk], [NamaProduk], [Flag], [CB], [CO], [MB], [MO] FROM [Administration_Produk] WHERE {0}; UPDATE [Administration_Produk] SET {1} WHERE {0};"
 #End Region
 
@@ -607,6 +607,7 @@ Public Function Update() As ExecutionResult
         End If
         Result.IsHasResult = AssignResult(Dr)
         Dr.Close() : Dr = Nothing
+        pkKodeProduk = UpdateRow.KodeProduk
         Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
         Result.MessageException = ex.Message

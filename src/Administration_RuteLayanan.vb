@@ -22,7 +22,7 @@ Public Class Administration_RuteLayanan
   Private FAdministration_RuteLayananD As String = "SELECT [KodeRute], [KodeTipeBus], [Origin], [Destination], [HargaRekomendasi], [PotonganHarga], [Catatan], [Catatan2], [LamaPerjalanan], [UangMakan], [UangBekal], [CB], [CO], [MB], [MO], [ShortTrip] FROM [Administration_RuteLayanan] WHERE [KodeRute] = @pKodeRute; DELETE FROM [Administration_RuteLayanan] WHERE [KodeRute] = @pKodeRute;"
   Private FAdministration_RuteLayananDF As String = "SELECT [KodeRute], [KodeTipeBus], [Origin], [Destination], [HargaRekomendasi], [PotonganHarga], [Catatan], [Catatan2], [LamaPerjalanan], [UangMakan], [UangBekal], [CB], [CO], [MB], [MO], [ShortTrip] FROM [Administration_RuteLayanan] WHERE {0}; DELETE FROM [Administration_RuteLayanan] WHERE {0};"
   Private FAdministration_RuteLayananT As String = "TRUNCATE TABLE [Administration_RuteLayanan];"
-  Private FAdministration_RuteLayananU As String = "UPDATE [Administration_RuteLayanan] SET [KodeRute] = @ppkKodeRute, [KodeTipeBus] = @pKodeTipeBus, [Origin] = @pOrigin, [Destination] = @pDestination, [HargaRekomendasi] = @pHargaRekomendasi, [PotonganHarga] = @pPotonganHarga, [Catatan] = @pCatatan, [Catatan2] = @pCatatan2, [LamaPerjalanan] = @pLamaPerjalanan, [UangMakan] = @pUangMakan, [UangBekal] = @pUangBekal, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [ShortTrip] = @pShortTrip WHERE [KodeRute] = @pkKodeRute; SELECT [KodeRute], [KodeTipeBus], [Origin], [Destination], [HargaRekomendasi], [PotonganHarga], [Catatan], [Catatan2], [LamaPerjalanan], [UangMakan], [UangBekal], [CB], [CO], [MB], [MO], [ShortTrip] FROM [Administration_RuteLayanan] WHERE [KodeRute] = @pkKodeRute;"
+  Private FAdministration_RuteLayananU As String = "UPDATE [Administration_RuteLayanan] SET [KodeRute] = @ppkKodeRute, [KodeTipeBus] = @pKodeTipeBus, [Origin] = @pOrigin, [Destination] = @pDestination, [HargaRekomendasi] = @pHargaRekomendasi, [PotonganHarga] = @pPotonganHarga, [Catatan] = @pCatatan, [Catatan2] = @pCatatan2, [LamaPerjalanan] = @pLamaPerjalanan, [UangMakan] = @pUangMakan, [UangBekal] = @pUangBekal, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [ShortTrip] = @pShortTrip WHERE [KodeRute] = @pkKodeRute; SELECT [KodeRute], [KodeTipeBus], [Origin], [Destination], [HargaRekomendasi], [PotonganHarga], [Catatan], [Catatan2], [LamaPerjalanan], [UangMakan], [UangBekal], [CB], [CO], [MB], [MO], [ShortTrip] FROM [Administration_RuteLayanan] WHERE [KodeRute] = @ppkKodeRute;"
   Private FAdministration_RuteLayananU_NS As String = "UPDATE [Administration_RuteLayanan] SET [KodeRute] = @ppkKodeRute, [KodeTipeBus] = @pKodeTipeBus, [Origin] = @pOrigin, [Destination] = @pDestination, [HargaRekomendasi] = @pHargaRekomendasi, [PotonganHarga] = @pPotonganHarga, [Catatan] = @pCatatan, [Catatan2] = @pCatatan2, [LamaPerjalanan] = @pLamaPerjalanan, [UangMakan] = @pUangMakan, [UangBekal] = @pUangBekal, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [ShortTrip] = @pShortTrip WHERE [KodeRute] = @pkKodeRute;"
   Private FAdministration_RuteLayananUF As String = "SELECT [KodeRute], [KodeTipeBus], [Origin], [Destination], [HargaRekomendasi], [PotonganHarga], [Catatan], [Catatan2], [LamaPerjalanan], [UangMakan], [UangBekal], [CB], [CO], [MB], [MO], [ShortTrip] FROM [Administration_RuteLayanan] WHERE {0}; UPDATE [Administration_RuteLayanan] SET {1} WHERE {0};"
 
@@ -1086,6 +1086,7 @@ Public Class Administration_RuteLayanan
       Result.IsHasResult = AssignResult(Dr)
       Dr.Close()
       Dr = Nothing
+      pkKodeRute = UpdateRow.KodeRute
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
       Result.MessageException = Ex.Message
@@ -1238,6 +1239,7 @@ Public Class Administration_RuteLayanan
       Result.IsHasResult = AssignResult(Dr)
       Dr.Close()
       Dr = Nothing
+      pkKodeRute = UpdateRow.KodeRute
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
       Result.MessageException = Ex.Message

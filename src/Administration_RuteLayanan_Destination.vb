@@ -80,7 +80,7 @@ Public Class Administration_RuteLayanan_Destination
     Private FAdministration_RuteLayanan_DestinationD As String = "SELECT [KodeRuteDestinasi], [KodeRute], [KodeDestinasi], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Destination] WHERE [KodeRuteDestinasi] = @pKodeRuteDestinasi; DELETE FROM [Administration_RuteLayanan_Destination] WHERE [KodeRuteDestinasi] = @pKodeRuteDestinasi;"
     Private FAdministration_RuteLayanan_DestinationDF As String = "SELECT [KodeRuteDestinasi], [KodeRute], [KodeDestinasi], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Destination] WHERE {0}; DELETE FROM [Administration_RuteLayanan_Destination] WHERE {0};"
     Private FAdministration_RuteLayanan_DestinationT As String = "TRUNCATE TABLE [Administration_RuteLayanan_Destination];"
-    Private FAdministration_RuteLayanan_DestinationU As String = "UPDATE [Administration_RuteLayanan_Destination] SET [KodeRuteDestinasi] = @ppkKodeRuteDestinasi, [KodeRute] = @pKodeRute, [KodeDestinasi] = @pKodeDestinasi, [NoUrutan] = @pNoUrutan, [PotonganHarga] = @pPotonganHarga, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [OpenAPI] = @pOpenAPI WHERE [KodeRuteDestinasi] = @pkKodeRuteDestinasi; SELECT [KodeRuteDestinasi], [KodeRute], [KodeDestinasi], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Destination] WHERE [KodeRuteDestinasi] = @pkKodeRuteDestinasi;"
+    Private FAdministration_RuteLayanan_DestinationU As String = "UPDATE [Administration_RuteLayanan_Destination] SET [KodeRuteDestinasi] = @ppkKodeRuteDestinasi, [KodeRute] = @pKodeRute, [KodeDestinasi] = @pKodeDestinasi, [NoUrutan] = @pNoUrutan, [PotonganHarga] = @pPotonganHarga, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [OpenAPI] = @pOpenAPI WHERE [KodeRuteDestinasi] = @pkKodeRuteDestinasi; SELECT [KodeRuteDestinasi], [KodeRute], [KodeDestinasi], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Destination] WHERE [KodeRuteDestinasi] = @ppkKodeRuteDestinasi;"
     Private FAdministration_RuteLayanan_DestinationU_NS As String = "UPDATE [Administration_RuteLayanan_Destination] SET [KodeRuteDestinasi] = @ppkKodeRuteDestinasi, [KodeRute] = @pKodeRute, [KodeDestinasi] = @pKodeDestinasi, [NoUrutan] = @pNoUrutan, [PotonganHarga] = @pPotonganHarga, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [OpenAPI] = @pOpenAPI WHERE [KodeRuteDestinasi] = @pkKodeRuteDestinasi;"
     Private FAdministration_RuteLayanan_DestinationUF As String = "SELECT [KodeRuteDestinasi], [KodeRute], [KodeDestinasi], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Destination] WHERE {0}; UPDATE [Administration_RuteLayanan_Destination] SET {1} WHERE {0};"
     
@@ -876,6 +876,7 @@ Public Class Administration_RuteLayanan_Destination
 
             dr.Close()
             dr = Nothing
+            pkKodeRuteDestinasi = UpdateRow.KodeRuteDestinasi
 
              Result.Result = RESULTTYPE.SUCCESS
 
@@ -969,6 +970,7 @@ Public Class Administration_RuteLayanan_Destination
 
             dr.Close()
             dr = Nothing
+            pkKodeRuteDestinasi = UpdateRow.KodeRuteDestinasi
 
              Result.Result = RESULTTYPE.SUCCESS
 

@@ -88,7 +88,7 @@ Partial Public Class Administration_RuteLayanan_Pickup
     Private FAdministration_RuteLayanan_PickupDF As String = "SELECT [KodeRutePickup], [KodeRute], [KodePickup], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Pickup] WHERE {0}; DELETE FROM [Administration_RuteLayanan_Pickup] WHERE {0};"
     Private FAdministration_RuteLayanan_PickupT As String = "TRUNCATE TABLE [Administration_RuteLayanan_Pickup];"
     ' clause update -------------------------------------
-    Private FAdministration_RuteLayanan_PickupU As String = "UPDATE [Administration_RuteLayanan_Pickup] SET [KodeRutePickup] = @ppkKodeRutePickup, [KodeRute] = @pKodeRute, [KodePickup] = @pKodePickup, [NoUrutan] = @pNoUrutan, [PotonganHarga] = @pPotonganHarga, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [OpenAPI] = @pOpenAPI WHERE [KodeRutePickup] = @pkKodeRutePickup; SELECT [KodeRutePickup], [KodeRute], [KodePickup], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Pickup] WHERE [KodeRutePickup] = @pkKodeRutePickup;"
+    Private FAdministration_RuteLayanan_PickupU As String = "UPDATE [Administration_RuteLayanan_Pickup] SET [KodeRutePickup] = @ppkKodeRutePickup, [KodeRute] = @pKodeRute, [KodePickup] = @pKodePickup, [NoUrutan] = @pNoUrutan, [PotonganHarga] = @pPotonganHarga, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [OpenAPI] = @pOpenAPI WHERE [KodeRutePickup] = @pkKodeRutePickup; SELECT [KodeRutePickup], [KodeRute], [KodePickup], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Pickup] WHERE [KodeRutePickup] = @ppkKodeRutePickup;"
     Private FAdministration_RuteLayanan_PickupU_NS As String = "UPDATE [Administration_RuteLayanan_Pickup] SET [KodeRutePickup] = @ppkKodeRutePickup, [KodeRute] = @pKodeRute, [KodePickup] = @pKodePickup, [NoUrutan] = @pNoUrutan, [PotonganHarga] = @pPotonganHarga, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [OpenAPI] = @pOpenAPI WHERE [KodeRutePickup] = @pkKodeRutePickup;"
     Private FAdministration_RuteLayanan_PickupUF As String = "SELECT [KodeRutePickup], [KodeRute], [KodePickup], [NoUrutan], [PotonganHarga], [CB], [CO], [MB], [MO], [OpenAPI] FROM [Administration_RuteLayanan_Pickup] WHERE {0}; UPDATE [Administration_RuteLayanan_Pickup] SET {1} WHERE {0};"
 
@@ -890,6 +890,7 @@ Partial Public Class Administration_RuteLayanan_Pickup
                 ExecResult.IsHasResult = AssignResult(Dr)
                 Dr.Close()
                 Dr = Nothing
+                pkKodeRutePickup = UpdateRow.KodeRutePickup
 
                 ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
@@ -984,6 +985,7 @@ Partial Public Class Administration_RuteLayanan_Pickup
                 ExecResult.IsHasResult = AssignResult(Dr)
                 Dr.Close()
                 Dr = Nothing
+                pkKodeRutePickup = UpdateRow.KodeRutePickup
 
                 ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception

@@ -82,7 +82,7 @@ Public Class Administration_Status
     Private FAdministration_StatusT As String = "TRUNCATE TABLE [Administration_Status];"
     Private FAdministration_StatusU As String = "UPDATE [Administration_Status] SET [KodeStatus] = @ppkKodeStatus, [NamaStatus] = @pNamaStatus, [CB] =" & _
     " @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeStatus] = @pkKodeStatus; SELECT [KodeStatus], [NamaS" & _
-    "tatus], [CB], [CO], [MB], [MO] FROM [Administration_Status] WHERE [KodeStatus] = @pkKodeStatus;"
+    "tatus], [CB], [CO], [MB], [MO] FROM [Administration_Status] WHERE [KodeStatus] = @ppkKodeStatus;"
     Private FAdministration_StatusUF As String = "SELECT [KodeStatus], [NamaStatus], [CB], [CO], [MB], [MO] FROM [Administration_Status] WHERE {0}; UPD" & _
     "ATE [Administration_Status] SET {1} WHERE {0};"
     Public Function GetData() As ExecutionResult
@@ -620,6 +620,7 @@ Public Class Administration_Status
             Result.IsHasResult = AssignResult(SqlDR)
             SqlDR.Close()
             SqlDR = Nothing
+            pkKodeStatus = UpdateRow.KodeStatus
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

@@ -514,6 +514,7 @@ Public Class Process_DailyWork
             Result.IsHasResult = AssignResult(SqlDr)
             SqlDr.Close()
             SqlDr = Nothing
+            pkKodeKerjaHarian = UpdateRow.KodeKerjaHarian
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             Result.MessageException = ex.Message

@@ -469,7 +469,7 @@ Public Class Process_DailyWork_Desc
 	Dim FProcess_DailyWork_DescD As String = "SELECT [KodePekerjaan], [KodeKerjaHarian], [UraianPekerjaan], [Sparepart], [Durasi], [Keterangan], [CB], [CO], [MB], [MO] FROM [Process_DailyWork_Desc] WHERE [KodePekerjaan] = @pKodePekerjaan; DELETE FROM [Process_DailyWork_Desc] WHERE [KodePekerjaan] = @pKodePekerjaan;"
 	Dim FProcess_DailyWork_DescDF As String = "SELECT [KodePekerjaan], [KodeKerjaHarian], [UraianPekerjaan], [Sparepart], [Durasi], [Keterangan], [CB], [CO], [MB], [MO] FROM [Process_DailyWork_Desc] WHERE {0}; DELETE FROM [Process_DailyWork_Desc] WHERE {0};"
 	Dim FProcess_DailyWork_DescT As String = "TRUNCATE TABLE [Process_DailyWork_Desc];"
-	Dim FProcess_DailyWork_DescU As String = "UPDATE [Process_DailyWork_Desc] SET [KodePekerjaan] = @ppkKodePekerjaan, [KodeKerjaHarian] = @pKodeKerjaHarian, [UraianPekerjaan] = @pUraianPekerjaan, [Sparepart] = @pSparepart, [Durasi] = @pDurasi, [Keterangan] = @pKeterangan, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodePekerjaan] = @pkKodePekerjaan; SELECT [KodePekerjaan], [KodeKerjaHarian], [UraianPekerjaan], [Sparepart], [Durasi], [Keterangan], [CB], [CO], [MB], [MO] FROM [Process_DailyWork_Desc] WHERE [KodePekerjaan] = @pkKodePekerjaan;"
+	Dim FProcess_DailyWork_DescU As String = "UPDATE [Process_DailyWork_Desc] SET [KodePekerjaan] = @ppkKodePekerjaan, [KodeKerjaHarian] = @pKodeKerjaHarian, [UraianPekerjaan] = @pUraianPekerjaan, [Sparepart] = @pSparepart, [Durasi] = @pDurasi, [Keterangan] = @pKeterangan, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodePekerjaan] = @pkKodePekerjaan; SELECT [KodePekerjaan], [KodeKerjaHarian], [UraianPekerjaan], [Sparepart], [Durasi], [Keterangan], [CB], [CO], [MB], [MO] FROM [Process_DailyWork_Desc] WHERE [KodePekerjaan] = @ppkKodePekerjaan;"
 	Dim FProcess_DailyWork_DescUF As String = "SELECT [KodePekerjaan], [KodeKerjaHarian], [UraianPekerjaan], [Sparepart], [Durasi], [Keterangan], [CB], [CO], [MB], [MO] FROM [Process_DailyWork_Desc] WHERE {0}; UPDATE [Process_DailyWork_Desc] SET {1} WHERE {0};"
 	
 	Public Function BeginUpdate(pKodePekerjaan As String) As ExecutionResult
@@ -585,6 +585,7 @@ Public Class Process_DailyWork_Desc
 			Result.IsHasResult = AssignResult(DtReader)
 			DtReader.Close()
 			DtReader = Nothing
+			pkKodePekerjaan = UpdateRow.KodePekerjaan
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch  ex as Exception
 			Result.MessageException = ex.Message

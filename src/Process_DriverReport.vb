@@ -12,7 +12,7 @@ Public Class Process_DriverReport
     Dim FProcess_DriverReportD As String = "SELECT [KodeLaporan], [TanggalLaporan], [KodeKaryawan], [KodePerjalanan], [UraianLaporan], [Lintang], [Bujur], [AlamatByGps], [StatusLaporan], [Teratasi], [TipeMasalah], [Image1], [Image2], [CB], [CO], [MB], [MO] FROM [Process_DriverReport] WHERE [KodeLaporan] = @pKodeLaporan; DELETE FROM [Process_DriverReport] WHERE [KodeLaporan] = @pKodeLaporan;"
     Dim FProcess_DriverReportDF As String = "SELECT [KodeLaporan], [TanggalLaporan], [KodeKaryawan], [KodePerjalanan], [UraianLaporan], [Lintang], [Bujur], [AlamatByGps], [StatusLaporan], [Teratasi], [TipeMasalah], [Image1], [Image2], [CB], [CO], [MB], [MO] FROM [Process_DriverReport] WHERE {0}; DELETE FROM [Process_DriverReport] WHERE {0};"
     Dim FProcess_DriverReportT As String = "TRUNCATE TABLE [Process_DriverReport];"
-    Dim FProcess_DriverReportU As String = "UPDATE [Process_DriverReport] SET [KodeLaporan] = @ppkKodeLaporan, [TanggalLaporan] = @pTanggalLaporan, [KodeKaryawan] = @pKodeKaryawan, [KodePerjalanan] = @pKodePerjalanan, [UraianLaporan] = @pUraianLaporan, [Lintang] = @pLintang, [Bujur] = @pBujur, [AlamatByGps] = @pAlamatByGps, [StatusLaporan] = @pStatusLaporan, [Teratasi] = @pTeratasi, [TipeMasalah] = @pTipeMasalah, [Image1] = @pImage1, [Image2] = @pImage2, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeLaporan] = @pkKodeLaporan; SELECT [KodeLaporan], [TanggalLaporan], [KodeKaryawan], [KodePerjalanan], [UraianLaporan], [Lintang], [Bujur], [AlamatByGps], [StatusLaporan], [Teratasi], [TipeMasalah], [Image1], [Image2], [CB], [CO], [MB], [MO] FROM [Process_DriverReport] WHERE [KodeLaporan] = @pkKodeLaporan;"
+    Dim FProcess_DriverReportU As String = "UPDATE [Process_DriverReport] SET [KodeLaporan] = @ppkKodeLaporan, [TanggalLaporan] = @pTanggalLaporan, [KodeKaryawan] = @pKodeKaryawan, [KodePerjalanan] = @pKodePerjalanan, [UraianLaporan] = @pUraianLaporan, [Lintang] = @pLintang, [Bujur] = @pBujur, [AlamatByGps] = @pAlamatByGps, [StatusLaporan] = @pStatusLaporan, [Teratasi] = @pTeratasi, [TipeMasalah] = @pTipeMasalah, [Image1] = @pImage1, [Image2] = @pImage2, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeLaporan] = @pkKodeLaporan; SELECT [KodeLaporan], [TanggalLaporan], [KodeKaryawan], [KodePerjalanan], [UraianLaporan], [Lintang], [Bujur], [AlamatByGps], [StatusLaporan], [Teratasi], [TipeMasalah], [Image1], [Image2], [CB], [CO], [MB], [MO] FROM [Process_DriverReport] WHERE [KodeLaporan] = @ppkKodeLaporan;"
     Dim FProcess_DriverReportUF As String = "SELECT [KodeLaporan], [TanggalLaporan], [KodeKaryawan], [KodePerjalanan], [UraianLaporan], [Lintang], [Bujur], [AlamatByGps], [StatusLaporan], [Teratasi], [TipeMasalah], [Image1], [Image2], [CB], [CO], [MB], [MO] FROM [Process_DriverReport] WHERE {0}; UPDATE [Process_DriverReport] SET {1} WHERE {0};"
 
     Public ConnectionString As String = ""
@@ -719,6 +719,7 @@ Public Class Process_DriverReport
             Result.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkKodeLaporan = UpdateRow.KodeLaporan
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

@@ -514,7 +514,7 @@ Public Class Process_DriverReportResponse
         Return ReturnData
     End Function
 
-    Private FProcess_DriverReportResponseU As String = "UPDATE [Process_DriverReportResponse] SET [KodeRespon] = @ppkKodeRespon, [TanggalRespon] = @pTanggalRespon, [KodeLaporan] = @pKodeLaporan, [UraianRespon] = @pUraianRespon, [Biaya] = @pBiaya, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeRespon] = @pkKodeRespon; SELECT [KodeRespon], [TanggalRespon], [KodeLaporan], [UraianRespon], [Biaya], [CB], [CO], [MB], [MO] FROM [Process_DriverReportResponse] WHERE [KodeRespon] = @pkKodeRespon;"
+    Private FProcess_DriverReportResponseU As String = "UPDATE [Process_DriverReportResponse] SET [KodeRespon] = @ppkKodeRespon, [TanggalRespon] = @pTanggalRespon, [KodeLaporan] = @pKodeLaporan, [UraianRespon] = @pUraianRespon, [Biaya] = @pBiaya, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeRespon] = @pkKodeRespon; SELECT [KodeRespon], [TanggalRespon], [KodeLaporan], [UraianRespon], [Biaya], [CB], [CO], [MB], [MO] FROM [Process_DriverReportResponse] WHERE [KodeRespon] = @ppkKodeRespon;"
     Public Function Update() As ExecutionResult
         If pkKodeRespon = Nothing Then
             Return New ExecutionResult
@@ -585,6 +585,7 @@ Public Class Process_DriverReportResponse
             ReturnData.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkKodeRespon = UpdateRow.KodeRespon
             ReturnData.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             ReturnData.MessageException = ex.Message

@@ -501,7 +501,7 @@ Public Class Process_KonfirmasiSuratJalan
     End Function
 
 
-    Private FProcess_KonfirmasiSuratJalanU As String = "UPDATE [Process_KonfirmasiSuratJalan] SET [NoKonfirmasiSuratJalan] = @ppkNoKonfirmasiSuratJalan, [TglKonfirmasi] = @pTglKonfirmasi, [NoSuratJalan] = @pNoSuratJalan, [QtyPaket] = @pQtyPaket, [Catatan] = @pCatatan, [KodeAgenPenerima] = @pKodeAgenPenerima, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [NoKonfirmasiSuratJalan] = @pkNoKonfirmasiSuratJalan; SELECT [NoKonfirmasiSuratJalan], [TglKonfirmasi], [NoSuratJalan], [QtyPaket], [Catatan], [KodeAgenPenerima], [CB], [CO], [MB], [MO] FROM [Process_KonfirmasiSuratJalan] WHERE [NoKonfirmasiSuratJalan] = @pkNoKonfirmasiSuratJalan;"
+    Private FProcess_KonfirmasiSuratJalanU As String = "UPDATE [Process_KonfirmasiSuratJalan] SET [NoKonfirmasiSuratJalan] = @ppkNoKonfirmasiSuratJalan, [TglKonfirmasi] = @pTglKonfirmasi, [NoSuratJalan] = @pNoSuratJalan, [QtyPaket] = @pQtyPaket, [Catatan] = @pCatatan, [KodeAgenPenerima] = @pKodeAgenPenerima, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [NoKonfirmasiSuratJalan] = @pkNoKonfirmasiSuratJalan; SELECT [NoKonfirmasiSuratJalan], [TglKonfirmasi], [NoSuratJalan], [QtyPaket], [Catatan], [KodeAgenPenerima], [CB], [CO], [MB], [MO] FROM [Process_KonfirmasiSuratJalan] WHERE [NoKonfirmasiSuratJalan] = @ppkNoKonfirmasiSuratJalan;"
     Public UpdateRow As New Process_KonfirmasiSuratJalanRow
     Public Function BeginUpdate(ByVal pNoKonfirmasiSuratJalan As String) As ExecutionResult
         pkNoKonfirmasiSuratJalan = pNoKonfirmasiSuratJalan
@@ -654,6 +654,7 @@ Public Class Process_KonfirmasiSuratJalan
 
             execResult.IsHasResult = AssignResult(drSource)
             drSource.Close() : drSource = Nothing
+            pkNoKonfirmasiSuratJalan = UpdateRow.NoKonfirmasiSuratJalan
 
             execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

@@ -77,7 +77,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
     Private FProcess_KonfirmasiSuratJalan_KenekD As String = "SELECT [NoKonfirmasiKenek], [TglKonfirmasiKenek], [NoSuratJalan], [QtyPaket], [Catatan], [KodeKenek], [CB], [CO], [MB], [MO] FROM [Process_KonfirmasiSuratJalan_Kenek] WHERE [NoKonfirmasiKenek] = @pNoKonfirmasiKenek; DELETE FROM [Process_KonfirmasiSuratJalan_Kenek] WHERE [NoKonfirmasiKenek] = @pNoKonfirmasiKenek;"
     Private FProcess_KonfirmasiSuratJalan_KenekDF As String = "SELECT [NoKonfirmasiKenek], [TglKonfirmasiKenek], [NoSuratJalan], [QtyPaket], [Catatan], [KodeKenek], [CB], [CO], [MB], [MO] FROM [Process_KonfirmasiSuratJalan_Kenek] WHERE {0}; DELETE FROM [Process_KonfirmasiSuratJalan_Kenek] WHERE {0};"
     Private FProcess_KonfirmasiSuratJalan_KenekT As String = "TRUNCATE TABLE [Process_KonfirmasiSuratJalan_Kenek];"
-    Private FProcess_KonfirmasiSuratJalan_KenekU As String = "UPDATE [Process_KonfirmasiSuratJalan_Kenek] SET [NoKonfirmasiKenek] = @ppkNoKonfirmasiKenek, [TglKonfirmasiKenek] = @pTglKonfirmasiKenek, [NoSuratJalan] = @pNoSuratJalan, [QtyPaket] = @pQtyPaket, [Catatan] = @pCatatan, [KodeKenek] = @pKodeKenek, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [NoKonfirmasiKenek] = @pkNoKonfirmasiKenek; SELECT [NoKonfirmasiKenek], [TglKonfirmasiKenek], [NoSuratJalan], [QtyPaket], [Catatan], [KodeKenek], [CB], [CO], [MB], [MO] FROM [Process_KonfirmasiSuratJalan_Kenek] WHERE [NoKonfirmasiKenek] = @pkNoKonfirmasiKenek;"
+    Private FProcess_KonfirmasiSuratJalan_KenekU As String = "UPDATE [Process_KonfirmasiSuratJalan_Kenek] SET [NoKonfirmasiKenek] = @ppkNoKonfirmasiKenek, [TglKonfirmasiKenek] = @pTglKonfirmasiKenek, [NoSuratJalan] = @pNoSuratJalan, [QtyPaket] = @pQtyPaket, [Catatan] = @pCatatan, [KodeKenek] = @pKodeKenek, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [NoKonfirmasiKenek] = @pkNoKonfirmasiKenek; SELECT [NoKonfirmasiKenek], [TglKonfirmasiKenek], [NoSuratJalan], [QtyPaket], [Catatan], [KodeKenek], [CB], [CO], [MB], [MO] FROM [Process_KonfirmasiSuratJalan_Kenek] WHERE [NoKonfirmasiKenek] = @ppkNoKonfirmasiKenek;"
     Private FProcess_KonfirmasiSuratJalan_KenekUF As String = "SELECT [NoKonfirmasiKenek], [TglKonfirmasiKenek], [NoSuratJalan], [QtyPaket], [Catatan], [KodeKenek], [CB], [CO], [MB], [MO] FROM [Process_KonfirmasiSuratJalan_Kenek] WHERE {0}; UPDATE [Process_KonfirmasiSuratJalan_Kenek] SET {1} WHERE {0};"
 #End Region
 #Region "Standard Function Select Query All Fields"
@@ -580,6 +580,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             End If
             ExecResult.IsHasResult = AssignResult(Dr)
             Dr.Close() : Dr = Nothing
+            pkNoKonfirmasiKenek = UpdateRow.NoKonfirmasiKenek
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             ExecResult.MessageException = ex.Message

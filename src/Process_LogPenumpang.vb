@@ -783,6 +783,7 @@ Public Class Process_LogPenumpang
             Result.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkKodeLog = UpdateRow.KodeLog
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

@@ -354,6 +354,7 @@ Partial Public Class Process_PengirimanPaket
             x.IsHasResult = AssignResult(SQLResult)
             SQLResult.Close()
             SQLResult = Nothing
+            pkNoPengiriman = UpdateRow.NoPengiriman
             x.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             x.MessageException = ex.Message

@@ -503,7 +503,7 @@ Public Class Process_PlottingKuota
         Return ExecResult
     End Function
 
-    Private FProcess_PlottingKuotaU As String = "UPDATE [Process_PlottingKuota] SET [KodePlottingKuota] = @ppkKodePlottingKuota, [KodeAgen] = @pKodeAgen, [KodeJadwal] = @pKodeJadwal, [TanggalMulai] = @pTanggalMulai, [TanggalBerakhir] = @pTanggalBerakhir, [JumlahTiketMax] = @pJumlahTiketMax, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodePlottingKuota] = @pkKodePlottingKuota; SELECT [KodePlottingKuota], [KodeAgen], [KodeJadwal], [TanggalMulai], [TanggalBerakhir], [JumlahTiketMax], [CB], [CO], [MB], [MO] FROM [Process_PlottingKuota] WHERE [KodePlottingKuota] = @pkKodePlottingKuota;"
+    Private FProcess_PlottingKuotaU As String = "UPDATE [Process_PlottingKuota] SET [KodePlottingKuota] = @ppkKodePlottingKuota, [KodeAgen] = @pKodeAgen, [KodeJadwal] = @pKodeJadwal, [TanggalMulai] = @pTanggalMulai, [TanggalBerakhir] = @pTanggalBerakhir, [JumlahTiketMax] = @pJumlahTiketMax, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodePlottingKuota] = @pkKodePlottingKuota; SELECT [KodePlottingKuota], [KodeAgen], [KodeJadwal], [TanggalMulai], [TanggalBerakhir], [JumlahTiketMax], [CB], [CO], [MB], [MO] FROM [Process_PlottingKuota] WHERE [KodePlottingKuota] = @ppkKodePlottingKuota;"
     Public Function Update() As ExecutionResult
         If pkKodePlottingKuota = Nothing Then
             Return New ExecutionResult
@@ -578,6 +578,7 @@ Public Class Process_PlottingKuota
             ExecResult.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkKodePlottingKuota = UpdateRow.KodePlottingKuota
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             ExecResult.MessageException = ex.Message

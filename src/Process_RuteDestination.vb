@@ -11,7 +11,7 @@ Public Class Process_RuteDestination
     Private FProcess_RuteDestinationD As String = "SELECT [KodeRuteDestinasi], [KodeJadwalRute], [KodeDestinasi], [WaktuSampai], [NextDay], [CB], [CO], [MB], [MO] FROM [Process_RuteDestination] WHERE [KodeRuteDestinasi] = @pKodeRuteDestinasi; DELETE FROM [Process_RuteDestination] WHERE [KodeRuteDestinasi] = @pKodeRuteDestinasi;"
     Private FProcess_RuteDestinationDF As String = "SELECT [KodeRuteDestinasi], [KodeJadwalRute], [KodeDestinasi], [WaktuSampai], [NextDay], [CB], [CO], [MB], [MO] FROM [Process_RuteDestination] WHERE {0}; DELETE FROM [Process_RuteDestination] WHERE {0};"
     Private FProcess_RuteDestinationT As String = "TRUNCATE TABLE [Process_RuteDestination];"
-    Private FProcess_RuteDestinationU As String = "UPDATE [Process_RuteDestination] SET [KodeRuteDestinasi] = @ppkKodeRuteDestinasi, [KodeJadwalRute] = @pKodeJadwalRute, [KodeDestinasi] = @pKodeDestinasi, [WaktuSampai] = @pWaktuSampai, [NextDay] = @pNextDay, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeRuteDestinasi] = @pkKodeRuteDestinasi; SELECT [KodeRuteDestinasi], [KodeJadwalRute], [KodeDestinasi], [WaktuSampai], [NextDay], [CB], [CO], [MB], [MO] FROM [Process_RuteDestination] WHERE [KodeRuteDestinasi] = @pkKodeRuteDestinasi;"
+    Private FProcess_RuteDestinationU As String = "UPDATE [Process_RuteDestination] SET [KodeRuteDestinasi] = @ppkKodeRuteDestinasi, [KodeJadwalRute] = @pKodeJadwalRute, [KodeDestinasi] = @pKodeDestinasi, [WaktuSampai] = @pWaktuSampai, [NextDay] = @pNextDay, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeRuteDestinasi] = @pkKodeRuteDestinasi; SELECT [KodeRuteDestinasi], [KodeJadwalRute], [KodeDestinasi], [WaktuSampai], [NextDay], [CB], [CO], [MB], [MO] FROM [Process_RuteDestination] WHERE [KodeRuteDestinasi] = @ppkKodeRuteDestinasi;"
     Private FProcess_RuteDestinationUF As String = "SELECT [KodeRuteDestinasi], [KodeJadwalRute], [KodeDestinasi], [WaktuSampai], [NextDay], [CB], [CO], [MB], [MO] FROM [Process_RuteDestination] WHERE {0}; UPDATE [Process_RuteDestination] SET {1} WHERE {0};"
 
     Public Sub New(ByVal pConnectionString As String)
@@ -603,6 +603,7 @@ Public Class Process_RuteDestination
             execResult.IsHasResult = AssignResult(readerResult)
             readerResult.Close()
             readerResult = Nothing
+            pkKodeRuteDestinasi = UpdateRow.KodeRuteDestinasi
             execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
             execResult.MessageException = exc.Message

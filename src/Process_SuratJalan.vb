@@ -80,7 +80,7 @@ Public Class Process_SuratJalan
     Private FProcess_SuratJalanD As String = "SELECT [NoSuratJalan], [TglSuratJalan], [KodeDestinasi], [KodePerjalanan], [KodeAgenPembuat], [KodeAgenPenerima], [Catatan], [StatusKonfirmasiKenek], [StatusKonfirmasi], [CB], [CO], [MB], [MO] FROM [Process_SuratJalan] WHERE [NoSuratJalan] = @pNoSuratJalan; DELETE FROM [Process_SuratJalan] WHERE [NoSuratJalan] = @pNoSuratJalan;"
     Private FProcess_SuratJalanDF As String = "SELECT [NoSuratJalan], [TglSuratJalan], [KodeDestinasi], [KodePerjalanan], [KodeAgenPembuat], [KodeAgenPenerima], [Catatan], [StatusKonfirmasiKenek], [StatusKonfirmasi], [CB], [CO], [MB], [MO] FROM [Process_SuratJalan] WHERE {0}; DELETE FROM [Process_SuratJalan] WHERE {0};"
     Private FProcess_SuratJalanT As String = "TRUNCATE TABLE [Process_SuratJalan];"
-    Private FProcess_SuratJalanU As String = "UPDATE [Process_SuratJalan] SET [NoSuratJalan] = @ppkNoSuratJalan, [TglSuratJalan] = @pTglSuratJalan, [KodeDestinasi] = @pKodeDestinasi, [KodePerjalanan] = @pKodePerjalanan, [KodeAgenPembuat] = @pKodeAgenPembuat, [KodeAgenPenerima] = @pKodeAgenPenerima, [Catatan] = @pCatatan, [StatusKonfirmasiKenek] = @pStatusKonfirmasiKenek, [StatusKonfirmasi] = @pStatusKonfirmasi, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [NoSuratJalan] = @pkNoSuratJalan; SELECT [NoSuratJalan], [TglSuratJalan], [KodeDestinasi], [KodePerjalanan], [KodeAgenPembuat], [KodeAgenPenerima], [Catatan], [StatusKonfirmasiKenek], [StatusKonfirmasi], [CB], [CO], [MB], [MO] FROM [Process_SuratJalan] WHERE [NoSuratJalan] = @pkNoSuratJalan;"
+    Private FProcess_SuratJalanU As String = "UPDATE [Process_SuratJalan] SET [NoSuratJalan] = @ppkNoSuratJalan, [TglSuratJalan] = @pTglSuratJalan, [KodeDestinasi] = @pKodeDestinasi, [KodePerjalanan] = @pKodePerjalanan, [KodeAgenPembuat] = @pKodeAgenPembuat, [KodeAgenPenerima] = @pKodeAgenPenerima, [Catatan] = @pCatatan, [StatusKonfirmasiKenek] = @pStatusKonfirmasiKenek, [StatusKonfirmasi] = @pStatusKonfirmasi, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [NoSuratJalan] = @pkNoSuratJalan; SELECT [NoSuratJalan], [TglSuratJalan], [KodeDestinasi], [KodePerjalanan], [KodeAgenPembuat], [KodeAgenPenerima], [Catatan], [StatusKonfirmasiKenek], [StatusKonfirmasi], [CB], [CO], [MB], [MO] FROM [Process_SuratJalan] WHERE [NoSuratJalan] = @ppkNoSuratJalan;"
     Private FProcess_SuratJalanUF As String = "SELECT [NoSuratJalan], [TglSuratJalan], [KodeDestinasi], [KodePerjalanan], [KodeAgenPembuat], [KodeAgenPenerima], [Catatan], [StatusKonfirmasiKenek], [StatusKonfirmasi], [CB], [CO], [MB], [MO] FROM [Process_SuratJalan] WHERE {0}; UPDATE [Process_SuratJalan] SET {1} WHERE {0};"
 
 #End Region
@@ -762,6 +762,7 @@ Public Class Process_SuratJalan
 
             Dr.Close()
             Dr = Nothing
+            pkNoSuratJalan = UpdateRow.NoSuratJalan
 
             Result.Result = RESULTTYPE.SUCCESS
 

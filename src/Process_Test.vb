@@ -397,7 +397,7 @@ Public Class Process_Test
     End Function
 #End Region
 #Region "Update"
-    Dim FProcess_TestU As String = "UPDATE [Process_Test] SET [CreatedOn] = @ppkCreatedOn, [TestString] = @pTestString WHERE [CreatedOn] = @pkCreatedOn; SELECT [CreatedOn], [TestString] FROM [Process_Test] WHERE [CreatedOn] = @pkCreatedOn;"
+    Dim FProcess_TestU As String = "UPDATE [Process_Test] SET [CreatedOn] = @ppkCreatedOn, [TestString] = @pTestString WHERE [CreatedOn] = @pkCreatedOn; SELECT [CreatedOn], [TestString] FROM [Process_Test] WHERE [CreatedOn] = @ppkCreatedOn;"
     Dim FProcess_TestUF As String = "SELECT [CreatedOn], [TestString] FROM [Process_Test] WHERE {0}; UPDATE [Process_Test] SET {1} WHERE {0};"
     Public Function BeginUpdate(ByVal pCreatedOn As Nullable(Of DateTime)) As ExecutionResult
         pkCreatedOn = pCreatedOn
@@ -489,6 +489,7 @@ Public Class Process_Test
             x.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkCreatedOn = UpdateRow.CreatedOn
 
             x.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

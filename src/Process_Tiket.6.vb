@@ -241,6 +241,8 @@ Partial Public Class Process_Tiket
                 ' open reader at a time. On the shared command this keeps the next statement of
                 ' the transaction runnable.
                 SqlDR = Nothing
+                pkKodePerjalanan = UpdateRow.KodePerjalanan
+                pkNomorBangku = UpdateRow.NomorBangku
 
                 '----- Update berhasil dilakukan -----
                 Result.Result = RESULTTYPE.SUCCESS

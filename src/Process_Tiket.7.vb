@@ -120,6 +120,8 @@ Partial Public Class Process_Tiket
 
 				rd.Close()
 				rd = Nothing
+				pkKodePerjalanan = UpdateRow.KodePerjalanan
+				pkNomorBangku = UpdateRow.NomorBangku
 
 				res.Result = RESULTTYPE.SUCCESS
 			Catch ex As Exception

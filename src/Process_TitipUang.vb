@@ -527,7 +527,7 @@ Public Class Process_TitipUang
         Return Result
     End Function
 
-    Private FProcess_TitipUangU As String = "UPDATE [Process_TitipUang] SET [KodeTitip] = @ppkKodeTitip, [TanggalTitip] = @pTanggalTitip, [KodePenitip] = @pKodePenitip, [KodePerjalanan] = @pKodePerjalanan, [NominalTitip] = @pNominalTitip, [Note] = @pNote, [KodePenerima] = @pKodePenerima, [KodeReferensiTitip] = @pKodeReferensiTitip, [Lintang] = @pLintang, [Bujur] = @pBujur, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeTitip] = @pkKodeTitip; SELECT [KodeTitip], [TanggalTitip], [KodePenitip], [KodePerjalanan], [NominalTitip], [Note], [KodePenerima], [KodeReferensiTitip], [Lintang], [Bujur], [CB], [CO], [MB], [MO] FROM [Process_TitipUang] WHERE [KodeTitip] = @pkKodeTitip;"
+    Private FProcess_TitipUangU As String = "UPDATE [Process_TitipUang] SET [KodeTitip] = @ppkKodeTitip, [TanggalTitip] = @pTanggalTitip, [KodePenitip] = @pKodePenitip, [KodePerjalanan] = @pKodePerjalanan, [NominalTitip] = @pNominalTitip, [Note] = @pNote, [KodePenerima] = @pKodePenerima, [KodeReferensiTitip] = @pKodeReferensiTitip, [Lintang] = @pLintang, [Bujur] = @pBujur, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [KodeTitip] = @pkKodeTitip; SELECT [KodeTitip], [TanggalTitip], [KodePenitip], [KodePerjalanan], [NominalTitip], [Note], [KodePenerima], [KodeReferensiTitip], [Lintang], [Bujur], [CB], [CO], [MB], [MO] FROM [Process_TitipUang] WHERE [KodeTitip] = @ppkKodeTitip;"
 
     Public Function BeginUpdate(ByVal pKodeTitip As String) As ExecutionResult
         pkKodeTitip = pKodeTitip
@@ -703,6 +703,7 @@ Public Class Process_TitipUang
 
             Dr.Close()
             Dr = Nothing
+            pkKodeTitip = UpdateRow.KodeTitip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

@@ -82,7 +82,7 @@ Public Class Process_VirtualAccount
     Private FProcess_VirtualAccountDF As String = "SELECT [VACode], [Bank], [VAStatus], [VACompany], [ExpiredDate], [KodeBooking] FROM [Process_VirtualAccount] WHERE {0}; DELETE FROM [Process_VirtualAccount] WHERE {0};"
 
     Private FProcess_VirtualAccountT As String = "TRUNCATE TABLE [Process_VirtualAccount];"
-    Private FProcess_VirtualAccountU As String = "UPDATE [Process_VirtualAccount] SET [VACode] = @ppkVACode, [Bank] = @ppkBank, [VAStatus] = @ppkVAStatus, [VACompany] = @pVACompany, [ExpiredDate] = @pExpiredDate, [KodeBooking] = @pKodeBooking WHERE [VACode] = @pkVACode AND [Bank] = @pkBank AND [VAStatus] = @pkVAStatus; SELECT [VACode], [Bank], [VAStatus], [VACompany], [ExpiredDate], [KodeBooking] FROM [Process_VirtualAccount] WHERE [VACode] = @pkVACode AND [Bank] = @pkBank AND [VAStatus] = @pkVAStatus;"
+    Private FProcess_VirtualAccountU As String = "UPDATE [Process_VirtualAccount] SET [VACode] = @ppkVACode, [Bank] = @ppkBank, [VAStatus] = @ppkVAStatus, [VACompany] = @pVACompany, [ExpiredDate] = @pExpiredDate, [KodeBooking] = @pKodeBooking WHERE [VACode] = @pkVACode AND [Bank] = @pkBank AND [VAStatus] = @pkVAStatus; SELECT [VACode], [Bank], [VAStatus], [VACompany], [ExpiredDate], [KodeBooking] FROM [Process_VirtualAccount] WHERE [VACode] = @ppkVACode AND [Bank] = @ppkBank AND [VAStatus] = @ppkVAStatus;"
     Private FProcess_VirtualAccountU_NS As String = "UPDATE [Process_VirtualAccount] SET [VACode] = @ppkVACode, [Bank] = @ppkBank, [VAStatus] = @ppkVAStatus, [VACompany] = @pVACompany, [ExpiredDate] = @pExpiredDate, [KodeBooking] = @pKodeBooking WHERE [VACode] = @pkVACode AND [Bank] = @pkBank AND [VAStatus] = @pkVAStatus;"
     Private FProcess_VirtualAccountUF As String = "SELECT [VACode], [Bank], [VAStatus], [VACompany], [ExpiredDate], [KodeBooking] FROM [Process_VirtualAccount] WHERE {0}; UPDATE [Process_VirtualAccount] SET {1} WHERE {0};"
 
@@ -763,6 +763,9 @@ Public Class Process_VirtualAccount
             output.IsHasResult = AssignResult(dr)
             dr.Close()
             dr = Nothing
+            pkVACode = UpdateRow.VACode
+            pkBank = UpdateRow.Bank
+            pkVAStatus = UpdateRow.VAStatus
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             output.MessageException = ex.Message
@@ -862,6 +865,9 @@ Public Class Process_VirtualAccount
             output.IsHasResult = AssignResult(dr)
             dr.Close()
             dr = Nothing
+            pkVACode = UpdateRow.VACode
+            pkBank = UpdateRow.Bank
+            pkVAStatus = UpdateRow.VAStatus
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             output.MessageException = ex.Message

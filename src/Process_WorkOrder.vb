@@ -525,7 +525,7 @@ Public Class Process_WorkOrder
         Return R
     End Function
 
-    Private FProcess_WorkOrderU As String = "UPDATE [Process_WorkOrder] SET [KodePerintahKerja] = @ppkKodePerintahKerja, [TanggalJam] = @pTanggalJam, [KodeBus] = @pKodeBus, [Kilometer] = @pKilometer, [KodeMekanik] = @pKodeMekanik, [JenisPekerjaan] = @pJenisPekerjaan, [PemberiOrder] = @pPemberiOrder, [PenerimaOrder] = @pPenerimaOrder, [TanggalJamTunda1] = @pTanggalJamTunda1, [TanggalJamTunda2] = @pTanggalJamTunda2, [CatatanTunda] = @pCatatanTunda, [TanggalJamSelesai] = @pTanggalJamSelesai, [CatatanSelesai] = @pCatatanSelesai, [Status] = @pStatus, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [KodeLaporan] = @pKodeLaporan WHERE [KodePerintahKerja] = @pkKodePerintahKerja; SELECT [KodePerintahKerja], [TanggalJam], [KodeBus], [Kilometer], [KodeMekanik], [JenisPekerjaan], [PemberiOrder], [PenerimaOrder], [TanggalJamTunda1], [TanggalJamTunda2], [CatatanTunda], [TanggalJamSelesai], [CatatanSelesai], [Status], [CB], [CO], [MB], [MO], [KodeLaporan] FROM [Process_WorkOrder] WHERE [KodePerintahKerja] = @pkKodePerintahKerja;"
+    Private FProcess_WorkOrderU As String = "UPDATE [Process_WorkOrder] SET [KodePerintahKerja] = @ppkKodePerintahKerja, [TanggalJam] = @pTanggalJam, [KodeBus] = @pKodeBus, [Kilometer] = @pKilometer, [KodeMekanik] = @pKodeMekanik, [JenisPekerjaan] = @pJenisPekerjaan, [PemberiOrder] = @pPemberiOrder, [PenerimaOrder] = @pPenerimaOrder, [TanggalJamTunda1] = @pTanggalJamTunda1, [TanggalJamTunda2] = @pTanggalJamTunda2, [CatatanTunda] = @pCatatanTunda, [TanggalJamSelesai] = @pTanggalJamSelesai, [CatatanSelesai] = @pCatatanSelesai, [Status] = @pStatus, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO, [KodeLaporan] = @pKodeLaporan WHERE [KodePerintahKerja] = @pkKodePerintahKerja; SELECT [KodePerintahKerja], [TanggalJam], [KodeBus], [Kilometer], [KodeMekanik], [JenisPekerjaan], [PemberiOrder], [PenerimaOrder], [TanggalJamTunda1], [TanggalJamTunda2], [CatatanTunda], [TanggalJamSelesai], [CatatanSelesai], [Status], [CB], [CO], [MB], [MO], [KodeLaporan] FROM [Process_WorkOrder] WHERE [KodePerintahKerja] = @ppkKodePerintahKerja;"
     Public Function BeginUpdate(ByVal pKodePerintahKerja As String) As ExecutionResult
         pkKodePerintahKerja = pKodePerintahKerja
         Dim R As New ExecutionResult
@@ -703,6 +703,7 @@ Public Class Process_WorkOrder
             R.IsHasResult = AssignResult(SqlDr)
             SqlDr.Close()
             SqlDr = Nothing
+            pkKodePerintahKerja = UpdateRow.KodePerintahKerja
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             R.MessageException = ex.Message

@@ -69,7 +69,7 @@ Public Class Security_AbsensiDriver
    Private FSecurity_AbsensiDriverD As String = "SELECT [KodeAbsen], [UserId], [AbsenDate], [ImageFileName], [Latitude], [Longitude], [Address], [CB], [CO] FROM [Security_AbsensiDriver] WHERE [KodeAbsen] = @pKodeAbsen; DELETE FROM [Security_AbsensiDriver] WHERE [KodeAbsen] = @pKodeAbsen;"
    Private FSecurity_AbsensiDriverDF As String = "SELECT [KodeAbsen], [UserId], [AbsenDate], [ImageFileName], [Latitude], [Longitude], [Address], [CB], [CO] FROM [Security_AbsensiDriver] WHERE {0}; DELETE FROM [Security_AbsensiDriver] WHERE {0};"
    Private FSecurity_AbsensiDriverT As String = "TRUNCATE TABLE [Security_AbsensiDriver];"
-   Private FSecurity_AbsensiDriverU As String = "UPDATE [Security_AbsensiDriver] SET [KodeAbsen] = @ppkKodeAbsen, [UserId] = @pUserId, [AbsenDate] = @pAbsenDate, [ImageFileName] = @pImageFileName, [Latitude] = @pLatitude, [Longitude] = @pLongitude, [Address] = @pAddress, [CB] = @pCB, [CO] = @pCO WHERE [KodeAbsen] = @pkKodeAbsen; SELECT [KodeAbsen], [UserId], [AbsenDate], [ImageFileName], [Latitude], [Longitude], [Address], [CB], [CO] FROM [Security_AbsensiDriver] WHERE [KodeAbsen] = @pkKodeAbsen;"
+   Private FSecurity_AbsensiDriverU As String = "UPDATE [Security_AbsensiDriver] SET [KodeAbsen] = @ppkKodeAbsen, [UserId] = @pUserId, [AbsenDate] = @pAbsenDate, [ImageFileName] = @pImageFileName, [Latitude] = @pLatitude, [Longitude] = @pLongitude, [Address] = @pAddress, [CB] = @pCB, [CO] = @pCO WHERE [KodeAbsen] = @pkKodeAbsen; SELECT [KodeAbsen], [UserId], [AbsenDate], [ImageFileName], [Latitude], [Longitude], [Address], [CB], [CO] FROM [Security_AbsensiDriver] WHERE [KodeAbsen] = @ppkKodeAbsen;"
    Private FSecurity_AbsensiDriverUF As String = "SELECT [KodeAbsen], [UserId], [AbsenDate], [ImageFileName], [Latitude], [Longitude], [Address], [CB], [CO] FROM [Security_AbsensiDriver] WHERE {0}; UPDATE [Security_AbsensiDriver] SET {1} WHERE {0};"
    Public Sub New(pConnectionString As String)
       ConnectionString = pConnectionString
@@ -556,6 +556,7 @@ Public Class Security_AbsensiDriver
          R.IsHasResult = AssignResult(Dr)
          Dr.Close()
          Dr = Nothing
+         pkKodeAbsen = UpdateRow.KodeAbsen
          R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
          R.MessageException = Ex.Message

@@ -533,6 +533,7 @@ Public Class Security_Branch
             End If
             lRet.IsHasResult = AssignResult(sqlDr)
             sqlDr.Close() : sqlDr = Nothing
+            pkBranchCode = UpdateRow.BranchCode
             lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             lRet.MessageException = ex.Message
@@ -675,6 +676,6 @@ Public Class Security_Branch
     Private FSecurity_BranchD As String = "SELECT [BranchCode], [BranchName], [CompanyCode], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HeadOffice], [CB], [CO], [MB], [MO] FROM [Security_Branch] WHERE [BranchCode] = @pBranchCode; DELETE FROM [Security_Branch] WHERE [BranchCode] = @pBranchCode;"
     Private FSecurity_BranchDF As String = "SELECT [BranchCode], [BranchName], [CompanyCode], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HeadOffice], [CB], [CO], [MB], [MO] FROM [Security_Branch] WHERE {0}; DELETE FROM [Security_Branch] WHERE {0};"
     Private FSecurity_BranchT As String = "TRUNCATE TABLE [Security_Branch];"
-    Private FSecurity_BranchU As String = "UPDATE [Security_Branch] SET [BranchCode] = @ppkBranchCode, [BranchName] = @pBranchName, [CompanyCode] = @pCompanyCode, [Address1] = @pAddress1, [Address2] = @pAddress2, [Phone1] = @pPhone1, [Phone2] = @pPhone2, [Info1] = @pInfo1, [Info2] = @pInfo2, [HeadOffice] = @pHeadOffice, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [BranchCode] = @pkBranchCode; SELECT [BranchCode], [BranchName], [CompanyCode], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HeadOffice], [CB], [CO], [MB], [MO] FROM [Security_Branch] WHERE [BranchCode] = @pkBranchCode;"
+    Private FSecurity_BranchU As String = "UPDATE [Security_Branch] SET [BranchCode] = @ppkBranchCode, [BranchName] = @pBranchName, [CompanyCode] = @pCompanyCode, [Address1] = @pAddress1, [Address2] = @pAddress2, [Phone1] = @pPhone1, [Phone2] = @pPhone2, [Info1] = @pInfo1, [Info2] = @pInfo2, [HeadOffice] = @pHeadOffice, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [BranchCode] = @pkBranchCode; SELECT [BranchCode], [BranchName], [CompanyCode], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HeadOffice], [CB], [CO], [MB], [MO] FROM [Security_Branch] WHERE [BranchCode] = @ppkBranchCode;"
     Private FSecurity_BranchUF As String = "SELECT [BranchCode], [BranchName], [CompanyCode], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HeadOffice], [CB], [CO], [MB], [MO] FROM [Security_Branch] WHERE {0}; UPDATE [Security_Branch] SET {1} WHERE {0};"
 End Class

@@ -17,7 +17,7 @@ Public Class Security_Company
 	Private FSecurity_CompanyD As String = "SELECT [CompanyCode], [CompanyName], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HoldingCompany], [CB], [CO], [MB], [MO] FROM [Security_Company] WHERE [CompanyCode] = @pCompanyCode; DELETE FROM [Security_Company] WHERE [CompanyCode] = @pCompanyCode;"
 	Private FSecurity_CompanyDF As String = "SELECT [CompanyCode], [CompanyName], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HoldingCompany], [CB], [CO], [MB], [MO] FROM [Security_Company] WHERE {0}; DELETE FROM [Security_Company] WHERE {0};"
 	Private FSecurity_CompanyT As String = "TRUNCATE TABLE [Security_Company];"
-	Private FSecurity_CompanyU As String = "UPDATE [Security_Company] SET [CompanyCode] = @ppkCompanyCode, [CompanyName] = @pCompanyName, [Address1] = @pAddress1, [Address2] = @pAddress2, [Phone1] = @pPhone1, [Phone2] = @pPhone2, [Info1] = @pInfo1, [Info2] = @pInfo2, [HoldingCompany] = @pHoldingCompany, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [CompanyCode] = @pkCompanyCode; SELECT [CompanyCode], [CompanyName], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HoldingCompany], [CB], [CO], [MB], [MO] FROM [Security_Company] WHERE [CompanyCode] = @pkCompanyCode;"
+	Private FSecurity_CompanyU As String = "UPDATE [Security_Company] SET [CompanyCode] = @ppkCompanyCode, [CompanyName] = @pCompanyName, [Address1] = @pAddress1, [Address2] = @pAddress2, [Phone1] = @pPhone1, [Phone2] = @pPhone2, [Info1] = @pInfo1, [Info2] = @pInfo2, [HoldingCompany] = @pHoldingCompany, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [CompanyCode] = @pkCompanyCode; SELECT [CompanyCode], [CompanyName], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HoldingCompany], [CB], [CO], [MB], [MO] FROM [Security_Company] WHERE [CompanyCode] = @ppkCompanyCode;"
 	Private FSecurity_CompanyUF As String = "SELECT [CompanyCode], [CompanyName], [Address1], [Address2], [Phone1], [Phone2], [Info1], [Info2], [HoldingCompany], [CB], [CO], [MB], [MO] FROM [Security_Company] WHERE {0}; UPDATE [Security_Company] SET {1} WHERE {0};"
 
 	Public ReadOnly Property Row() As Security_CompanyRow
@@ -656,6 +656,7 @@ Public Class Security_Company
 			Result.IsHasResult = AssignResult(myDataReader)
 			myDataReader.Close()
 			myDataReader = Nothing
+			pkCompanyCode = UpdateRow.CompanyCode
 
 			Result.Result = RESULTTYPE.SUCCESS
 

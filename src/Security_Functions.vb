@@ -573,6 +573,7 @@ Public Class Security_Functions
 			x.IsHasResult = AssignResult(Dr)
 			Dr.Close()
 			Dr = Nothing
+			pkFunctionId = UpdateRow.FunctionId
 			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
 			x.MessageException = ex.Message
@@ -714,7 +715,7 @@ Public Class Security_Functions
 	Private FSecurity_FunctionsD As String = "SELECT [FunctionId], [Description], [ParentFunctionId], [Active], [CB], [CO], [MB], [MO] FROM [Security_Functions] WHERE [FunctionId] = @pFunctionId; DELETE FROM [Security_Functions] WHERE [FunctionId] = @pFunctionId;"
 	Private FSecurity_FunctionsDF As String = "SELECT [FunctionId], [Description], [ParentFunctionId], [Active], [CB], [CO], [MB], [MO] FROM [Security_Functions] WHERE {0}; DELETE FROM [Security_Functions] WHERE {0};"
 	Private FSecurity_FunctionsT As String = "TRUNCATE TABLE [Security_Functions];"
-	Private FSecurity_FunctionsU As String = "UPDATE [Security_Functions] SET [FunctionId] = @ppkFunctionId, [Description] = @pDescription, [ParentFunctionId] = @pParentFunctionId, [Active] = @pActive, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [FunctionId] = @pkFunctionId; SELECT [FunctionId], [Description], [ParentFunctionId], [Active], [CB], [CO], [MB], [MO] FROM [Security_Functions] WHERE [FunctionId] = @pkFunctionId;"
+	Private FSecurity_FunctionsU As String = "UPDATE [Security_Functions] SET [FunctionId] = @ppkFunctionId, [Description] = @pDescription, [ParentFunctionId] = @pParentFunctionId, [Active] = @pActive, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [FunctionId] = @pkFunctionId; SELECT [FunctionId], [Description], [ParentFunctionId], [Active], [CB], [CO], [MB], [MO] FROM [Security_Functions] WHERE [FunctionId] = @ppkFunctionId;"
 	Private FSecurity_FunctionsUF As String = "SELECT [FunctionId], [Description], [ParentFunctionId], [Active], [CB], [CO], [MB], [MO] FROM [Security_Functions] WHERE {0}; UPDATE [Security_Functions] SET {1} WHERE {0};"
 
 End Class

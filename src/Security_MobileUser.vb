@@ -21,7 +21,7 @@ Public Class Security_MobileUser
     Private FSecurity_MobileUserD As String = "SELECT [UserId], [DeviceId], [DeviceName], [LastStatus], [CB], [CO], [MB], [MO] FROM [Security_MobileUser] WHERE [UserId] = @pUserId; DELETE FROM [Security_MobileUser] WHERE [UserId] = @pUserId;"
     Private FSecurity_MobileUserDF As String = "SELECT [UserId], [DeviceId], [DeviceName], [LastStatus], [CB], [CO], [MB], [MO] FROM [Security_MobileUser] WHERE {0}; DELETE FROM [Security_MobileUser] WHERE {0};"
     Private FSecurity_MobileUserT As String = "TRUNCATE TABLE [Security_MobileUser];"
-    Private FSecurity_MobileUserU As String = "UPDATE [Security_MobileUser] SET [UserId] = @ppkUserId, [DeviceId] = @pDeviceId, [DeviceName] = @pDeviceName, [LastStatus] = @pLastStatus, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [UserId] = @pkUserId; SELECT [UserId], [DeviceId], [DeviceName], [LastStatus], [CB], [CO], [MB], [MO] FROM [Security_MobileUser] WHERE [UserId] = @pkUserId;"
+    Private FSecurity_MobileUserU As String = "UPDATE [Security_MobileUser] SET [UserId] = @ppkUserId, [DeviceId] = @pDeviceId, [DeviceName] = @pDeviceName, [LastStatus] = @pLastStatus, [CB] = @pCB, [CO] = @pCO, [MB] = @pMB, [MO] = @pMO WHERE [UserId] = @pkUserId; SELECT [UserId], [DeviceId], [DeviceName], [LastStatus], [CB], [CO], [MB], [MO] FROM [Security_MobileUser] WHERE [UserId] = @ppkUserId;"
     Private FSecurity_MobileUserUF As String = "SELECT [UserId], [DeviceId], [DeviceName], [LastStatus], [CB], [CO], [MB], [MO] FROM [Security_MobileUser] WHERE {0}; UPDATE [Security_MobileUser] SET {1} WHERE {0};"
 
     Public ReadOnly Property Row As Security_MobileUserRow
@@ -649,6 +649,7 @@ Public Class Security_MobileUser
             Result.IsHasResult = AssignResult(dr)
             dr.Close()
             dr = Nothing
+            pkUserId = UpdateRow.UserId
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception

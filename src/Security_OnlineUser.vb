@@ -78,7 +78,7 @@ Public Class Security_OnlineUser
                                           "[ForgotPasswordToken], [Suspended], [Active], [LastLogin], " & _
                                           "[CurrentFailedLoginAttempt], [CB], [CO], [MB], [MO] " & _
                                           "FROM [Security_OnlineUser] " & _
-                                          "WHERE [UserId] = @pkUserId;"
+                                          "WHERE [UserId] = @ppkUserId;"
     Private FSecurity_OnlineUserUF As String = "SELECT [UserId], [Password], " & _
                                           "[Email], [HP], [UserFullName], [Birthdate], [IDNumber], [Biometric], [ForgotPassword], " & _
                                           "[ForgotPasswordToken], [Suspended], [Active], [LastLogin], " & _
@@ -758,6 +758,7 @@ Public Class Security_OnlineUser
             Res.IsHasResult = AssignResult(Dr)
             Dr.Close()
             Dr = Nothing
+            pkUserId = UpdateRow.UserId
             Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             Res.MessageException = ex.Message
