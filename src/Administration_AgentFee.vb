@@ -144,11 +144,13 @@ Public Class Administration_AgentFee
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -194,11 +196,13 @@ Public Class Administration_AgentFee
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -244,11 +248,13 @@ Public Class Administration_AgentFee
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -316,11 +322,13 @@ Public Class Administration_AgentFee
 			SqlDr.Close() : SqlDr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -388,11 +396,13 @@ Public Class Administration_AgentFee
 			SqlDr.Close() : SqlDr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -445,11 +455,13 @@ Public Class Administration_AgentFee
 			SqlDr.Close() : SqlDr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -491,11 +503,13 @@ Public Class Administration_AgentFee
 			SqlDr.Close() : SqlDr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -537,11 +551,13 @@ Public Class Administration_AgentFee
 			SqlDr.Close() : SqlDr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -612,11 +628,13 @@ Public Class Administration_AgentFee
 			SqlDr.Close() : SqlDr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -696,11 +714,13 @@ Public Class Administration_AgentFee
 			pkTipeBusHelper = UpdateRow.TipeBusHelper
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -780,11 +800,13 @@ Public Class Administration_AgentFee
 			pkTipeBusHelper = UpdateRow.TipeBusHelper
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 
@@ -826,11 +848,13 @@ Public Class Administration_AgentFee
 			SqlDr.Close() : SqlDr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+			SqlCom.Connection.Close()
 			SqlCom.Dispose()
 		End If
 

@@ -138,6 +138,7 @@ Public Class Administration_AgentRoute
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -203,10 +204,12 @@ Public Class Administration_AgentRoute
                 ExResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -258,10 +261,12 @@ Public Class Administration_AgentRoute
                 ExResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -313,10 +318,12 @@ Public Class Administration_AgentRoute
                 ExResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -452,6 +459,7 @@ Public Class Administration_AgentRoute
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -502,10 +510,12 @@ Public Class Administration_AgentRoute
 
             ExResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -554,10 +564,12 @@ Public Class Administration_AgentRoute
 
             ExResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -627,10 +639,12 @@ Public Class Administration_AgentRoute
             Dr.Close()
             Dr = Nothing
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -720,10 +734,12 @@ Public Class Administration_AgentRoute
 
             ExResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult
@@ -772,10 +788,12 @@ Public Class Administration_AgentRoute
 
             ExResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExResult.MessageException = ex.Message
             ExResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = ExResult

@@ -619,10 +619,11 @@ Public Class Administration_Bus
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -665,10 +666,11 @@ Public Class Administration_Bus
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -717,10 +719,11 @@ Public Class Administration_Bus
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -759,10 +762,11 @@ Public Class Administration_Bus
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -801,10 +805,11 @@ Public Class Administration_Bus
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -922,10 +927,11 @@ Public Class Administration_Bus
             Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -1044,10 +1050,11 @@ Public Class Administration_Bus
             Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -1085,10 +1092,11 @@ Public Class Administration_Bus
             Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -1123,10 +1131,11 @@ Public Class Administration_Bus
             Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -1161,10 +1170,11 @@ Public Class Administration_Bus
             Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -1226,10 +1236,11 @@ Public Class Administration_Bus
             Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -1354,10 +1365,11 @@ Public Class Administration_Bus
             pkKodeBus = UpdateRow.KodeBus
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -1482,10 +1494,11 @@ Public Class Administration_Bus
             pkKodeBus = UpdateRow.KodeBus
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function
@@ -1520,10 +1533,11 @@ Public Class Administration_Bus
             Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LastExecutionResult = ExecResult
         Return ExecResult
     End Function

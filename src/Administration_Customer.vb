@@ -114,6 +114,7 @@ Public Class Administration_Customer
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -163,11 +164,12 @@ Public Class Administration_Customer
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -210,11 +212,12 @@ Public Class Administration_Customer
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -257,11 +260,12 @@ Public Class Administration_Customer
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
         Return Result
     End Function
@@ -332,6 +336,7 @@ Public Class Administration_Customer
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -378,11 +383,12 @@ Public Class Administration_Customer
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
 
         Return Result
@@ -420,11 +426,12 @@ Public Class Administration_Customer
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
 
         Return Result
@@ -461,11 +468,12 @@ Public Class Administration_Customer
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
 
         Return Result
@@ -518,11 +526,12 @@ Public Class Administration_Customer
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
 
         Return Result
@@ -597,6 +606,7 @@ Public Class Administration_Customer
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -639,11 +649,12 @@ Public Class Administration_Customer
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Dispose() : cmd.Dispose()
         LastExecutionResult = Result
 
 

@@ -212,10 +212,12 @@ Public Class Administration_CustomerB2B
                    rExecResult.Result = RESULTTYPE.SUCCESS
               End If
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -271,10 +273,12 @@ Public Class Administration_CustomerB2B
                    rExecResult.Result = RESULTTYPE.SUCCESS
               End If
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -326,6 +330,7 @@ Public Class Administration_CustomerB2B
                    rExecResult.Result = RESULTTYPE.SUCCESS
               End If
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
@@ -382,10 +387,12 @@ Public Class Administration_CustomerB2B
                    rExecResult.Result = RESULTTYPE.SUCCESS
               End If
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -488,10 +495,12 @@ Public Class Administration_CustomerB2B
 
               rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -542,10 +551,12 @@ Public Class Administration_CustomerB2B
 
               rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -593,10 +604,12 @@ Public Class Administration_CustomerB2B
 
               rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -644,10 +657,12 @@ Public Class Administration_CustomerB2B
 
               rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -715,10 +730,12 @@ Public Class Administration_CustomerB2B
 
               rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -826,10 +843,12 @@ Public Class Administration_CustomerB2B
 
               rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult
@@ -879,10 +898,12 @@ Public Class Administration_CustomerB2B
 
               rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
+              If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()
               rExecResult.Result = RESULTTYPE.FAILED
          End Try
          If SqlTransObj Is Nothing Then
+              SqlCmd.Connection.Close()
               SqlCmd.Dispose()
          End If
          LastExecutionResult = rExecResult

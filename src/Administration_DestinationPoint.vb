@@ -84,11 +84,13 @@ Public Class Administration_DestinationPoint
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -143,11 +145,13 @@ Public Class Administration_DestinationPoint
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 

@@ -128,6 +128,7 @@ Public Class Administration_DiskonSpesial
             End If
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
@@ -182,11 +183,13 @@ Public Class Administration_DiskonSpesial
             End If
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -230,11 +233,13 @@ Public Class Administration_DiskonSpesial
             End If
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -278,11 +283,13 @@ Public Class Administration_DiskonSpesial
             End If
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -359,11 +366,13 @@ Public Class Administration_DiskonSpesial
 
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -410,11 +419,13 @@ Public Class Administration_DiskonSpesial
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -453,11 +464,13 @@ Public Class Administration_DiskonSpesial
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -496,11 +509,13 @@ Public Class Administration_DiskonSpesial
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -567,11 +582,13 @@ Public Class Administration_DiskonSpesial
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -654,11 +671,13 @@ Public Class Administration_DiskonSpesial
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -697,11 +716,13 @@ Public Class Administration_DiskonSpesial
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 

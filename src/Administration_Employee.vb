@@ -203,11 +203,13 @@ Public Class Administration_Employee
             End If
 
        Catch ex As Exception
+           If SqlDr IsNot Nothing Then SqlDr.Close()
            Res.MessageException = ex.Message
            Res.Result = RESULTTYPE.FAILED
        End Try
         
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         
@@ -259,6 +261,7 @@ Public Class Administration_Employee
        End Try
         
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         
@@ -304,11 +307,13 @@ Public Class Administration_Employee
             End If
 
        Catch ex As Exception
+           If SqlDr IsNot Nothing Then SqlDr.Close()
            Res.MessageException = ex.Message
            Res.Result = RESULTTYPE.FAILED
        End Try
         
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         
@@ -445,11 +450,13 @@ Public Class Administration_Employee
            Res.Result = RESULTTYPE.SUCCESS
 
        Catch ex As Exception
+           If SqlDr IsNot Nothing Then SqlDr.Close()
            Res.MessageException = ex.Message
            Res.Result = RESULTTYPE.FAILED
        End Try
         
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         
@@ -495,11 +502,13 @@ Public Class Administration_Employee
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         
@@ -541,11 +550,13 @@ Public Class Administration_Employee
             Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         
@@ -587,11 +598,13 @@ Public Class Administration_Employee
            Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         
@@ -659,11 +672,13 @@ Public Class Administration_Employee
            Res.Result = RESULTTYPE.SUCCESS
            
        Catch ex As Exception
+           If SqlDr IsNot Nothing Then SqlDr.Close()
            Res.MessageException = ex.Message
            Res.Result = RESULTTYPE.FAILED
        End Try
         
        If SqlTransObj Is Nothing Then
+           SqlCmd.Connection.Close()
            SqlCmd.Dispose()
        End If
         
@@ -838,11 +853,13 @@ Public Class Administration_Employee
             Res.Result = RESULTTYPE.SUCCESS
 
          Catch ex As Exception
+             If SqlDr IsNot Nothing Then SqlDr.Close()
              Res.MessageException = ex.Message
              Res.Result = RESULTTYPE.FAILED
          End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
          End If
 

@@ -158,11 +158,12 @@ Public Class Administration_Payment
                 xRes.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -202,11 +203,12 @@ Public Class Administration_Payment
                 xRes.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -244,10 +246,11 @@ Public Class Administration_Payment
                 xRes.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = xRes
         Return xRes
     End Function
@@ -318,11 +321,12 @@ Public Class Administration_Payment
 			 
             xRes.Result = RESULTTYPE.SUCCESS            
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -389,11 +393,12 @@ Public Class Administration_Payment
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -438,11 +443,12 @@ Public Class Administration_Payment
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -479,11 +485,12 @@ Public Class Administration_Payment
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -524,11 +531,12 @@ Public Class Administration_Payment
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -596,11 +604,12 @@ Public Class Administration_Payment
                 xRes.Result = RESULTTYPE.EMPTY
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -661,11 +670,12 @@ Public Class Administration_Payment
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -726,11 +736,12 @@ Public Class Administration_Payment
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes
@@ -767,11 +778,12 @@ Public Class Administration_Payment
 			
             xRes.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             xRes.MessageException = ex.Message
             xRes.Result = RESULTTYPE.FAILED
         End Try
 
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
         LastExecutionResult = xRes
         Return xRes

@@ -157,6 +157,7 @@ Public Class Administration_PickupPoint
             End If
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -215,11 +216,13 @@ Public Class Administration_PickupPoint
             End If
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -268,11 +271,13 @@ Public Class Administration_PickupPoint
             End If
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -325,11 +330,13 @@ Public Class Administration_PickupPoint
             End If
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -376,11 +383,13 @@ Public Class Administration_PickupPoint
             End If
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -427,11 +436,13 @@ Public Class Administration_PickupPoint
             End If
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -497,11 +508,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -567,11 +580,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -615,11 +630,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -661,11 +678,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -707,11 +726,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -778,11 +799,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -856,11 +879,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -934,11 +959,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -980,11 +1007,13 @@ Public Class Administration_PickupPoint
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDtr IsNot Nothing Then SqlDtr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Sqlc.Connection.Close()
             Sqlc.Dispose()
         End If
         LastExecutionResult = ExecResult

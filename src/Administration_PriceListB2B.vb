@@ -133,11 +133,13 @@ Public Class Administration_PriceListB2B
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -186,11 +188,13 @@ Public Class Administration_PriceListB2B
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -235,6 +239,7 @@ Public Class Administration_PriceListB2B
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -285,11 +290,13 @@ Public Class Administration_PriceListB2B
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -370,6 +377,7 @@ Public Class Administration_PriceListB2B
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -420,11 +428,13 @@ Public Class Administration_PriceListB2B
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -465,11 +475,13 @@ Public Class Administration_PriceListB2B
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -510,11 +522,13 @@ Public Class Administration_PriceListB2B
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -587,11 +601,13 @@ Public Class Administration_PriceListB2B
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult
@@ -682,6 +698,7 @@ Public Class Administration_PriceListB2B
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -728,11 +745,13 @@ Public Class Administration_PriceListB2B
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then '===> NON Transaction Query
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = ExecResult

@@ -134,6 +134,7 @@ Public Class Administration_PriceListPengirimanMotor
 				oReturn.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
@@ -186,11 +187,12 @@ Public Class Administration_PriceListPengirimanMotor
 				oReturn.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -232,6 +234,7 @@ Public Class Administration_PriceListPengirimanMotor
 				oReturn.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
@@ -279,11 +282,12 @@ Public Class Administration_PriceListPengirimanMotor
 				oReturn.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -367,11 +371,12 @@ Public Class Administration_PriceListPengirimanMotor
 			oSqlDataReader = Nothing
 			oReturn.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -414,11 +419,12 @@ Public Class Administration_PriceListPengirimanMotor
 			oSqlDataReader = Nothing
 			oReturn.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -456,11 +462,12 @@ Public Class Administration_PriceListPengirimanMotor
 			oSqlDataReader = Nothing
 			oReturn.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -498,11 +505,12 @@ Public Class Administration_PriceListPengirimanMotor
 			oSqlDataReader = Nothing
 			oReturn.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -567,11 +575,12 @@ Public Class Administration_PriceListPengirimanMotor
 			oSqlDataReader = Nothing
 			oReturn.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try
 
-		If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+		If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 		LastExecutionResult = oReturn
 		Return oReturn
 	End Function
@@ -658,11 +667,12 @@ Public Class Administration_PriceListPengirimanMotor
 				oSqlDataReader = Nothing
 				oReturn.Result = RESULTTYPE.SUCCESS
 			Catch ex As Exception
+				If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 				oReturn.MessageException = ex.Message
 				oReturn.Result = RESULTTYPE.FAILED
 			End Try
 
-			If SqlTransObj Is Nothing Then oSqlCommand.Dispose()
+			If SqlTransObj Is Nothing Then oSqlCommand.Connection.Close() : oSqlCommand.Dispose()
 			LastExecutionResult = oReturn
 			Return oReturn	
 		End If
@@ -703,6 +713,7 @@ Public Class Administration_PriceListPengirimanMotor
 			oSqlDataReader = Nothing
 			oReturn.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED
 		End Try

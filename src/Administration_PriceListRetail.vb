@@ -137,6 +137,7 @@ Public Class Administration_PriceListRetail
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
@@ -185,10 +186,12 @@ Public Class Administration_PriceListRetail
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -227,6 +230,7 @@ Public Class Administration_PriceListRetail
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
@@ -270,10 +274,12 @@ Public Class Administration_PriceListRetail
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -364,10 +370,12 @@ Public Class Administration_PriceListRetail
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -406,10 +414,12 @@ Public Class Administration_PriceListRetail
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -444,10 +454,12 @@ Public Class Administration_PriceListRetail
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -482,10 +494,12 @@ Public Class Administration_PriceListRetail
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -566,10 +580,12 @@ Public Class Administration_PriceListRetail
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result
@@ -672,6 +688,7 @@ Public Class Administration_PriceListRetail
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
@@ -711,10 +728,12 @@ Public Class Administration_PriceListRetail
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
     LastExecutionResult = Result

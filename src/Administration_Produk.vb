@@ -119,6 +119,7 @@ Public Function GetData() As ExecutionResult
             Result.Result = RESULTTYPE.SUCCESS
         End If
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
@@ -173,11 +174,13 @@ Public Function GetDataByKey(pKodeProduk As String) As ExecutionResult
             Result.Result = RESULTTYPE.SUCCESS
         End If
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
@@ -219,11 +222,13 @@ Public Function GetDataFilter(Filter As String) As ExecutionResult
             Result.Result = RESULTTYPE.SUCCESS
         End If
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
@@ -265,11 +270,13 @@ Public Function GetDataFilterTopN(Filter As String, NumberOfRows As Integer) As 
             Result.Result = RESULTTYPE.SUCCESS
         End If
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
     
@@ -337,6 +344,7 @@ Public Function Insert(pKodeProduk As Object, pNamaProduk As Object, pFlag As Ob
         Dr.Close() : Dr = Nothing
         Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
@@ -386,11 +394,13 @@ Public Function DeleteByKey(pKodeProduk As String) As ExecutionResult
         Dr.Close() : Dr = Nothing
         Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
@@ -427,11 +437,13 @@ Public Function DeleteFilter(Filter As String) As ExecutionResult
         Dr.Close() : Dr = Nothing
         Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
@@ -468,11 +480,13 @@ Public Function Truncate() As ExecutionResult
         Dr.Close() : Dr = Nothing
         Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
@@ -528,11 +542,13 @@ Public Function BeginUpdate(pKodeProduk As String) As ExecutionResult
         Dr.Close() : Dr = Nothing
         Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 
@@ -610,6 +626,7 @@ Public Function Update() As ExecutionResult
         pkKodeProduk = UpdateRow.KodeProduk
         Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
@@ -653,11 +670,13 @@ Public Function UpdateFilter(Filter As String, SetValues As String) As Execution
         Dr.Close() : Dr = Nothing
         Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+        Cmd.Connection.Close()
         Cmd.Dispose()
     End If
 

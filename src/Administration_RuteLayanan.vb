@@ -217,11 +217,13 @@ Public Class Administration_RuteLayanan
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -270,11 +272,13 @@ Public Class Administration_RuteLayanan
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -332,11 +336,13 @@ Public Class Administration_RuteLayanan
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -382,11 +388,13 @@ Public Class Administration_RuteLayanan
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -432,11 +440,13 @@ Public Class Administration_RuteLayanan
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -572,11 +582,13 @@ Public Class Administration_RuteLayanan
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -712,11 +724,13 @@ Public Class Administration_RuteLayanan
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -760,11 +774,13 @@ Public Class Administration_RuteLayanan
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -804,11 +820,13 @@ Public Class Administration_RuteLayanan
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -848,11 +866,13 @@ Public Class Administration_RuteLayanan
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -936,11 +956,13 @@ Public Class Administration_RuteLayanan
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -1089,11 +1111,13 @@ Public Class Administration_RuteLayanan
       pkKodeRute = UpdateRow.KodeRute
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -1242,11 +1266,13 @@ Public Class Administration_RuteLayanan
       pkKodeRute = UpdateRow.KodeRute
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -1286,11 +1312,13 @@ Public Class Administration_RuteLayanan
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 

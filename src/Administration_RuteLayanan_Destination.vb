@@ -133,6 +133,7 @@ Public Class Administration_RuteLayanan_Destination
             End If
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -195,11 +196,13 @@ Public Class Administration_RuteLayanan_Destination
             End If
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -248,10 +251,12 @@ Public Class Administration_RuteLayanan_Destination
             End If
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
          If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -313,10 +318,12 @@ Public Class Administration_RuteLayanan_Destination
             End If
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -365,10 +372,12 @@ Public Class Administration_RuteLayanan_Destination
             End If
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -414,10 +423,12 @@ Public Class Administration_RuteLayanan_Destination
             End If
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
          If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -496,10 +507,12 @@ Public Class Administration_RuteLayanan_Destination
 
              Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -578,10 +591,12 @@ Public Class Administration_RuteLayanan_Destination
 
              Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -624,10 +639,12 @@ Public Class Administration_RuteLayanan_Destination
 
              Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -670,10 +687,12 @@ Public Class Administration_RuteLayanan_Destination
              Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
          If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -716,10 +735,12 @@ Public Class Administration_RuteLayanan_Destination
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
          If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -788,10 +809,12 @@ Public Class Administration_RuteLayanan_Destination
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -881,6 +904,7 @@ Public Class Administration_RuteLayanan_Destination
              Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -975,10 +999,12 @@ Public Class Administration_RuteLayanan_Destination
              Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -1023,11 +1049,13 @@ Public Class Administration_RuteLayanan_Destination
              Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
        
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result

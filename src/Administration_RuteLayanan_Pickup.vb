@@ -191,11 +191,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
             If (Rows.Count = 0) Then ExecResult.Result = RESULTTYPE.EMPTY Else ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -246,12 +248,14 @@ Partial Public Class Administration_RuteLayanan_Pickup
                 If (Rows.Count = 0) Then ExecResult.Result = RESULTTYPE.EMPTY Else ExecResult.Result = RESULTTYPE.SUCCESS
 
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 ExecResult.MessageException = ex.Message
                 ExecResult.Result = RESULTTYPE.FAILED
             End Try
         
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -299,11 +303,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
             If (Rows.Count = 0) Then ExecResult.Result = RESULTTYPE.EMPTY Else ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -345,11 +351,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
             If (Rows.Count = 0) Then ExecResult.Result = RESULTTYPE.EMPTY Else ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -391,11 +399,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
             If (Rows.Count = 0) Then ExecResult.Result = RESULTTYPE.EMPTY Else ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -493,11 +503,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
                 ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 ExecResult.MessageException = ex.Message
                 ExecResult.Result = RESULTTYPE.FAILED
             End Try
         
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -590,11 +602,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
                 ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 ExecResult.MessageException = ex.Message
                 ExecResult.Result = RESULTTYPE.FAILED
             End Try
         
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -642,11 +656,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
                 ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 ExecResult.MessageException = ex.Message
                 ExecResult.Result = RESULTTYPE.FAILED
             End Try
         
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -687,11 +703,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -732,11 +750,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -799,11 +819,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
                 ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 ExecResult.MessageException = ex.Message
                 ExecResult.Result = RESULTTYPE.FAILED
             End Try
         
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -894,11 +916,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
                 ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 ExecResult.MessageException = ex.Message
                 ExecResult.Result = RESULTTYPE.FAILED
             End Try
         
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -989,11 +1013,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
                 ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 ExecResult.MessageException = ex.Message
                 ExecResult.Result = RESULTTYPE.FAILED
             End Try
         
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 
@@ -1034,11 +1060,13 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cn.Connection.Dispose()
             Cn.Dispose()
         End If
 

@@ -122,11 +122,13 @@ Public Class Administration_Status
             End If
 
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -176,11 +178,13 @@ Public Class Administration_Status
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -224,6 +228,7 @@ Public Class Administration_Status
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -273,11 +278,13 @@ Public Class Administration_Status
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -340,6 +347,7 @@ Public Class Administration_Status
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -391,11 +399,13 @@ Public Class Administration_Status
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -436,6 +446,7 @@ Public Class Administration_Status
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -482,11 +493,13 @@ Public Class Administration_Status
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -547,11 +560,13 @@ Public Class Administration_Status
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -624,11 +639,13 @@ Public Class Administration_Status
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
 
@@ -668,6 +685,7 @@ Public Class Administration_Status
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try

@@ -126,10 +126,12 @@ Public Class Process_ClaimBon
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -172,10 +174,12 @@ Public Class Process_ClaimBon
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -258,10 +262,12 @@ Public Class Process_ClaimBon
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -468,10 +474,12 @@ Public Class Process_ClaimBon
             dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -510,10 +518,12 @@ Public Class Process_ClaimBon
             dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -548,10 +558,12 @@ Public Class Process_ClaimBon
             dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -586,10 +598,12 @@ Public Class Process_ClaimBon
             dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -657,11 +671,13 @@ Public Class Process_ClaimBon
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -866,10 +882,12 @@ Public Class Process_ClaimBon
             dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -904,10 +922,12 @@ Public Class Process_ClaimBon
             dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = Result

@@ -102,6 +102,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             If Me.Rows.Count = 0 Then Result.Result = RESULTTYPE.EMPTY Else Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -142,6 +143,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             If Me.Rows.Count = 0 Then Result.Result = RESULTTYPE.EMPTY Else Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -180,6 +182,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             If Me.Rows.Count = 0 Then Result.Result = RESULTTYPE.EMPTY Else Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -218,6 +221,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             If Me.Rows.Count = 0 Then Result.Result = RESULTTYPE.EMPTY Else Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -278,6 +282,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -318,6 +323,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -356,6 +362,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -394,6 +401,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -452,6 +460,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -517,6 +526,7 @@ Public Class Process_DailyWork
             pkKodeKerjaHarian = UpdateRow.KodeKerjaHarian
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -555,6 +565,7 @@ Public Class Process_DailyWork
             SqlDr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try

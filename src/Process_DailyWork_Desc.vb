@@ -164,11 +164,13 @@ Public Class Process_DailyWork_Desc
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -210,11 +212,13 @@ Public Class Process_DailyWork_Desc
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -256,11 +260,13 @@ Public Class Process_DailyWork_Desc
 				Result.Result = RESULTTYPE.SUCCESS
 			End If 
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -364,11 +370,13 @@ Public Class Process_DailyWork_Desc
 			DtReader = Nothing 
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If Me.SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -406,11 +414,13 @@ Public Class Process_DailyWork_Desc
 			DtReader = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If Me.SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -449,11 +459,13 @@ Public Class Process_DailyWork_Desc
 			DtReader = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If Me.SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -519,11 +531,13 @@ Public Class Process_DailyWork_Desc
 			DTReader = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If Me.SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -588,11 +602,13 @@ Public Class Process_DailyWork_Desc
 			pkKodePekerjaan = UpdateRow.KodePekerjaan
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If SqlTransObj is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		
@@ -631,11 +647,13 @@ Public Class Process_DailyWork_Desc
 			DtReader = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch  ex as Exception
+			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		
 		If Me.SqlTransObj Is Nothing Then
+			SqlCmd.Connection.Dispose()
 			SqlCmd.Dispose()
 		End If
 		LastExecutionResult = Result

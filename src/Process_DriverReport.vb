@@ -181,11 +181,13 @@ Public Class Process_DriverReport
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -230,11 +232,13 @@ Public Class Process_DriverReport
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -279,11 +283,13 @@ Public Class Process_DriverReport
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -392,6 +398,7 @@ Public Class Process_DriverReport
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -442,11 +449,13 @@ Public Class Process_DriverReport
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -487,11 +496,13 @@ Public Class Process_DriverReport
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -532,11 +543,13 @@ Public Class Process_DriverReport
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -602,11 +615,13 @@ Public Class Process_DriverReport
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -723,6 +738,7 @@ Public Class Process_DriverReport
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
@@ -769,11 +785,13 @@ Public Class Process_DriverReport
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 

@@ -108,10 +108,12 @@ Public Class Process_DriverReportResponse
                 ReturnData.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            ReadCommand.Connection.Close()
             ReadCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -155,10 +157,12 @@ Public Class Process_DriverReportResponse
                 ReturnData.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            ReadCommand.Connection.Close()
             ReadCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -198,10 +202,12 @@ Public Class Process_DriverReportResponse
                 ReturnData.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            ReadCommand.Connection.Close()
             ReadCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -241,10 +247,12 @@ Public Class Process_DriverReportResponse
                 ReturnData.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            ReadCommand.Connection.Close()
             ReadCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -316,6 +324,7 @@ Public Class Process_DriverReportResponse
             Dr = Nothing
             ReturnData.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
@@ -360,6 +369,7 @@ Public Class Process_DriverReportResponse
             Dr = Nothing
             ReturnData.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
@@ -400,10 +410,12 @@ Public Class Process_DriverReportResponse
             Dr = Nothing
             ReturnData.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            DeleteCommand.Connection.Close()
             DeleteCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -439,10 +451,12 @@ Public Class Process_DriverReportResponse
             Dr = Nothing
             ReturnData.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            ReadCommand.Connection.Close()
             ReadCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -504,10 +518,12 @@ Public Class Process_DriverReportResponse
                 ReturnData.Result = RESULTTYPE.EMPTY
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            ReadCommand.Connection.Close()
             ReadCommand.Dispose()
         End If
         LastExecutionResult = ReturnData
@@ -588,6 +604,7 @@ Public Class Process_DriverReportResponse
             pkKodeRespon = UpdateRow.KodeRespon
             ReturnData.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
@@ -628,10 +645,12 @@ Public Class Process_DriverReportResponse
             Dr = Nothing
             ReturnData.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            UpdateCommand.Connection.Close()
             UpdateCommand.Dispose()
         End If
         LastExecutionResult = ReturnData

@@ -158,10 +158,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
             If Rows.count = 0 Then Result.Result = RESULTTYPE.EMPTY Else Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function
@@ -193,10 +194,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
             If Rows.count = 0 Then Result.Result = RESULTTYPE.EMPTY Else Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function	
@@ -228,10 +230,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
             If Rows.count = 0 Then Result.Result = RESULTTYPE.EMPTY Else Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
 
@@ -289,10 +292,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function
@@ -327,10 +331,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function
@@ -362,10 +367,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function
@@ -397,10 +403,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function
@@ -532,10 +539,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
 		            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function
@@ -567,10 +575,11 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed
         End Try
-        If SqlTransObj Is Nothing Then Cmd.Dispose()
+        If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
         LAstExecutionResult = Result
         Return Result
     End Function

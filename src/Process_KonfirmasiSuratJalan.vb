@@ -106,6 +106,7 @@ Public Class Process_KonfirmasiSuratJalan
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
@@ -162,11 +163,13 @@ Public Class Process_KonfirmasiSuratJalan
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -211,6 +214,7 @@ Public Class Process_KonfirmasiSuratJalan
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
@@ -260,11 +264,13 @@ Public Class Process_KonfirmasiSuratJalan
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -346,6 +352,7 @@ Public Class Process_KonfirmasiSuratJalan
 
             execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
@@ -398,6 +405,7 @@ Public Class Process_KonfirmasiSuratJalan
 
             execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
@@ -443,11 +451,13 @@ Public Class Process_KonfirmasiSuratJalan
 
             execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -488,11 +498,13 @@ Public Class Process_KonfirmasiSuratJalan
 
             execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -559,11 +571,13 @@ Public Class Process_KonfirmasiSuratJalan
 
             execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 
@@ -658,6 +672,7 @@ Public Class Process_KonfirmasiSuratJalan
 
             execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
@@ -703,11 +718,13 @@ Public Class Process_KonfirmasiSuratJalan
 
             execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Dispose()
             cmd.Dispose()
         End If
 

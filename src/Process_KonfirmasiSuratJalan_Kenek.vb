@@ -112,6 +112,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -158,6 +159,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -200,6 +202,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -242,6 +245,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -319,6 +323,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             Dr.Close() : Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -360,6 +365,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             Dr.Close() : Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -398,6 +404,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             Dr.Close() : Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -435,6 +442,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             Dr.Close() : Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -499,6 +507,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 ExecResult.Result = RESULTTYPE.EMPTY
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -583,6 +592,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             pkNoKonfirmasiKenek = UpdateRow.NoKonfirmasiKenek
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
@@ -622,6 +632,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
             Dr.Close() : Dr = Nothing
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try

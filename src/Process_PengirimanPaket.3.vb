@@ -346,6 +346,7 @@ Partial Public Class Process_PengirimanPaket
             oRes.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If (oReader IsNot Nothing) Then oReader.Close()
             ' Only the message is kept. The exception type and stack are not carried into the
             ' result.
             oRes.MessageException = ex.Message

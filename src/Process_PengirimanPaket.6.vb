@@ -48,6 +48,7 @@ Partial Public Class Process_PengirimanPaket
             Hasil.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing = True Then
+            SqlCom.Connection.Close()
             SqlCom.Dispose()
         End If
         LastExecutionResult = Hasil

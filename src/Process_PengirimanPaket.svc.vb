@@ -45,11 +45,12 @@ Partial Public Class Process_PengirimanPaket
             If Rows.Count() = 0 Then pExecResult.Result = RESULTTYPE.EMPTY Else pExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If sqlReader IsNot Nothing Then sqlReader.Close()
             pExecResult.MessageException = ex.Message
             pExecResult.Result = RESULTTYPE.FAILED
         End Try
 
-        If (SqlTransObj Is Nothing) Then SqlCmd.Dispose()
+        If (SqlTransObj Is Nothing) Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
 
         LastExecutionResult = pExecResult
         Return pExecResult
@@ -91,11 +92,12 @@ Partial Public Class Process_PengirimanPaket
             If Rows.Count() = 0 Then pExecResult.Result = RESULTTYPE.EMPTY Else pExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If sqlReader IsNot Nothing Then sqlReader.Close()
             pExecResult.MessageException = ex.Message
             pExecResult.Result = RESULTTYPE.FAILED
         End Try
 
-        If (SqlTransObj Is Nothing) Then SqlCmd.Dispose()
+        If (SqlTransObj Is Nothing) Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
 
         LastExecutionResult = pExecResult
         Return pExecResult
@@ -133,11 +135,12 @@ Partial Public Class Process_PengirimanPaket
             If Rows.Count() = 0 Then pExecResult.Result = RESULTTYPE.EMPTY Else pExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If sqlReader IsNot Nothing Then sqlReader.Close()
             pExecResult.MessageException = ex.Message
             pExecResult.Result = RESULTTYPE.FAILED
         End Try
 
-        If (SqlTransObj Is Nothing) Then SqlCmd.Dispose()
+        If (SqlTransObj Is Nothing) Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
 
         LastExecutionResult = pExecResult
         Return pExecResult
@@ -175,11 +178,12 @@ Partial Public Class Process_PengirimanPaket
             If Rows.Count() = 0 Then pExecResult.Result = RESULTTYPE.EMPTY Else pExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If sqlReader IsNot Nothing Then sqlReader.Close()
             pExecResult.MessageException = ex.Message
             pExecResult.Result = RESULTTYPE.FAILED
         End Try
 
-        If (SqlTransObj Is Nothing) Then SqlCmd.Dispose()
+        If (SqlTransObj Is Nothing) Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
 
         LastExecutionResult = pExecResult
         Return pExecResult

@@ -81,11 +81,13 @@ Public Class Process_Plotting
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -140,11 +142,13 @@ Public Class Process_Plotting
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 

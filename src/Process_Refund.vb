@@ -81,11 +81,13 @@ Public Class Process_Refund
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -136,11 +138,13 @@ Public Class Process_Refund
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 

@@ -143,11 +143,13 @@ Public Class Process_Rekapitulasi
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -195,11 +197,13 @@ Public Class Process_Rekapitulasi
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -243,11 +247,13 @@ Public Class Process_Rekapitulasi
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -291,11 +297,13 @@ Public Class Process_Rekapitulasi
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -399,11 +407,13 @@ Public Class Process_Rekapitulasi
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -447,12 +457,14 @@ Public Class Process_Rekapitulasi
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -492,12 +504,14 @@ Public Class Process_Rekapitulasi
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -537,11 +551,13 @@ Public Class Process_Rekapitulasi
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -626,11 +642,13 @@ Public Class Process_Rekapitulasi
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -744,11 +762,13 @@ Public Class Process_Rekapitulasi
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 
@@ -788,11 +808,13 @@ Public Class Process_Rekapitulasi
 
             ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlComm.Connection.Close()
             SqlComm.Dispose()
         End If
 

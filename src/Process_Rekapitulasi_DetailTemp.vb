@@ -149,10 +149,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 				oExecResult.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -192,10 +194,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 				oExecResult.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -233,10 +237,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 				oExecResult.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -274,10 +280,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 				oExecResult.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -327,10 +335,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 			SqlDR = Nothing
 			oExecResult.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -366,10 +376,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 			SqlDR = Nothing
 			oExecResult.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -403,10 +415,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 			SqlDR = Nothing
 			oExecResult.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -440,10 +454,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 			SqlDR = Nothing
 			oExecResult.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -495,10 +511,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 			SqlDR = Nothing
 			oExecResult.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -554,10 +572,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 			SqlDR = Nothing
 			oExecResult.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult
@@ -591,10 +611,12 @@ Public Class Process_Rekapitulasi_DetailTemp
 			SqlDR = Nothing
 			oExecResult.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			SqlComm.Connection.Close()
 			SqlComm.Dispose()
 		End If
 		LastExecutionResult = oExecResult

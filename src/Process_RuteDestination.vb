@@ -118,11 +118,13 @@ Public Class Process_RuteDestination
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -165,11 +167,13 @@ Public Class Process_RuteDestination
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -208,11 +212,13 @@ Public Class Process_RuteDestination
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -251,11 +257,13 @@ Public Class Process_RuteDestination
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -338,10 +346,12 @@ Public Class Process_RuteDestination
             readerResult = Nothing
             execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -383,11 +393,13 @@ Public Class Process_RuteDestination
             readerResult = Nothing
             execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -422,11 +434,13 @@ Public Class Process_RuteDestination
             readerResult = Nothing
             execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -461,11 +475,13 @@ Public Class Process_RuteDestination
             readerResult = Nothing
             execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -522,11 +538,13 @@ Public Class Process_RuteDestination
             readerResult = Nothing
             execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -606,11 +624,13 @@ Public Class Process_RuteDestination
             pkKodeRuteDestinasi = UpdateRow.KodeRuteDestinasi
             execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult
@@ -645,11 +665,13 @@ Public Class Process_RuteDestination
             readerResult = Nothing
             execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
+            If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED
 
         End Try
         If SqlTransObj Is Nothing Then
+            cmdToExecute.Connection.Close()
             cmdToExecute.Dispose()
         End If
         LastExecutionResult = execResult

@@ -149,11 +149,12 @@ Public Function GetData() As ExecutionResult
         If Rows.Count = 0 Then Ret.Result = RESULTTYPE.EMPTY Else Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -197,11 +198,12 @@ Public Function GetDataByKey(ByVal pKodeService As String) As ExecutionResult
         If Rows.Count = 0 Then Ret.Result = RESULTTYPE.EMPTY Else Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -241,11 +243,12 @@ Public Function GetDataFilter(ByVal Filter As String) As ExecutionResult
         If Rows.Count = 0 Then Ret.Result = RESULTTYPE.EMPTY Else Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -286,11 +289,12 @@ Public Function GetDataFilterTopN(ByVal Filter As String, ByVal NumberOfRows As 
         If Rows.Count = 0 Then Ret.Result = RESULTTYPE.EMPTY Else Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -407,11 +411,12 @@ Public Function Insert(ByVal pKodeService As Object, ByVal pKodePerintahKerja As
         Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -456,11 +461,12 @@ Public Function DeleteByKey(ByVal pKodeService As String) As ExecutionResult
         Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -501,11 +507,12 @@ Public Function DeleteFilter(ByVal Filter As String) As ExecutionResult
         Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -546,11 +553,12 @@ Public Function Truncate() As ExecutionResult
         Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -621,11 +629,12 @@ Public Function BeginUpdate(ByVal pKodeService As String) As ExecutionResult
         Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -753,11 +762,12 @@ Try
     Ret.Result = RESULTTYPE.SUCCESS
 
 Catch Ex As Exception
+    If Dr IsNot Nothing Then Dr.Close()
     Ret.MessageException = Ex.Message
     Ret.Result = RESULTTYPE.FAILED
 End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function
@@ -798,11 +808,12 @@ Public Function UpdateFilter(ByVal Filter As String, ByVal SetValues As String) 
         Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
+        If Dr IsNot Nothing Then Dr.Close()
         Ret.MessageException = Ex.Message
         Ret.Result = RESULTTYPE.FAILED
     End Try
 
-    If SqlTransObj Is Nothing Then Cmd.Dispose()
+    If SqlTransObj Is Nothing Then Cmd.Connection.Close() : Cmd.Dispose()
     LastExecutionResult = Ret
     Return Ret
 End Function

@@ -134,11 +134,13 @@ Public Class Process_SuratJalan
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -196,11 +198,13 @@ Public Class Process_SuratJalan
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -250,11 +254,13 @@ Public Class Process_SuratJalan
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -303,11 +309,13 @@ Public Class Process_SuratJalan
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -411,11 +419,13 @@ Public Class Process_SuratJalan
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -470,11 +480,13 @@ Public Class Process_SuratJalan
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -520,11 +532,13 @@ Public Class Process_SuratJalan
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -570,11 +584,13 @@ Public Class Process_SuratJalan
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -648,11 +664,13 @@ Public Class Process_SuratJalan
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -767,11 +785,13 @@ Public Class Process_SuratJalan
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -818,11 +838,13 @@ Public Class Process_SuratJalan
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 

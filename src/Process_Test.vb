@@ -89,10 +89,12 @@ Public Class Process_Test
                 Rslt.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -135,10 +137,12 @@ Public Class Process_Test
                 Rslt.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -176,10 +180,12 @@ Public Class Process_Test
                 Rslt.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -218,10 +224,12 @@ Public Class Process_Test
                 Rslt.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -266,10 +274,12 @@ Public Class Process_Test
             Dr = Nothing
             Rslt.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -312,10 +322,12 @@ Public Class Process_Test
             Dr = Nothing
             Rslt.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -349,10 +361,12 @@ Public Class Process_Test
             Dr = Nothing
             Rslt.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -386,10 +400,12 @@ Public Class Process_Test
             Dr = Nothing
             Rslt.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -437,10 +453,12 @@ Public Class Process_Test
 
             Rslt.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt
@@ -493,11 +511,13 @@ Public Class Process_Test
 
             x.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             x.MessageException = ex.Message
             x.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = x
@@ -539,10 +559,12 @@ Public Class Process_Test
             Dr = Nothing
             Rslt.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = Rslt

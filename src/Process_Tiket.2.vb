@@ -41,11 +41,13 @@ Partial Public Class Process_Tiket
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqldatareader IsNot Nothing Then sqldatareader.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            sqlcmd.Connection.Close()
             sqlcmd.Dispose()
         End If
 
@@ -98,11 +100,13 @@ Partial Public Class Process_Tiket
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqldatareader IsNot Nothing Then sqldatareader.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            sqlcmd.Connection.Close()
             sqlcmd.Dispose()
         End If
 
@@ -156,11 +160,13 @@ Partial Public Class Process_Tiket
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqldatareader IsNot Nothing Then sqldatareader.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            sqlcmd.Connection.Close()
             sqlcmd.Dispose()
         End If
 
@@ -213,11 +219,13 @@ Partial Public Class Process_Tiket
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqldatareader IsNot Nothing Then sqldatareader.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            sqlcmd.Connection.Close()
             sqlcmd.Dispose()
         End If
 
@@ -263,11 +271,13 @@ Partial Public Class Process_Tiket
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqldatareader IsNot Nothing Then sqldatareader.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            sqlcmd.Connection.Close()
             sqlcmd.Dispose()
         End If
 
@@ -313,11 +323,13 @@ Partial Public Class Process_Tiket
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqldatareader IsNot Nothing Then sqldatareader.Close()
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            sqlcmd.Connection.Close()
             sqlcmd.Dispose()
         End If
 

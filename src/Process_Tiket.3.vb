@@ -194,14 +194,16 @@ Partial Public Class Process_Tiket
             ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If SqlDataReaderObj IsNot Nothing Then SqlDataReaderObj.Close()
             ' Only the message is kept; the exception's type and stack trace are not passed on.
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED
         End Try
 
-        ' Only the command created by this call is disposed. The transaction's command belongs to
-        ' SqlTransObj and is reused by later calls.
+        ' Only the command and connection created by this call are closed and disposed. The
+        ' transaction's command belongs to SqlTransObj and is reused by later calls.
         If SqlTransObj Is Nothing Then
+            SqlCommandObj.Connection.Close()
             SqlCommandObj.Dispose()
         End If
 

@@ -118,14 +118,16 @@ Partial Public Class Process_Tiket
             ' closed.
             LCalledResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             ' Only the message is kept; the exception type and stack trace are not stored.
             LCalledResult.MessageException = ex.Message
             LCalledResult.Result = RESULTTYPE.FAILED
         End Try
 
-        ' Only the command this call created is disposed. The shared command belongs to the
-        ' transaction and stays usable.
+        ' Only the command and connection this call created are closed and disposed. The shared
+        ' command belongs to the transaction and stays usable.
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         ' Kept on the instance as well as returned, so it reflects only the most recent call on
@@ -186,13 +188,15 @@ Partial Public Class Process_Tiket
 
             LCalledResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             LCalledResult.MessageException = ex.Message
             LCalledResult.Result = RESULTTYPE.FAILED
         End Try
 
-        ' Only a command created by this call is disposed. The transaction's command is left to
-        ' its owner.
+        ' Only a command and connection created by this call are closed and disposed. The
+        ' transaction's command is left to its owner.
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = LCalledResult

@@ -34,10 +34,12 @@ Partial Public Class Process_Tiket
 				hasil.Result = RESULTTYPE.SUCCESS
 				
 			Catch ex As Exception
+				If dataReader IsNot Nothing Then dataReader.Close()
 				hasil.MessageException = ex.Message
 				hasil.Result = RESULTTYPE.FAILED
 			End Try
 			If SqlTransObj  Is Nothing Then
+				cmd.Connection.Close()
 				cmd.Dispose()
 			End IF
 			LastExecutionResult = hasil
@@ -76,10 +78,12 @@ Partial Public Class Process_Tiket
 				hasil.Result = RESULTTYPE.SUCCESS
 				
 			Catch ex As Exception
+				If dataReader IsNot Nothing Then dataReader.Close()
 				hasil.MessageException = ex.Message
 				hasil.Result = RESULTTYPE.FAILED
 			End Try
 			If SqlTransObj  Is Nothing Then
+				cmd.Connection.Close()
 				cmd.Dispose()
 			End IF
 			LastExecutionResult = hasil
@@ -170,10 +174,12 @@ Partial Public Class Process_Tiket
 				dataReader =  Nothing
 				hasil.Result = RESULTTYPE.SUCCESS
 			Catch ex As Exception
+				If dataReader IsNot Nothing Then dataReader.Close()
 				hasil.MessageException = ex.Message
 				hasil.Result = RESULTTYPE.FAILED
 			End Try
 			If SqlTransObj Is Nothing Then
+				cmd.Connection.Close()
 				cmd.Dispose()
 			End If
 			LastExecutionResult = hasil

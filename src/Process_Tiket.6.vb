@@ -248,6 +248,7 @@ Partial Public Class Process_Tiket
                 Result.Result = RESULTTYPE.SUCCESS
 
             Catch ex As Exception
+                If SqlDR IsNot Nothing Then SqlDR.Close
                 '----- Terjadi error pada saat proses Update  -----
                 Result.MessageException = ex.Message
                 ' Errors from parameter setup or execution are not rethrown. Callers must check
@@ -257,8 +258,9 @@ Partial Public Class Process_Tiket
 
             '----- Dispose SqlCmd -----
             If SqlTransObj Is Nothing Then
-                ' Only the command created in this call is disposed. The shared command belongs to
-                ' SqlTransObj and stays in use for later statements.
+                ' Only the command and connection created in this call are closed and disposed. The
+                ' shared command belongs to SqlTransObj and stays in use for later statements.
+                SqlCmd.Connection.Close
                 SqlCmd.Dispose
             End If
 

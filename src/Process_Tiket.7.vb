@@ -125,11 +125,12 @@ Partial Public Class Process_Tiket
 
 				res.Result = RESULTTYPE.SUCCESS
 			Catch ex As Exception
+				If rd IsNot Nothing Then rd.Close()
 				res.MessageException = ex.Message
 				res.Result = RESULTTYPE.FAILED
 			End Try
 
-			If SqlTransObj Is Nothing Then cmd.Dispose()
+			If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
 			LastExecutionResult = res
 			Return res
@@ -180,11 +181,12 @@ Partial Public Class Process_Tiket
 
 				res.Result = RESULTTYPE.SUCCESS
 			Catch ex As Exception
+				If rd IsNot Nothing Then rd.Close()
 				res.MessageException = ex.Message
 				res.Result = RESULTTYPE.FAILED
 			End Try
 
-			If SqlTransObj Is Nothing Then cmd.Dispose()
+			If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 
 			LastExecutionResult = res
 			Return res

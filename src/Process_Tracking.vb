@@ -150,11 +150,13 @@ Public Class Process_Tracking
 				R.Result = RESULTTYPE.SUCCESS
 			End If		
 		Catch ex as Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
 			R.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 
@@ -200,11 +202,13 @@ Public Class Process_Tracking
 				R.Result = RESULTTYPE.SUCCESS
 			End If	
 		Catch ex as Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
 			R.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 
@@ -248,11 +252,13 @@ Public Class Process_Tracking
 				R.Result = RESULTTYPE.SUCCESS
 			End If	
 		Catch ex as Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
 			R.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 
@@ -296,11 +302,13 @@ Public Class Process_Tracking
 				R.Result = RESULTTYPE.SUCCESS
 			End If		
 		Catch ex as Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
 			R.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 
@@ -363,11 +371,13 @@ Public Class Process_Tracking
 		
             R.Result = RESULTTYPE.SUCCESS
         Catch ex as Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 		
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 
@@ -414,11 +424,13 @@ Public Class Process_Tracking
 		
             R.Result = RESULTTYPE.SUCCESS
         Catch ex as Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 		
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 
@@ -459,11 +471,13 @@ Public Class Process_Tracking
 
             R.Result = RESULTTYPE.SUCCESS
         Catch ex as Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 
@@ -504,11 +518,13 @@ Public Class Process_Tracking
 
             R.Result = RESULTTYPE.SUCCESS
         Catch ex as Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 
@@ -591,11 +607,13 @@ Public Class Process_Tracking
 			R.Result = RESULTTYPE.SUCCESS
 			
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 	
@@ -663,11 +681,13 @@ Public Class Process_Tracking
 			R.Result = RESULTTYPE.SUCCESS
 					
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 	
@@ -707,11 +727,13 @@ Public Class Process_Tracking
 			
 			R.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
 		End Try
 
 		If SqlTransObj Is Nothing Then
+      		SqlCmd.Connection.Close()
       		SqlCmd.Dispose()
     	End If
 

@@ -124,12 +124,14 @@ Public Class Process_VirtualAccount
                 output.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -190,12 +192,14 @@ Public Class Process_VirtualAccount
                 output.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -241,12 +245,14 @@ Public Class Process_VirtualAccount
                 output.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -291,12 +297,14 @@ Public Class Process_VirtualAccount
                 output.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -366,12 +374,14 @@ Public Class Process_VirtualAccount
             dr = Nothing
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -443,12 +453,14 @@ Public Class Process_VirtualAccount
             dr = Nothing
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -503,12 +515,14 @@ Public Class Process_VirtualAccount
             dr = Nothing
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -549,12 +563,14 @@ Public Class Process_VirtualAccount
             dr = Nothing
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -595,12 +611,14 @@ Public Class Process_VirtualAccount
             dr = Nothing
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -666,12 +684,14 @@ Public Class Process_VirtualAccount
             dr = Nothing
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -768,12 +788,14 @@ Public Class Process_VirtualAccount
             pkVAStatus = UpdateRow.VAStatus
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -870,12 +892,14 @@ Public Class Process_VirtualAccount
             pkVAStatus = UpdateRow.VAStatus
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output
@@ -916,12 +940,14 @@ Public Class Process_VirtualAccount
             dr = Nothing
             output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED
 
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
         LastExecutionResult = output

@@ -124,11 +124,13 @@ Public Class Process_WorkOrder
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -174,11 +176,13 @@ Public Class Process_WorkOrder
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -220,11 +224,13 @@ Public Class Process_WorkOrder
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -266,11 +272,13 @@ Public Class Process_WorkOrder
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -384,11 +392,13 @@ Public Class Process_WorkOrder
             SqlDr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -430,11 +440,13 @@ Public Class Process_WorkOrder
             SqlDr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -472,11 +484,13 @@ Public Class Process_WorkOrder
             SqlDr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -514,11 +528,13 @@ Public Class Process_WorkOrder
             SqlDr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -582,11 +598,13 @@ Public Class Process_WorkOrder
             SqlDr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -706,11 +724,13 @@ Public Class Process_WorkOrder
             pkKodePerintahKerja = UpdateRow.KodePerintahKerja
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R
@@ -748,11 +768,13 @@ Public Class Process_WorkOrder
             SqlDr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If
         LastExecutionResult = R

@@ -109,10 +109,12 @@ Public Class Security_AbsensiDriver
             R.Result = RESULTTYPE.SUCCESS
          End If
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -154,10 +156,12 @@ Public Class Security_AbsensiDriver
             R.Result = RESULTTYPE.SUCCESS
          End If
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -195,10 +199,12 @@ Public Class Security_AbsensiDriver
             R.Result = RESULTTYPE.SUCCESS
          End If
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -236,10 +242,12 @@ Public Class Security_AbsensiDriver
             R.Result = RESULTTYPE.SUCCESS
          End If
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -309,10 +317,12 @@ Public Class Security_AbsensiDriver
          Dr = Nothing
          R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -350,10 +360,12 @@ Public Class Security_AbsensiDriver
          Dr = Nothing
          R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -387,10 +399,12 @@ Public Class Security_AbsensiDriver
          Dr = Nothing
          R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -424,10 +438,12 @@ Public Class Security_AbsensiDriver
          Dr = Nothing
          R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -477,10 +493,12 @@ Public Class Security_AbsensiDriver
          Dr = Nothing
          R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -559,10 +577,12 @@ Public Class Security_AbsensiDriver
          pkKodeAbsen = UpdateRow.KodeAbsen
          R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R
@@ -596,10 +616,12 @@ Public Class Security_AbsensiDriver
          Dr = Nothing
          R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
+         If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED
       End Try
       If SqlTransObj Is Nothing Then
+         Cmd.Connection.Close()
          Cmd.Dispose()
       End If
       LastExecutionResult = R

@@ -111,12 +111,14 @@ Public Class Security_Api_Commercial_Request
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -168,12 +170,14 @@ Public Class Security_Api_Commercial_Request
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -224,12 +228,14 @@ Public Class Security_Api_Commercial_Request
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -282,12 +288,14 @@ Public Class Security_Api_Commercial_Request
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -341,12 +349,14 @@ Public Class Security_Api_Commercial_Request
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -393,12 +403,14 @@ Public Class Security_Api_Commercial_Request
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -444,12 +456,14 @@ Public Class Security_Api_Commercial_Request
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -494,12 +508,14 @@ Public Class Security_Api_Commercial_Request
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -560,6 +576,7 @@ Public Class Security_Api_Commercial_Request
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
@@ -567,6 +584,7 @@ Public Class Security_Api_Commercial_Request
 
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
 
@@ -626,12 +644,14 @@ Public Class Security_Api_Commercial_Request
                 Dr.Close() : Dr = Nothing
                 Result.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
+                If Dr IsNot Nothing Then Dr.Close()
                 '--- TERJADI ERROR SAAT EXECUTE QUERY
                 Result.MessageException = ex.Message
                 Result.Result = RESULTTYPE.FAILED
             End Try
             If SqlTransObj Is Nothing Then
                 '--- DISPOSE SqlCommand
+                SqlCmd.Connection.Close()
                 SqlCmd.Dispose() : SqlCmd = Nothing
             End If
             '--- KEMBALIKAN STATUS SUKSES / GAGAL
@@ -681,12 +701,14 @@ Public Class Security_Api_Commercial_Request
             Dr.Close() : Dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
             '--- DISPOSE SqlCommand
+            SqlCmd.Connection.Close()
             SqlCmd.Dispose() : SqlCmd = Nothing
         End If
         '--- KEMBALIKAN STATUS SUKSES / GAGAL

@@ -83,11 +83,13 @@ Public Class Security_AppConfig
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 

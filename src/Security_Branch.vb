@@ -99,10 +99,12 @@ Public Class Security_Branch
                 lRet.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -143,10 +145,12 @@ Public Class Security_Branch
                 lRet.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -185,10 +189,12 @@ Public Class Security_Branch
                 lRet.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -226,10 +232,12 @@ Public Class Security_Branch
                 lRet.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -291,10 +299,12 @@ Public Class Security_Branch
             sqlDr.Close() : sqlDr = Nothing
             lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -330,10 +340,12 @@ Public Class Security_Branch
             sqlDr.Close() : sqlDr = Nothing
             lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -367,10 +379,12 @@ Public Class Security_Branch
             sqlDr.Close() : sqlDr = Nothing
             lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -405,10 +419,12 @@ Public Class Security_Branch
             sqlDr.Close() : sqlDr = Nothing
             lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -463,10 +479,12 @@ Public Class Security_Branch
             sqlDr.Close() : sqlDr = Nothing
             lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -536,10 +554,12 @@ Public Class Security_Branch
             pkBranchCode = UpdateRow.BranchCode
             lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet
@@ -572,10 +592,12 @@ Public Class Security_Branch
             sqlDr.Close() : sqlDr = Nothing
             lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            sqlCmd.Connection.Close()
             sqlCmd.Dispose()
         End If
         LastExecutionResult = lRet

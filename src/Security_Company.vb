@@ -126,10 +126,12 @@ Public Class Security_Company
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -176,10 +178,12 @@ Public Class Security_Company
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -221,10 +225,12 @@ Public Class Security_Company
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -266,10 +272,12 @@ Public Class Security_Company
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -361,10 +369,12 @@ Public Class Security_Company
 			Result.Result = RESULTTYPE.SUCCESS
 
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -407,10 +417,12 @@ Public Class Security_Company
 			myDataReader = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -449,10 +461,12 @@ Public Class Security_Company
 			myDataReader = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -491,10 +505,12 @@ Public Class Security_Company
 			myDataReader = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -556,10 +572,12 @@ Public Class Security_Company
 			Result.Result = RESULTTYPE.SUCCESS
 
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -661,10 +679,12 @@ Public Class Security_Company
 			Result.Result = RESULTTYPE.SUCCESS
 
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 
@@ -703,10 +723,12 @@ Public Class Security_Company
 			myDataReader = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If myDataReader IsNot Nothing Then myDataReader.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			myCommand.Connection.Close()
 			myCommand.Dispose()
 		End If
 

@@ -109,10 +109,12 @@ Public Class Security_Functions
 				x.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -159,10 +161,12 @@ Public Class Security_Functions
 				x.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -207,10 +211,12 @@ Public Class Security_Functions
 				x.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -255,10 +261,12 @@ Public Class Security_Functions
 				x.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -315,10 +323,12 @@ Public Class Security_Functions
 			Dr = Nothing
 			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -361,10 +371,12 @@ Public Class Security_Functions
 			Dr = Nothing
 			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -405,10 +417,12 @@ Public Class Security_Functions
 			Dr = Nothing
 			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -449,10 +463,12 @@ Public Class Security_Functions
 			Dr = Nothing
 			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -509,10 +525,12 @@ Public Class Security_Functions
 			Dr = Nothing
 			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -576,10 +594,12 @@ Public Class Security_Functions
 			pkFunctionId = UpdateRow.FunctionId
 			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x
@@ -620,10 +640,12 @@ Public Class Security_Functions
 			Dr = Nothing
 			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message
 			x.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = x

@@ -158,6 +158,7 @@ Public Class Security_Logs
             End If
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -166,6 +167,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -231,6 +233,7 @@ Public Class Security_Logs
             End If
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -239,6 +242,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -300,6 +304,7 @@ Public Class Security_Logs
             End If
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -308,6 +313,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -369,6 +375,7 @@ Public Class Security_Logs
             End If
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -377,6 +384,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -448,6 +456,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -456,6 +465,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -527,6 +537,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -535,6 +546,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -594,6 +606,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -602,6 +615,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -657,6 +671,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -665,6 +680,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -720,6 +736,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -728,6 +745,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -799,6 +817,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -807,6 +826,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -894,6 +914,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -902,6 +923,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -989,6 +1011,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -997,6 +1020,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 
@@ -1052,6 +1076,7 @@ Public Class Security_Logs
             lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If lDr IsNot Nothing Then lDr.Close()
 
             lEr.MessageException = ex.Message
             lEr.Result = RESULTTYPE.FAILED
@@ -1060,6 +1085,7 @@ Public Class Security_Logs
 
         '-- Close connection
         If SqlTransObj Is Nothing Then
+            lSqlComm.Connection.Close()
             lSqlComm.Dispose()
         End If
 

@@ -86,10 +86,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			If Rows.Count = 0 Then r.Result = RESULTTYPE.EMPTY Else r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -127,10 +128,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			If Rows.Count = 0 Then r.Result = RESULTTYPE.EMPTY Else r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -164,10 +166,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			If Rows.Count = 0 Then r.Result = RESULTTYPE.EMPTY Else r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -201,10 +204,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			If Rows.Count = 0 Then r.Result = RESULTTYPE.EMPTY Else r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -258,10 +262,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -299,10 +304,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -336,10 +342,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -373,10 +380,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -426,10 +434,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -491,10 +500,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function
@@ -528,10 +538,11 @@ Public Class Security_MobileLogin
 			Dr.Close() : Dr = Nothing
 			r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
+			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED
 		End Try
-		If SqlTransObj Is Nothing Then cmd.Dispose()
+		If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
 		LastExecutionResult = r
 		Return r
 	End Function

@@ -115,11 +115,13 @@ Public Class Security_MobileUser
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -170,11 +172,13 @@ Public Class Security_MobileUser
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -219,11 +223,13 @@ Public Class Security_MobileUser
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -267,11 +273,13 @@ Public Class Security_MobileUser
                 Result.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -345,11 +353,13 @@ Public Class Security_MobileUser
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -396,11 +406,13 @@ Public Class Security_MobileUser
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -440,11 +452,13 @@ Public Class Security_MobileUser
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -484,11 +498,13 @@ Public Class Security_MobileUser
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -547,11 +563,13 @@ Public Class Security_MobileUser
             dr = Nothing
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -653,11 +671,13 @@ Public Class Security_MobileUser
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 
@@ -696,11 +716,13 @@ Public Class Security_MobileUser
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            cmd.Connection.Close()
             cmd.Dispose()
         End If
 

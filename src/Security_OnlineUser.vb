@@ -200,10 +200,12 @@ Public Class Security_OnlineUser
                 Res.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -247,10 +249,12 @@ Public Class Security_OnlineUser
                 Res.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -291,10 +295,12 @@ Public Class Security_OnlineUser
                 Res.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -335,10 +341,12 @@ Public Class Security_OnlineUser
                 Res.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -449,10 +457,12 @@ Public Class Security_OnlineUser
             Dr = Nothing
             Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -494,10 +504,12 @@ Public Class Security_OnlineUser
             Dr = Nothing
             Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -536,10 +548,12 @@ Public Class Security_OnlineUser
             Dr = Nothing
             Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -576,10 +590,12 @@ Public Class Security_OnlineUser
             Dr = Nothing
             Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -643,10 +659,12 @@ Public Class Security_OnlineUser
             Dr = Nothing
             Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -761,10 +779,12 @@ Public Class Security_OnlineUser
             pkUserId = UpdateRow.UserId
             Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res
@@ -801,10 +821,12 @@ Public Class Security_OnlineUser
             Dr = Nothing
             Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Res

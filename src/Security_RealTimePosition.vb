@@ -104,10 +104,11 @@ Public Class Security_RealTimePosition
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -146,10 +147,11 @@ Public Class Security_RealTimePosition
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -185,10 +187,11 @@ Public Class Security_RealTimePosition
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -224,10 +227,11 @@ Public Class Security_RealTimePosition
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -269,10 +273,11 @@ Public Class Security_RealTimePosition
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -306,10 +311,11 @@ Public Class Security_RealTimePosition
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -341,10 +347,11 @@ Public Class Security_RealTimePosition
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -376,10 +383,11 @@ Public Class Security_RealTimePosition
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -422,10 +430,11 @@ Public Class Security_RealTimePosition
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -473,10 +482,11 @@ Public Class Security_RealTimePosition
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function
@@ -508,10 +518,11 @@ Public Class Security_RealTimePosition
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then SqlCmd.Dispose()
+        If SqlTransObj Is Nothing Then SqlCmd.Connection.Close() : SqlCmd.Dispose()
         LastExecutionResult = R
         Return R
     End Function

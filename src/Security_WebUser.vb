@@ -86,11 +86,13 @@ Public Class Security_WebUser
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -145,11 +147,13 @@ Public Class Security_WebUser
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -204,11 +208,13 @@ Public Class Security_WebUser
             End If
 
         Catch ex As Exception
+            If Reader IsNot Nothing Then Reader.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If (SqlTransObj Is Nothing) Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 

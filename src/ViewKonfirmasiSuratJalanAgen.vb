@@ -212,11 +212,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -265,11 +267,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -318,11 +322,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -371,11 +377,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -491,11 +499,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
 
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -543,11 +553,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -595,11 +607,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -648,11 +662,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
 
@@ -725,11 +741,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -839,11 +857,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result
@@ -888,11 +908,13 @@ Public Class ViewKonfirmasiSuratJalanAgen
             Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Result

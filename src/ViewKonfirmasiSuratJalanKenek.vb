@@ -123,10 +123,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
                 Ret.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -165,10 +167,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
                 Ret.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -207,10 +211,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
                 Ret.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -249,10 +255,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
                 Ret.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -348,10 +356,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
             Dr = Nothing
             Ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -387,10 +397,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
             Dr = Nothing
             Ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -425,10 +437,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
             Dr = Nothing
             Ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -463,10 +477,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
             Dr = Nothing
             Ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -522,10 +538,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
             Dr = Nothing
             Ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -621,10 +639,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
             Dr = Nothing
             Ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret
@@ -659,10 +679,12 @@ Public Class ViewKonfirmasiSuratJalanKenek
             Dr = Nothing
             Ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Dbcmd.Connection.Close()
             Dbcmd.Dispose()
         End If
         LastExecutionResult = Ret

@@ -196,10 +196,11 @@ Public Class ViewPengirimanPaketHariIni
                 ret.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -235,10 +236,11 @@ Public Class ViewPengirimanPaketHariIni
                 ret.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -274,10 +276,11 @@ Public Class ViewPengirimanPaketHariIni
                 ret.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -313,10 +316,11 @@ Public Class ViewPengirimanPaketHariIni
                 ret.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -440,10 +444,11 @@ Public Class ViewPengirimanPaketHariIni
             Dr = Nothing
             ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -475,10 +480,11 @@ Public Class ViewPengirimanPaketHariIni
             Dr = Nothing
             ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -510,10 +516,11 @@ Public Class ViewPengirimanPaketHariIni
             Dr = Nothing
             ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -545,10 +552,11 @@ Public Class ViewPengirimanPaketHariIni
             Dr = Nothing
             ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -623,10 +631,11 @@ Public Class ViewPengirimanPaketHariIni
             Dr = Nothing
             ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -751,10 +760,11 @@ Public Class ViewPengirimanPaketHariIni
             Dr = Nothing
             ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function
@@ -786,10 +796,11 @@ Public Class ViewPengirimanPaketHariIni
             Dr = Nothing
             ret.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED
         End Try
-        If SqlTransObj Is Nothing Then cmd.Dispose()
+        If SqlTransObj Is Nothing Then cmd.Connection.Close() : cmd.Dispose()
         LastExecutionResult = ret
         Return ret
     End Function

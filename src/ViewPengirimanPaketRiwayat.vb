@@ -141,10 +141,12 @@ Public Class ViewPengirimanPaketRiwayat
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -183,10 +185,12 @@ Public Class ViewPengirimanPaketRiwayat
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -225,10 +229,12 @@ Public Class ViewPengirimanPaketRiwayat
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -267,10 +273,12 @@ Public Class ViewPengirimanPaketRiwayat
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -401,10 +409,12 @@ Public Class ViewPengirimanPaketRiwayat
 			dr.Close() : dr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -443,10 +453,12 @@ Public Class ViewPengirimanPaketRiwayat
 			dr.Close() : dr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -481,10 +493,12 @@ Public Class ViewPengirimanPaketRiwayat
 			dr.Close() : dr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -519,10 +533,12 @@ Public Class ViewPengirimanPaketRiwayat
 			dr.Close() : dr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -586,10 +602,12 @@ Public Class ViewPengirimanPaketRiwayat
 			dr.Close() : dr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -717,10 +735,12 @@ Public Class ViewPengirimanPaketRiwayat
 			dr.Close() : dr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result
@@ -755,10 +775,12 @@ Public Class ViewPengirimanPaketRiwayat
 			dr.Close() : dr = Nothing
 			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If dr IsNot Nothing Then dr.Close()
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			cmd.Connection.Close()
 			cmd.Dispose()
 		End If
 		LastExecutionResult = Result

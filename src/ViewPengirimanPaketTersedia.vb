@@ -82,10 +82,12 @@ Public Class ViewPengirimanPaketTersedia
                 Er.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -123,10 +125,12 @@ Public Class ViewPengirimanPaketTersedia
                 Er.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -164,10 +168,12 @@ Public Class ViewPengirimanPaketTersedia
                 Er.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -205,10 +211,12 @@ Public Class ViewPengirimanPaketTersedia
                 Er.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -351,10 +359,12 @@ Public Class ViewPengirimanPaketTersedia
             Dr.Close() : Dr = Nothing
             Er.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -388,10 +398,12 @@ Public Class ViewPengirimanPaketTersedia
             Dr.Close() : Dr = Nothing
             Er.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -425,10 +437,12 @@ Public Class ViewPengirimanPaketTersedia
             Dr.Close() : Dr = Nothing
             Er.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -462,10 +476,12 @@ Public Class ViewPengirimanPaketTersedia
             Dr.Close() : Dr = Nothing
             Er.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -540,10 +556,12 @@ Public Class ViewPengirimanPaketTersedia
             Dr.Close() : Dr = Nothing
             Er.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -665,10 +683,12 @@ Public Class ViewPengirimanPaketTersedia
             Dr.Close() : Dr = Nothing
             Er.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er
@@ -702,10 +722,12 @@ Public Class ViewPengirimanPaketTersedia
             Dr.Close() : Dr = Nothing
             Er.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED
         End Try
         If SqlTransObj Is Nothing Then
+            Cmd.Connection.Close()
             Cmd.Dispose()
         End If
         LastExecutionResult = Er

@@ -190,10 +190,12 @@ Public Class ViewPerjalanan
 				ER.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -233,10 +235,12 @@ Public Class ViewPerjalanan
 				ER.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -276,10 +280,12 @@ Public Class ViewPerjalanan
 				ER.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -319,10 +325,12 @@ Public Class ViewPerjalanan
 				ER.Result = RESULTTYPE.SUCCESS
 			End If
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -480,10 +488,12 @@ Public Class ViewPerjalanan
 			DR = Nothing
 			ER.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -521,10 +531,12 @@ Public Class ViewPerjalanan
 			DR = Nothing
 			ER.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -559,10 +571,12 @@ Public Class ViewPerjalanan
 			DR = Nothing
 			ER.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -597,10 +611,12 @@ Public Class ViewPerjalanan
 			DR = Nothing
 			ER.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -678,10 +694,12 @@ Public Class ViewPerjalanan
 			DR = Nothing
 			ER.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -837,10 +855,12 @@ Public Class ViewPerjalanan
 			DR = Nothing
 			ER.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER
@@ -875,10 +895,12 @@ Public Class ViewPerjalanan
 			DR = Nothing
 			ER.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
+			If DR IsNot Nothing Then DR.Close
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED
 		End Try
 		If SqlTransObj Is Nothing Then
+			Cmd.Connection.Close
 			Cmd.Dispose
 		End If
 		LastExecutionResult = ER

@@ -196,11 +196,13 @@ Public Class ViewTrackingPengirimanPaket
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -242,11 +244,13 @@ Public Class ViewTrackingPengirimanPaket
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -288,11 +292,13 @@ Public Class ViewTrackingPengirimanPaket
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -334,11 +340,13 @@ Public Class ViewTrackingPengirimanPaket
         Result.Result = RESULTTYPE.SUCCESS
       End If
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -584,11 +592,13 @@ Public Class ViewTrackingPengirimanPaket
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -626,11 +636,13 @@ Public Class ViewTrackingPengirimanPaket
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -668,11 +680,13 @@ Public Class ViewTrackingPengirimanPaket
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -710,11 +724,13 @@ Public Class ViewTrackingPengirimanPaket
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -866,11 +882,13 @@ Public Class ViewTrackingPengirimanPaket
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -1117,11 +1135,13 @@ Public Class ViewTrackingPengirimanPaket
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 
@@ -1159,11 +1179,13 @@ Public Class ViewTrackingPengirimanPaket
       Dr = Nothing
       Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
+      If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED
     End Try
 
     If SqlTransObj Is Nothing Then
+      Cmd.Connection.Close()
       Cmd.Dispose()
     End If
 

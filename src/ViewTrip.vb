@@ -159,11 +159,13 @@ Public Class ViewTrip
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -216,11 +218,13 @@ Public Class ViewTrip
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -273,11 +277,13 @@ Public Class ViewTrip
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -330,11 +336,13 @@ Public Class ViewTrip
             End If
 
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -509,11 +517,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -685,11 +695,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -740,11 +752,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -792,11 +806,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -846,11 +862,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -943,11 +961,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -1119,11 +1139,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -1296,11 +1318,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 
@@ -1350,11 +1374,13 @@ Public Class ViewTrip
 
             Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED
         End Try
 
         If SqlTransObj Is Nothing Then
+            oCmd.Connection.Close()
             oCmd.Dispose()
         End If
 

@@ -247,10 +247,12 @@ Public Class View_Jadwal
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -299,10 +301,12 @@ Public Class View_Jadwal
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -345,10 +349,12 @@ Public Class View_Jadwal
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -397,10 +403,12 @@ Public Class View_Jadwal
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -443,10 +451,12 @@ Public Class View_Jadwal
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -489,10 +499,12 @@ Public Class View_Jadwal
                 R.Result = RESULTTYPE.SUCCESS
             End If
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -652,10 +664,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -815,10 +829,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -857,10 +873,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -899,10 +917,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -941,10 +961,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -1023,10 +1045,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -1166,10 +1190,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -1309,10 +1335,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
@@ -1351,10 +1379,12 @@ Public Class View_Jadwal
             Dr = Nothing
             R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
+            If Dr IsNot Nothing Then Dr.Close
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
         End Try
         If (SqlTransObj Is Nothing) Then
+            Cm.Connection.Close
             Cm.Dispose
         End If
         LastExecutionResult = R
