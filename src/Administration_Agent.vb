@@ -928,6 +928,8 @@ Public Class Administration_Agent
             End If
 
             Rows.Clear()
+            UpdateRow = New RensaTix.Administration_AgentRow
+            Result.Result = RESULTTYPE.EMPTY
 
             While (Reader.Read)
 
@@ -959,13 +961,12 @@ Public Class Administration_Agent
                 UpdateRow.OtherFee = If((Reader.IsDBNull(25)), Nothing, New Decimal?(CDec(CDbl(Reader(25)))))
                 UpdateRow.FoodFee = If((Reader.IsDBNull(26)), Nothing, Reader(26))
                 UpdateRow.AgentFee = If((Reader.IsDBNull(27)), Nothing, New Decimal?(CDec(CDbl(Reader(27)))))
+                Result.Result = RESULTTYPE.SUCCESS
 
             End While
 
             Reader.Close()
             Reader = Nothing
-
-            Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
             If (Reader IsNot Nothing) Then Reader.Close()

@@ -610,6 +610,8 @@ Public Class Administration_AgentFee
 			End If
 
 			Rows.Clear()
+			UpdateRow = New Administration_AgentFeeRow
+			Result.Result = RESULTTYPE.EMPTY
 			Do While SqlDr.Read()
 				UpdateRow.KodeAgen = CType(SqlDr(0), String)
 				UpdateRow.TipeBusHelper = CType(SqlDr(1), String)
@@ -624,9 +626,9 @@ Public Class Administration_AgentFee
 				Else
 					UpdateRow.Sales = CType(SqlDr(4), System.Double)
 				End If
+				Result.Result = RESULTTYPE.SUCCESS
 			Loop
 			SqlDr.Close() : SqlDr = Nothing
-			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
 			If SqlDr IsNot Nothing Then SqlDr.Close()
 			Result.MessageException = ex.Message

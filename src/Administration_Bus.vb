@@ -1209,6 +1209,8 @@ Public Class Administration_Bus
                 Dr = SqlTransObj.SqlCmd.ExecuteReader
             End If
             Rows.Clear()
+            UpdateRow = New Administration_BusRow
+            ExecResult.Result = RESULTTYPE.EMPTY
             While Dr.Read
                 UpdateRow.KodeBus = Dr(0)
                 UpdateRow.KodeTipeBus = IIf(Dr.IsDBNull(1), Nothing, Dr(1))
@@ -1231,10 +1233,10 @@ Public Class Administration_Bus
                 UpdateRow.SkemaBiayaPerjalanan = IIf(Dr.IsDBNull(18), Nothing, Dr(18))
                 If Dr.IsDBNull(19) Then UpdateRow.PPDitambah = 0 Else UpdateRow.PPDitambah = Dr(19)
                 UpdateRow.TipeBus = IIf(Dr.IsDBNull(20), Nothing, Dr(20))
+                ExecResult.Result = RESULTTYPE.SUCCESS
             End While
             Dr.Close()
             Dr = Nothing
-            ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message

@@ -511,6 +511,8 @@ Public Class Administration_Customer
             End If
 
             Rows.Clear()
+            UpdateRow = New Administration_CustomerRow
+            Result.Result = RESULTTYPE.EMPTY
             While dr.Read
                 UpdateRow.NoKTP = IIf(dr.IsDBNull(0), Nothing, dr(0))
                 UpdateRow.NamaPenumpang = IIf(dr.IsDBNull(1), Nothing, dr(1))
@@ -519,12 +521,12 @@ Public Class Administration_Customer
                 UpdateRow.CO = dr(4)
                 UpdateRow.MB = IIf(dr.IsDBNull(5), Nothing, dr(5))
                 UpdateRow.MO = IIf(dr.IsDBNull(6), Nothing, dr(6))
+                Result.Result = RESULTTYPE.SUCCESS
             End While
 
             dr.Close()
             dr = Nothing
 
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message

@@ -710,6 +710,8 @@ Public Class Administration_CustomerB2B
                    Dr = SqlTransObj.SqlCmd.ExecuteReader
               End If
               Rows.Clear()
+              UpdateRow = New Administration_CustomerB2BRow
+              rExecResult.Result = RESULTTYPE.EMPTY
               While Dr.Read
                    UpdateRow.KodeCustomer = CType(Dr(0), String)
                    UpdateRow.Nama = IIf(Dr.IsDBNull(1), Nothing, Dr(1))
@@ -724,11 +726,11 @@ Public Class Administration_CustomerB2B
                    UpdateRow.CO = IIf(Dr.IsDBNull(10), Nothing, Dr(10))
                    UpdateRow.MB = IIf(Dr.IsDBNull(11), Nothing, Dr(11))
                    UpdateRow.MO = IIf(Dr.IsDBNull(12), Nothing, Dr(12))
+                   rExecResult.Result = RESULTTYPE.SUCCESS
               End While
               Dr.Close()
               Dr = Nothing
 
-              rExecResult.Result = RESULTTYPE.SUCCESS
          Catch ex As Exception
               If Dr IsNot Nothing Then Dr.Close()
               rExecResult.MessageException = ex.Message()

@@ -558,6 +558,8 @@ Public Class Administration_DiskonSpesial
                 SqlDr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Administration_DiskonSpesialRow
+            Res.Result = RESULTTYPE.EMPTY
             While (SqlDr.Read())
                 If SqlDr.IsDBNull(0) Then
                     UpdateRow.Id = 0
@@ -576,10 +578,10 @@ Public Class Administration_DiskonSpesial
                 UpdateRow.CO = IIf(SqlDr.IsDBNull(6), Nothing, SqlDr(6))
                 UpdateRow.MB = IIf(SqlDr.IsDBNull(7), Nothing, SqlDr(7))
                 UpdateRow.MO = IIf(SqlDr.IsDBNull(8), Nothing, SqlDr(8))
+                Res.Result = RESULTTYPE.SUCCESS
             End While
             SqlDr.Close()
             SqlDr = Nothing
-            Res.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
             If SqlDr IsNot Nothing Then SqlDr.Close()

@@ -645,6 +645,8 @@ Public Class Administration_Employee
             End If
 
             Rows.Clear()
+            UpdateRow = New Administration_EmployeeRow()
+            Res.Result = RESULTTYPE.EMPTY
            While SqlDr.Read()
 			    UpdateRow.KodeKaryawan = SqlDr(0)
 				UpdateRow.TipeKaryawan = IIf(SqlDr.IsDBNull(1), Nothing, SqlDr(1))
@@ -665,11 +667,11 @@ Public Class Administration_Employee
 				UpdateRow.MB = IIf(SqlDr.IsDBNull(16), Nothing, SqlDr(16))
 				UpdateRow.MO = IIf(SqlDr.IsDBNull(17), Nothing, SqlDr(17))
 				UpdateRow.KodeLokasi = IIf(SqlDr.IsDBNull(18), Nothing, SqlDr(18))
+				Res.Result = RESULTTYPE.SUCCESS
             End While
             
             SqlDr.Close()
             SqlDr = Nothing
-           Res.Result = RESULTTYPE.SUCCESS
            
        Catch ex As Exception
            If SqlDr IsNot Nothing Then SqlDr.Close()

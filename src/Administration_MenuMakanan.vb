@@ -465,6 +465,8 @@ ByVal pMO As Object) As ExecutionResult
 
             End If
             Rows.Clear()
+            UpdateRow = New Administration_MenuMakananRow
+            Result.Result = RESULTTYPE.EMPTY
             While SqlDR.Read
                 If SqlDR.IsDBNull(0) Then UpdateRow.KodeMenuId = 0 Else UpdateRow.KodeMenuId = SqlDR(0)
                 UpdateRow.KodeRestoran = IIf(SqlDR.IsDBNull(1), Nothing, SqlDR(1))
@@ -476,10 +478,10 @@ ByVal pMO As Object) As ExecutionResult
                 UpdateRow.CO = SqlDR(7)
                 UpdateRow.MB = IIf(SqlDR.IsDBNull(8), Nothing, SqlDR(8))
                 UpdateRow.MO = IIf(SqlDR.IsDBNull(9), Nothing, SqlDR(9))
+                Result.Result = RESULTTYPE.SUCCESS
             End While
             SqlDR.Close()
             SqlDR = Nothing
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED

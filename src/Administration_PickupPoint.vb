@@ -772,6 +772,8 @@ Public Class Administration_PickupPoint
             End If
 
             Rows.Clear()
+            UpdateRow = New Administration_PickupPointRow
+            ExecResult.Result = RESULTTYPE.EMPTY
             While SqlDtr.Read()
                 UpdateRow.KodePickup = SqlDtr(0)
                 UpdateRow.PickupPoint = SqlDtr(1)
@@ -793,10 +795,10 @@ Public Class Administration_PickupPoint
                     UpdateRow.TargetOccRate = CDbl(SqlDtr(10))
                 End If
                 UpdateRow.HandlerFee = IIf(SqlDtr.IsDBNull(11), Nothing, SqlDtr(11))
+                ExecResult.Result = RESULTTYPE.SUCCESS
             End While
             SqlDtr.Close()
             SqlDtr = Nothing
-            ExecResult.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
             If SqlDtr IsNot Nothing Then SqlDtr.Close()

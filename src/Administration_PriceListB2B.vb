@@ -569,6 +569,8 @@ Public Class Administration_PriceListB2B
             End If
 
             Rows.Clear()
+            UpdateRow = New Administration_PriceListB2BRow
+            ExecResult.Result = RESULTTYPE.EMPTY
 
             While SqlRead.Read()
                 If SqlRead.IsDBNull(0) Then
@@ -594,12 +596,12 @@ Public Class Administration_PriceListB2B
                 UpdateRow.CO = IIf(SqlRead.IsDBNull(8), Nothing, SqlRead(8))
                 UpdateRow.MB = IIf(SqlRead.IsDBNull(9), Nothing, SqlRead(9))
                 UpdateRow.MO = IIf(SqlRead.IsDBNull(10), Nothing, SqlRead(10))
+                ExecResult.Result = RESULTTYPE.SUCCESS
             End While
 
             SqlRead.Close()
             SqlRead = Nothing
 
-            ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If SqlRead IsNot Nothing Then SqlRead.Close()
             ExecResult.MessageException = ex.Message

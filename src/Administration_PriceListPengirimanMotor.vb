@@ -551,6 +551,8 @@ Public Class Administration_PriceListPengirimanMotor
 			End If
 
 			Rows.Clear()
+			UpdateRow = New Administration_PriceListPengirimanMotorRow
+			oReturn.Result = RESULTTYPE.EMPTY
 			While oSqlDataReader.Read
 				If oSqlDataReader.IsDBNull(0) Then
 					UpdateRow.Id = 0
@@ -570,10 +572,10 @@ Public Class Administration_PriceListPengirimanMotor
 				UpdateRow.CO = IIf(oSqlDataReader.IsDBNull(7), Nothing, oSqlDataReader(7))
 				UpdateRow.MB = IIf(oSqlDataReader.IsDBNull(8), Nothing, oSqlDataReader(8))
 				UpdateRow.MO = IIf(oSqlDataReader.IsDBNull(9), Nothing, oSqlDataReader(9))
+				oReturn.Result = RESULTTYPE.SUCCESS
 			End While
 			oSqlDataReader.Close()
 			oSqlDataReader = Nothing
-			oReturn.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
 			If oSqlDataReader IsNot Nothing Then oSqlDataReader.Close()
 			oReturn.MessageException = ex.Message

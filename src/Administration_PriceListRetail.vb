@@ -535,6 +535,8 @@ Public Class Administration_PriceListRetail
         Dr = SqlTransObj.SqlCmd.ExecuteReader()
       End If
       Rows.Clear()
+      UpdateRow = New Administration_PriceListRetailRow
+      Result.Result = RESULTTYPE.EMPTY
       While Dr.Read
         If Dr.IsDBNull(0) Then
           UpdateRow.Id = 0
@@ -575,10 +577,10 @@ Public Class Administration_PriceListRetail
           UpdateRow.HargaPer5Kg = CDbl(Dr(13))
         End If
         UpdateRow.FlagPrice = IIf(Dr.IsDBNull(14), Nothing, Dr(14))
+        Result.Result = RESULTTYPE.SUCCESS
       End While
       Dr.Close()
       Dr = Nothing
-      Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
       If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = ex.Message

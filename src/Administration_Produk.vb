@@ -529,6 +529,8 @@ Public Function BeginUpdate(pKodeProduk As String) As ExecutionResult
         End If
 
         Rows.Clear()
+        UpdateRow = New Administration_ProdukRow
+        Result.Result = RESULTTYPE.EMPTY
         While Dr.Read()
             UpdateRow.KodeProduk = Dr(0)  'KodeProduk - String
             UpdateRow.NamaProduk = IIf(Dr.IsDBNull(1), Nothing, Dr(1))  'NamaProduk - String
@@ -537,10 +539,10 @@ Public Function BeginUpdate(pKodeProduk As String) As ExecutionResult
             UpdateRow.CO = IIf(Dr.IsDBNull(4), Nothing, Dr(4))  'CO - DateTime
             UpdateRow.MB = IIf(Dr.IsDBNull(5), Nothing, Dr(5))  'MB - String
             UpdateRow.MO = IIf(Dr.IsDBNull(6), Nothing, Dr(6))  'MO - DateTime
+            Result.Result = RESULTTYPE.SUCCESS
 
         End While
         Dr.Close() : Dr = Nothing
-        Result.Result = RESULTTYPE.SUCCESS
     Catch ex As Exception
         If Dr IsNot Nothing Then Dr.Close()
         Result.MessageException = ex.Message

@@ -914,6 +914,8 @@ Public Class Administration_RuteLayanan
       End If
 
       Rows.Clear()
+      UpdateRow = New Administration_RuteLayananRow
+      Result.Result = RESULTTYPE.EMPTY
       While Dr.Read
         UpdateRow.KodeRute = Dr(0)
         UpdateRow.KodeTipeBus = Dr(1)
@@ -950,11 +952,11 @@ Public Class Administration_RuteLayanan
         UpdateRow.MB = IIf( Dr.IsDBNull(13), Nothing, Dr(13))
         UpdateRow.MO = IIf( Dr.IsDBNull(14), Nothing, Dr(14))
         UpdateRow.ShortTrip = IIf( Dr.IsDBNull(15), Nothing, Dr(15))
+        Result.Result = RESULTTYPE.SUCCESS
       End While
 
       Dr.Close()
       Dr = Nothing
-      Result.Result = RESULTTYPE.SUCCESS
     Catch Ex As Exception
       If Dr IsNot Nothing Then Dr.Close()
       Result.MessageException = Ex.Message

@@ -783,6 +783,8 @@ Public Class Administration_RuteLayanan_Destination
                 dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Administration_RuteLayanan_DestinationRow
+            Result.Result = RESULTTYPE.EMPTY
             Do While dr.Read
                 UpdateRow.KodeRuteDestinasi = dr(0)
                 UpdateRow.KodeRute = dr(1)
@@ -802,11 +804,10 @@ Public Class Administration_RuteLayanan_Destination
                 UpdateRow.MB = IIf(dr.IsDBNull(7), Nothing, dr(7))
                 UpdateRow.MO = IIf(dr.IsDBNull(8), Nothing, dr(8))
                 UpdateRow.OpenAPI = IIf(dr.IsDBNull(9), Nothing, dr(9))
+                Result.Result = RESULTTYPE.SUCCESS
             Loop
             dr.Close()
             dr = Nothing
-
-            Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
             If dr IsNot Nothing Then dr.Close()

@@ -801,6 +801,8 @@ Partial Public Class Administration_RuteLayanan_Pickup
                 End If
                 
                 Rows.Clear()
+                UpdateRow = New Administration_RuteLayanan_PickupRow
+                ExecResult.Result = RESULTTYPE.EMPTY
 
             While Dr.Read
                 UpdateRow.KodeRutePickup = Dr(0)
@@ -813,11 +815,11 @@ Partial Public Class Administration_RuteLayanan_Pickup
                 UpdateRow.MB = IIf(Dr.IsDBNull(7), Nothing, Dr(7))
                 UpdateRow.MO = IIf(Dr.IsDBNull(8), Nothing, Dr(8))
                 UpdateRow.OpenAPI = IIf(Dr.IsDBNull(9), Nothing, Dr(9))
+                ExecResult.Result = RESULTTYPE.SUCCESS
             End While
                 Dr.Close()
                 Dr = Nothing
 
-                ExecResult.Result = RESULTTYPE.SUCCESS
             Catch ex As Exception
                 If Dr IsNot Nothing Then Dr.Close()
                 ExecResult.MessageException = ex.Message

@@ -544,6 +544,8 @@ Public Class Administration_Status
             End If
 
             Rows.Clear()
+            UpdateRow = New Administration_StatusRow
+            Result.Result = RESULTTYPE.EMPTY
 
             While SqlDR.Read
             UpdateRow.KodeStatus = SqlDR(0)
@@ -552,13 +554,13 @@ Public Class Administration_Status
             UpdateRow.CO = IIf(SqlDR.IsDBNull(3), Nothing, SqlDR(3))
             UpdateRow.MB = IIf(SqlDR.IsDBNull(4), Nothing, SqlDR(4))
             UpdateRow.MO = IIf(SqlDR.IsDBNull(5), Nothing, SqlDR(5))
+            Result.Result = RESULTTYPE.SUCCESS
             End While
 
 
             SqlDR.Close()
             SqlDR = Nothing
 
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If SqlDR IsNot Nothing Then SqlDR.Close()
             Result.MessageException = ex.Message

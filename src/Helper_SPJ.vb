@@ -583,6 +583,8 @@ Public Class Helper_SPJ
 				Dr = SqlTransObj.SqlCmd.ExecuteReader()
 			End If
 			Rows.Clear()
+			UpdateRow = New Helper_SPJRow
+			Result.Result = RESULTTYPE.EMPTY
 			While Dr.Read()
 				UpdateRow.KodeJalan = Dr(0)
 				UpdateRow.KodePerjalanan = IIf(Dr.IsDBNull(1), Nothing, Dr(1))
@@ -618,10 +620,10 @@ Public Class Helper_SPJ
 				UpdateRow.CO = Dr(15)
 				UpdateRow.MB = IIf(Dr.IsDBNull(16), Nothing, Dr(16))
 				UpdateRow.MO = IIf(Dr.IsDBNull(17), Nothing, Dr(17))
+				Result.Result = RESULTTYPE.SUCCESS
 			End While
 			Dr.Close()
 			Dr = Nothing
-			Result.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED

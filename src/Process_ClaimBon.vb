@@ -641,6 +641,8 @@ Public Class Process_ClaimBon
             End If
 
             Rows.Clear()
+            UpdateRow = New Process_ClaimBonRow
+            Result.Result = RESULTTYPE.EMPTY
             While dr.Read()
                 If dr.IsDBNull(0) Then
                     UpdateRow.Idx = 0
@@ -664,12 +666,12 @@ Public Class Process_ClaimBon
                     UpdateRow.Nominal = CDec(CType(dr(12), System.Double))
                 End If
                 UpdateRow.Keterangan = CType(IIf(dr.IsDBNull(13), Nothing, dr(13)), System.String)
+                Result.Result = RESULTTYPE.SUCCESS
 
             End While
             dr.Close()
             dr = Nothing
 
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message

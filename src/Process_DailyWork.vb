@@ -439,6 +439,8 @@ Public Class Process_DailyWork
                 SqlDr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Process_DailyWorkRow
+            Result.Result = RESULTTYPE.EMPTY
             Do While SqlDr.Read()
                 UpdateRow.KodeKerjaHarian = SqlDr(0) 'KodeKerjaHarian
                 UpdateRow.TanggalKerja = IIf(SqlDr.IsDBNull(1), Nothing, SqlDr(1)) 'TanggalKerja
@@ -455,10 +457,10 @@ Public Class Process_DailyWork
                 UpdateRow.CO = IIf(SqlDr.IsDBNull(8), Nothing, SqlDr(8)) 'CO
                 UpdateRow.MB = IIf(SqlDr.IsDBNull(9), Nothing, SqlDr(9)) 'MB
                 UpdateRow.MO = IIf(SqlDr.IsDBNull(10), Nothing, SqlDr(10)) 'MO
+                Result.Result = RESULTTYPE.SUCCESS
             Loop
             SqlDr.Close()
             SqlDr = Nothing
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If SqlDr IsNot Nothing Then SqlDr.Close()
             Result.MessageException = ex.Message

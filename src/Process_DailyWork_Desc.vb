@@ -514,6 +514,8 @@ Public Class Process_DailyWork_Desc
 			End If
 			
 			Rows.Clear()
+			UpdateRow = New Process_DailyWork_DescRow()
+			Result.Result = RESULTTYPE.EMPTY
 			
 			Do While DtReader.Read()
 				UpdateRow.KodePekerjaan = DtReader(0)
@@ -526,10 +528,10 @@ Public Class Process_DailyWork_Desc
 				UpdateRow.CO = IIf(DtReader.IsDBNull(7), Nothing, DtReader(7))
 				UpdateRow.MB = IIf(DtReader.IsDBNull(8), Nothing, DtReader(8))
 				UpdateRow.MO = IIf(DtReader.IsDBNull(9), Nothing, DtReader(9))
+				Result.Result = RESULTTYPE.SUCCESS
 			Loop
 			DtReader.Close()
 			DTReader = Nothing
-			Result.Result = RESULTTYPE.SUCCESS
 		Catch  ex as Exception
 			If DtReader IsNot Nothing Then DtReader.Close()
 			Result.MessageException = ex.Message

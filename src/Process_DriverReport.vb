@@ -591,6 +591,8 @@ Public Class Process_DriverReport
             End If
 
             Rows.Clear()
+            UpdateRow = New Process_DriverReportRow
+            Result.Result = RESULTTYPE.EMPTY
             While Dr.Read()
                 UpdateRow.KodeLaporan = Dr(0)
                 UpdateRow.TanggalLaporan = Dr(1)
@@ -609,11 +611,11 @@ Public Class Process_DriverReport
                 UpdateRow.CO = Dr(14)
                 UpdateRow.MB = IIf(Dr.IsDBNull(15), Nothing, Dr(15))
                 UpdateRow.MO = IIf(Dr.IsDBNull(16), Nothing, Dr(16))
+                Result.Result = RESULTTYPE.SUCCESS
             End While
             Dr.Close()
             Dr = Nothing
 
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If (Dr IsNot Nothing) Then Dr.Close()
             Result.MessageException = ex.Message

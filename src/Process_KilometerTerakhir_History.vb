@@ -442,6 +442,8 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
 
 
             Rows.Clear()
+            UpdateRow = New Process_KilometerTerakhir_HistoryRow
+            Result.Result = RESULTTYPE.EMPTY
             While Dr.Read
                 If (Dr.IsDBNull(0)) Then
                     UpdateRow.Id = 0
@@ -462,10 +464,10 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
                 End If
                 UpdateRow.CB = CType(Dr.Item(5), String)
                 UpdateRow.CO = Dr.Item(6)
+                Result.Result = RESULTTYPE.SUCCESS
              End While
 
             Dr.Close() : Dr = Nothing
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed

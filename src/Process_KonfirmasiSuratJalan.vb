@@ -549,6 +549,8 @@ Public Class Process_KonfirmasiSuratJalan
             End If
 
             Rows.Clear()
+            UpdateRow = New Process_KonfirmasiSuratJalanRow
+            execResult.Result = RESULTTYPE.EMPTY
             While drSource.Read
                 UpdateRow.NoKonfirmasiSuratJalan = drSource.Item(0)
                 UpdateRow.TglKonfirmasi = IIf(drSource.IsDBNull(1), Nothing, drSource.Item(1))
@@ -565,11 +567,11 @@ Public Class Process_KonfirmasiSuratJalan
                 UpdateRow.CO = IIf(drSource.IsDBNull(7), Nothing, drSource.Item(7))
                 UpdateRow.MB = IIf(drSource.IsDBNull(8), Nothing, drSource.Item(8))
                 UpdateRow.MO = IIf(drSource.IsDBNull(9), Nothing, drSource.Item(9))
+                execResult.Result = RESULTTYPE.SUCCESS
 
             End While
             drSource.Close() : drSource = Nothing
 
-            execResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If drSource IsNot Nothing Then drSource.Close()
             execResult.MessageException = ex.Message

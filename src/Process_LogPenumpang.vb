@@ -654,6 +654,8 @@ Public Class Process_LogPenumpang
             End If
 
             Rows.Clear()
+            UpdateRow = New Process_LogPenumpangRow
+            Result.Result = RESULTTYPE.EMPTY
 
             While Dr.Read()
                 UpdateRow.KodeLog = CType(Dr(0), String)
@@ -675,13 +677,13 @@ Public Class Process_LogPenumpang
                 UpdateRow.CO = CType(Dr(12), DateTime?)
                 UpdateRow.MB = CStr(IIf(Dr.IsDBNull(13), Nothing, Dr(13)))
                 UpdateRow.MO = CType(IIf(Dr.IsDBNull(14), Nothing, Dr(14)), DateTime?)
+                Result.Result = RESULTTYPE.SUCCESS
 
             End While
 
             Dr.Close()
             Dr = Nothing
 
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             ' error here

@@ -156,6 +156,8 @@ Partial Public Class Process_PengirimanPaket
                 Rdr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Process_PengirimanPaketRow
+            Result.Result = RESULTTYPE.EMPTY
             While Rdr.Read
                 UpdateRow.NoPengiriman = Rdr(0)
                 UpdateRow.TglPengiriman = IIf(Rdr.IsDBNull(1), Nothing, Rdr(1))
@@ -316,10 +318,10 @@ Partial Public Class Process_PengirimanPaket
                 UpdateRow.NoRekapitulasiPenerimaan = IIf(Rdr.IsDBNull(60), Nothing, Rdr(60))
                 UpdateRow.FlagRekapitulasiPenerimaan = IIf(Rdr.IsDBNull(61), Nothing, Rdr(61))
                 UpdateRow.TutupDataPenerimaan = IIf(Rdr.IsDBNull(62), Nothing, Rdr(62))
+                Result.Result = RESULTTYPE.SUCCESS
             End While
             Rdr.Close()
             Rdr = Nothing
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Rdr IsNot Nothing Then Rdr.Close()
             Result.MessageException = ex.Message

@@ -488,6 +488,8 @@ Public Class Process_PlottingKuota
                 Dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Process_PlottingKuotaRow
+            ExecResult.Result = RESULTTYPE.EMPTY
             While Dr.Read()
                 UpdateRow.KodePlottingKuota = Dr(0)
                 UpdateRow.KodeAgen = IIf(Dr.IsDBNull(1), Nothing, Dr(1))
@@ -503,11 +505,11 @@ Public Class Process_PlottingKuota
                 UpdateRow.CO = IIf(Dr.IsDBNull(7), Nothing, Dr(7))
                 UpdateRow.MB = IIf(Dr.IsDBNull(8), Nothing, Dr(8))
                 UpdateRow.MO = IIf(Dr.IsDBNull(9), Nothing, Dr(9))
+                ExecResult.Result = RESULTTYPE.SUCCESS
             End While
 
             Dr.Close()
             Dr = Nothing
-            ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message

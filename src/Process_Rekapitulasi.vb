@@ -598,6 +598,8 @@ Public Class Process_Rekapitulasi
             End If
 
             Rows.Clear()
+            UpdateRow = New Process_RekapitulasiRow
+            ExecResult.Result = RESULTTYPE.EMPTY
             While Dr.Read
                 UpdateRow.NoRekapitulasi = Dr(0)
                 UpdateRow.TglRekapitulasi = IIf(Dr.IsDBNull(1), Nothing, Dr(1))
@@ -635,12 +637,12 @@ Public Class Process_Rekapitulasi
                 UpdateRow.CO = IIf(Dr.IsDBNull(13), Nothing, Dr(13))
                 UpdateRow.MB = IIf(Dr.IsDBNull(14), Nothing, Dr(14))
                 UpdateRow.MO = IIf(Dr.IsDBNull(15), Nothing, Dr(15))
+                ExecResult.Result = RESULTTYPE.SUCCESS
 
             End While
             Dr.Close()
             Dr = Nothing
 
-            ExecResult.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             ExecResult.MessageException = ex.Message

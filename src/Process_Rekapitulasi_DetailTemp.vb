@@ -492,6 +492,8 @@ Public Class Process_Rekapitulasi_DetailTemp
 				SqlDR = SqlTransObj.SqlCmd.ExecuteReader
 			End If
 			Rows.Clear()
+			UpdateRow = New Process_Rekapitulasi_DetailTempRow
+			oExecResult.Result = RESULTTYPE.EMPTY
 			While SqlDR.Read
 				If SqlDR.IsDBNull(0) Then
 					UpdateRow.TempId = Nothing
@@ -506,10 +508,10 @@ Public Class Process_Rekapitulasi_DetailTemp
 				UpdateRow.CO = IIf(SqlDR.IsDBNull(6), Nothing, SqlDR(6))
 				UpdateRow.MB = IIf(SqlDR.IsDBNull(7), Nothing, SqlDR(7))
 				UpdateRow.MO = IIf(SqlDR.IsDBNull(8), Nothing, SqlDR(8))
+				oExecResult.Result = RESULTTYPE.SUCCESS
 			End While
 			SqlDR.Close()
 			SqlDR = Nothing
-			oExecResult.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
 			If SqlDR IsNot Nothing Then SqlDR.Close()
 			oExecResult.MessageException = ex.Message

@@ -523,6 +523,8 @@ Public Class Process_RuteDestination
                 readerResult = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Process_RuteDestinationRow
+            execResult.Result = RESULTTYPE.EMPTY
             While readerResult.Read
                 UpdateRow.KodeRuteDestinasi = readerResult(0)
                 UpdateRow.KodeJadwalRute = IIf(readerResult.IsDBNull(1), Nothing, readerResult(1))
@@ -533,10 +535,10 @@ Public Class Process_RuteDestination
                 UpdateRow.CO = IIf(readerResult.IsDBNull(6), Nothing, readerResult(6))
                 UpdateRow.MB = IIf(readerResult.IsDBNull(7), Nothing, readerResult(7))
                 UpdateRow.MO = IIf(readerResult.IsDBNull(8), Nothing, readerResult(8))
+                execResult.Result = RESULTTYPE.SUCCESS
             End While
             readerResult.Close()
             readerResult = Nothing
-            execResult.Result = RESULTTYPE.SUCCESS
         Catch exc As Exception
             If readerResult IsNot Nothing Then readerResult.Close()
             execResult.MessageException = exc.Message

@@ -596,6 +596,8 @@ Public Function BeginUpdate(ByVal pKodeService As String) As ExecutionResult
             Dr = SqlTransObj.SqlCmd.ExecuteReader
         End If
         Rows.Clear()
+        UpdateRow = New Process_ServiceRow
+        Ret.Result = RESULTTYPE.EMPTY
         While Dr.Read()
 
             UpdateRow.KodeService = Dr(0)
@@ -621,12 +623,11 @@ Public Function BeginUpdate(ByVal pKodeService As String) As ExecutionResult
             UpdateRow.CO = IIf(Dr.IsDBNull(16) = True, Nothing, Dr(16))
             UpdateRow.MB = IIf(Dr.IsDBNull(17) = True, Nothing, Dr(17))
             UpdateRow.MO = IIf(Dr.IsDBNull(18) = True, Nothing, Dr(18))
+            Ret.Result = RESULTTYPE.SUCCESS
         End While
 
         Dr.Close()
         Dr = Nothing
-
-        Ret.Result = RESULTTYPE.SUCCESS
 
     Catch Ex As Exception
         If Dr IsNot Nothing Then Dr.Close()

@@ -639,6 +639,8 @@ Public Class Process_SuratJalan
             End If
 
             Rows.Clear()
+            UpdateRow = New Process_SuratJalanRow
+            Result.Result = RESULTTYPE.EMPTY
 
             Do While Dr.Read()
 
@@ -655,13 +657,12 @@ Public Class Process_SuratJalan
                 UpdateRow.CO = IIf(Dr.IsDBNull(10), Nothing, Dr(10))
                 UpdateRow.MB = IIf(Dr.IsDBNull(11), Nothing, Dr(11))
                 UpdateRow.MO = IIf(Dr.IsDBNull(12), Nothing, Dr(12))
+                Result.Result = RESULTTYPE.SUCCESS
 
             Loop
 
             Dr.Close()
             Dr = Nothing
-
-            Result.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()

@@ -444,14 +444,16 @@ Public Class Process_Test
                 Dr = SqlTransObj.SqlCmd.ExecuteReader
             End If
             Rows.Clear()
+            UpdateRow = New Process_TestRow
+            Rslt.Result = RESULTTYPE.EMPTY
             While Dr.Read
                 UpdateRow.CreatedOn = Dr(0)
                 UpdateRow.TestString = IIf(Dr.IsDBNull(1), Nothing, Dr(1))
+                Rslt.Result = RESULTTYPE.SUCCESS
             End While
             Dr.Close()
             Dr = Nothing
 
-            Rslt.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             Rslt.MessageException = ex.Message

@@ -130,6 +130,8 @@ Partial Public Class Process_Tiket
 					dataReader =  SqlTransObj.SqlCmd.ExecuteReader()
 				End If
 				Rows.Clear()
+				UpdateRow = New Process_TiketRow
+				hasil.Result = RESULTTYPE.EMPTY
         		While dataReader.Read()
 					UpdateRow.KodeTiket =   Ctype(dataReader(0),String)
 					UpdateRow.KodePerjalanan =   Ctype(dataReader(1),String)
@@ -169,10 +171,10 @@ Partial Public Class Process_Tiket
 					End If
 					UpdateRow.PaymentNo =   Ctype(IIf(dataReader.IsDBNull(28), Nothing, dataReader(28)),String)
 					UpdateRow.PaymentDate =   CType(IIf(dataReader.IsDBNull(29), Nothing, dataReader(29)),DateTime?)
+					hasil.Result = RESULTTYPE.SUCCESS
 				End While 
 				dataReader.Close() 
 				dataReader =  Nothing
-				hasil.Result = RESULTTYPE.SUCCESS
 			Catch ex As Exception
 				If dataReader IsNot Nothing Then dataReader.Close()
 				hasil.MessageException = ex.Message

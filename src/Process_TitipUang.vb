@@ -580,6 +580,8 @@ Public Class Process_TitipUang
             End If
 
             Rows.Clear()
+            UpdateRow = New Process_TitipUangRow
+            Result.Result = RESULTTYPE.EMPTY
             While Dr.Read
                 UpdateRow.KodeTitip = Dr(0)
                 UpdateRow.TanggalTitip = Dr(1)
@@ -599,13 +601,13 @@ Public Class Process_TitipUang
                 UpdateRow.CO = IIf(Dr.IsDBNull(11), Nothing, Dr(11))
                 UpdateRow.MB = IIf(Dr.IsDBNull(12), Nothing, Dr(12))
                 UpdateRow.MO = IIf(Dr.IsDBNull(13), Nothing, Dr(13))
+                Result.Result = RESULTTYPE.SUCCESS
 
             End While
 
             Dr.Close()
             Dr = Nothing
 
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             Result.MessageException = ex.Message

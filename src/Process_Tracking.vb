@@ -567,6 +567,8 @@ Public Class Process_Tracking
 			End If
 
 			Rows.Clear()
+			UpdateRow = New Process_TrackingRow
+			R.Result = RESULTTYPE.EMPTY
 			Do While dr.Read = True
 				If dr.IsDBNull(0) Then
 					UpdateRow.Id = Nothing
@@ -599,12 +601,11 @@ Public Class Process_Tracking
                 UpdateRow.MB = IIf(dr.IsDBNull(8), Nothing, dr(8))
                 
                 UpdateRow.MO = IIf(dr.IsDBNull(9), Nothing, dr(9))
+                R.Result = RESULTTYPE.SUCCESS
                 
 			Loop
 			dr.Close()
 			dr = Nothing
-					
-			R.Result = RESULTTYPE.SUCCESS
 			
 		Catch ex As Exception
 			If dr IsNot Nothing Then dr.Close()

@@ -671,6 +671,8 @@ Public Class Process_VirtualAccount
                 dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Process_VirtualAccountRow
+            output.Result = RESULTTYPE.EMPTY
             While dr.Read
                 UpdateRow.VACode = dr(0)
                 UpdateRow.Bank = dr(1)
@@ -679,10 +681,10 @@ Public Class Process_VirtualAccount
                 UpdateRow.ExpiredDate = IIf(dr.IsDBNull(4), Nothing, dr(4))
 
                 UpdateRow.KodeBooking = IIf(dr.IsDBNull(5), Nothing, dr(5))
+                output.Result = RESULTTYPE.SUCCESS
             End While
             dr.Close()
             dr = Nothing
-            output.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If dr IsNot Nothing Then dr.Close()
             output.MessageException = ex.Message

@@ -573,6 +573,8 @@ Public Class Process_WorkOrder
             End If
 
             Rows.Clear()
+            UpdateRow = New Process_WorkOrderRow
+            R.Result = RESULTTYPE.EMPTY
             Do While SqlDr.Read()
                 UpdateRow.KodePerintahKerja = SqlDr(0)
                 UpdateRow.TanggalJam = IIf(SqlDr.IsDBNull(1), Nothing, SqlDr(1))
@@ -593,10 +595,10 @@ Public Class Process_WorkOrder
                 UpdateRow.MB = IIf(SqlDr.IsDBNull(16), Nothing, SqlDr(16))
                 UpdateRow.MO = IIf(SqlDr.IsDBNull(17), Nothing, SqlDr(17))
                 UpdateRow.KodeLaporan = IIf(SqlDr.IsDBNull(18), Nothing, SqlDr(18))
+                R.Result = RESULTTYPE.SUCCESS
             Loop
             SqlDr.Close()
             SqlDr = Nothing
-            R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If SqlDr IsNot Nothing Then SqlDr.Close()
             R.MessageException = ex.Message

@@ -478,6 +478,8 @@ Public Class Security_AbsensiDriver
             Dr = SqlTransObj.SqlCmd.ExecuteReader()
          End If
          Rows.Clear()
+         UpdateRow = New Security_AbsensiDriverRow
+         R.Result = RESULTTYPE.EMPTY
          Do While Dr.Read()
             UpdateRow.KodeAbsen = Dr(0)
             UpdateRow.UserId = Dr(1)
@@ -488,10 +490,10 @@ Public Class Security_AbsensiDriver
             UpdateRow.Address = IIf(Dr.IsDBNull(6), Nothing, Dr(6))
             UpdateRow.CB = IIf(Dr.IsDBNull(7), Nothing, Dr(7))
             UpdateRow.CO = IIf(Dr.IsDBNull(8), Nothing, Dr(8))
+            R.Result = RESULTTYPE.SUCCESS
          Loop
          Dr.Close()
          Dr = Nothing
-         R.Result = RESULTTYPE.SUCCESS
       Catch Ex As Exception
          If Dr IsNot Nothing Then Dr.Close()
          R.MessageException = Ex.Message

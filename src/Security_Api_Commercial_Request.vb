@@ -558,6 +558,8 @@ Public Class Security_Api_Commercial_Request
             End If
             '--- ASSIGN HASIL EKSEKUSI KE PROPERTY
             Rows.Clear()
+            UpdateRow = New Security_Api_Commercial_RequestRow
+            Result.Result = RESULTTYPE.EMPTY
             While Dr.Read
                 If Dr.IsDBNull(0) Then
                     UpdateRow.Id = Nothing
@@ -571,10 +573,10 @@ Public Class Security_Api_Commercial_Request
                 Else
                     UpdateRow.Counter = Dr(3)
                 End If
+                Result.Result = RESULTTYPE.SUCCESS
             End While
             '--- TUTUP DataReader
             Dr.Close() : Dr = Nothing
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             '--- TERJADI ERROR SAAT EXECUTE QUERY

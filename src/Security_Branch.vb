@@ -460,6 +460,8 @@ Public Class Security_Branch
                 sqlDr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Security_BranchRow
+            lRet.Result = RESULTTYPE.EMPTY
             Do While sqlDr.Read()
                 UpdateRow.BranchCode = sqlDr(0)
                 UpdateRow.BranchName = sqlDr(1)
@@ -475,9 +477,9 @@ Public Class Security_Branch
                 UpdateRow.CO = sqlDr(11)
                 UpdateRow.MB = IIf(sqlDr.IsDBNull(12), Nothing, sqlDr(12))
                 UpdateRow.MO = IIf(sqlDr.IsDBNull(13), Nothing, sqlDr(13))
+                lRet.Result = RESULTTYPE.SUCCESS
             Loop
             sqlDr.Close() : sqlDr = Nothing
-            lRet.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If sqlDr IsNot Nothing Then sqlDr.Close()
             lRet.MessageException = ex.Message

@@ -550,6 +550,8 @@ Public Class Security_Company
 			End If
 
 			Rows.Clear()
+			UpdateRow = New Security_CompanyRow
+			Result.Result = RESULTTYPE.EMPTY
 			While myDataReader.Read
 				UpdateRow.CompanyCode = CType(myDataReader.Item(0), String)
 				UpdateRow.CompanyName = CType(myDataReader.Item(1), String)
@@ -564,12 +566,11 @@ Public Class Security_Company
 				UpdateRow.CO = CType(myDataReader.Item(10), Date?)
 				UpdateRow.MB = CType(IIf(myDataReader.IsDBNull(11), Nothing, myDataReader.Item(11)), String)
 				UpdateRow.MO = IIf(myDataReader.IsDBNull(12), Nothing, myDataReader.Item(12))
+				Result.Result = RESULTTYPE.SUCCESS
 			End While
 
 			myDataReader.Close()
 			myDataReader = Nothing
-
-			Result.Result = RESULTTYPE.SUCCESS
 
 		Catch ex As Exception
 			If myDataReader IsNot Nothing Then myDataReader.Close()

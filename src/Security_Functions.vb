@@ -510,6 +510,8 @@ Public Class Security_Functions
 			End If
 
 			Rows.Clear()
+			UpdateRow = New Security_FunctionsRow()
+			x.Result = RESULTTYPE.EMPTY
 			While Dr.Read()
 				UpdateRow.FunctionId = Dr(0)
 				UpdateRow.Description = IIf(Dr.IsDBNull(1), Nothing, Dr(1))
@@ -519,11 +521,11 @@ Public Class Security_Functions
 				UpdateRow.CO = Dr(5)
 				UpdateRow.MB = IIf(Dr.IsDBNull(6), Nothing, Dr(6))
 				UpdateRow.MO = IIf(Dr.IsDBNull(7), Nothing, Dr(7))
+				x.Result = RESULTTYPE.SUCCESS
 
 			End While
 			Dr.Close()
 			Dr = Nothing
-			x.Result = RESULTTYPE.SUCCESS
 		Catch ex As Exception
 			If Dr IsNot Nothing Then Dr.Close()
 			x.MessageException = ex.Message

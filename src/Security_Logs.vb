@@ -799,6 +799,8 @@ Public Class Security_Logs
 
             '-- Populating Variable
             Rows.Clear()
+            UpdateRow = New Security_LogsRow
+            lEr.Result = RESULTTYPE.EMPTY
             Do While lDr.Read()
 
                 If lDr.IsDBNull(0) Then
@@ -809,12 +811,12 @@ Public Class Security_Logs
                 UpdateRow.LogTime = IIf(lDr.IsDBNull(1), Nothing, lDr(1))
                 UpdateRow.IdUser = IIf(lDr.IsDBNull(2), Nothing, lDr(2))
                 UpdateRow.Logs = IIf(lDr.IsDBNull(3), Nothing, lDr(3))
+                lEr.Result = RESULTTYPE.SUCCESS
             Loop
 
             '-- Close datareader
             lDr.Close()
             lDr = Nothing
-            lEr.Result = RESULTTYPE.SUCCESS
 
         Catch ex As Exception
             If lDr IsNot Nothing Then lDr.Close()

@@ -419,6 +419,8 @@ Public Class Security_MobileLogin
 				Dr = SqlTransObj.SqlCmd.ExecuteReader()
 			End If
 			Rows.Clear()
+			UpdateRow = New Security_MobileLoginRow
+			r.Result = RESULTTYPE.EMPTY
 			While Dr.Read
 				If Dr.IsDBNull(0) Then
 					UpdateRow.Id = 0
@@ -430,9 +432,9 @@ Public Class Security_MobileLogin
 				UpdateRow.LoginDate = DirectCast(IIf(Dr.IsDBNull(3), Nothing, Dr(3)), Nullable(Of Date))
 				UpdateRow.Latitude = IIf(Dr.IsDBNull(4), Nothing, Dr(4))
 				UpdateRow.Longitude = IIf(Dr.IsDBNull(5), Nothing, Dr(5))
+				r.Result = RESULTTYPE.SUCCESS
 			End While
 			Dr.Close() : Dr = Nothing
-			r.Result = RESULTTYPE.SUCCESS
 		Catch Ex As Exception
 			If Dr IsNot Nothing Then Dr.Close()
 			r.MessageException = Ex.Message

@@ -547,6 +547,8 @@ Public Class Security_MobileUser
             End If
 
             Rows.Clear()
+            UpdateRow = New Security_MobileUserRow
+            Result.Result = RESULTTYPE.EMPTY
 
             While dr.Read()
                 UpdateRow.UserId = dr(0)
@@ -557,11 +559,11 @@ Public Class Security_MobileUser
                 UpdateRow.CO = IIf(dr.IsDBNull(5), Nothing, dr(5))
                 UpdateRow.MB = IIf(dr.IsDBNull(6), Nothing, dr(6))
                 UpdateRow.MO = IIf(dr.IsDBNull(7), Nothing, dr(7))
+                Result.Result = RESULTTYPE.SUCCESS
             End While
 
             dr.Close()
             dr = Nothing
-            Result.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If dr IsNot Nothing Then dr.Close()
             Result.MessageException = ex.Message

@@ -631,6 +631,8 @@ Public Class Security_OnlineUser
                 Dr = SqlTransObj.SqlCmd.ExecuteReader()
             End If
             Rows.Clear()
+            UpdateRow = New Security_OnlineUserRow
+            Res.Result = RESULTTYPE.EMPTY
             While Dr.Read
                 UpdateRow.UserId = Dr.Item(0)
                 UpdateRow.Password = Dr.Item(1)
@@ -654,10 +656,10 @@ Public Class Security_OnlineUser
                 UpdateRow.CO = Dr.Item(15)
                 UpdateRow.MB = IIf(Dr.IsDBNull(16), Nothing, Dr.Item(16))
                 UpdateRow.MO = IIf(Dr.IsDBNull(17), Nothing, Dr.Item(17))
+                Res.Result = RESULTTYPE.SUCCESS
             End While
             Dr.Close()
             Dr = Nothing
-            Res.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             Res.MessageException = ex.Message

@@ -418,6 +418,8 @@ Public Class Security_RealTimePosition
                 Dr = SqlTransObj.SqlCmd.ExecuteReader
             End If
             Rows.Clear()
+            UpdateRow = New Security_RealTimePositionRow
+            R.Result = RESULTTYPE.EMPTY
             While Dr.Read
                 If Dr.IsDBNull(0) Then UpdateRow.Id = 0 Else UpdateRow.Id = Dr(0)
                 UpdateRow.UserId = IIf(Dr.IsDBNull(1), Nothing, Dr(1))
@@ -425,10 +427,10 @@ Public Class Security_RealTimePosition
                 UpdateRow.Latitude = IIf(Dr.IsDBNull(3), Nothing, Dr(3))
                 UpdateRow.Longitude = IIf(Dr.IsDBNull(4), Nothing, Dr(4))
                 UpdateRow.CO = IIf(Dr.IsDBNull(5), Nothing, Dr(5))
+                R.Result = RESULTTYPE.SUCCESS
             End While
             Dr.Close()
             Dr = Nothing
-            R.Result = RESULTTYPE.SUCCESS
         Catch ex As Exception
             If Dr IsNot Nothing Then Dr.Close()
             R.MessageException = ex.Message
