@@ -1477,6 +1477,7 @@ Public Class Administration_Agent
             End If
 
             Result.Result = RESULTTYPE.SUCCESS
+            InsertRow.Clear()
 
         Catch ex As Exception
             Result.MessageException = ex.Message

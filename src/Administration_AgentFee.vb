@@ -902,6 +902,7 @@ Public Class Administration_AgentFee
 				dt.Dispose()
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 
 		Catch ex As Exception
 			Result.MessageException = ex.Message

@@ -834,6 +834,7 @@ Public Class Administration_AgentRoute
                 ExResult.Result = RESULTTYPE.SUCCESS
 
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             ExResult.MessageException = ex.Message

@@ -1629,6 +1629,7 @@ Public Class Administration_Bus
                 dt.Dispose()
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             ExecResult.MessageException = ex.Message

@@ -690,6 +690,7 @@ Public Class Administration_Customer
 
                     _DataTable.Dispose()
                     Result.Result = RESULTTYPE.SUCCESS
+                    InsertRow.Clear()
                     Exit Try
                 End Using
             Else
@@ -700,6 +701,7 @@ Public Class Administration_Customer
 
                 _DataTable.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
+                InsertRow.Clear()
                 Exit Try
             End If
         Catch ex As Exception

@@ -962,6 +962,7 @@ Public Class Administration_CustomerB2B
                    InsertTable.Dispose()
                    rResult.Result = RESULTTYPE.SUCCESS
               End If
+              InsertRow.Clear()
          Catch ex As Exception
               rResult.MessageException = ex.Message
               rResult.Result = RESULTTYPE.FAILED

@@ -662,6 +662,7 @@ Public Class Administration_Diskon
         dt.Dispose()
         ExecResult.Result = RESULTTYPE.SUCCESS
       End If
+      InsertRow.Clear()
     Catch ex As Exception
       ExecResult.MessageException = ex.Message
       ExecResult.Result = RESULTTYPE.FAILED

@@ -775,6 +775,7 @@ Public Class Administration_DiskonSpesial
                 dt.Dispose()
                 Res.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             Res.MessageException = ex.Message

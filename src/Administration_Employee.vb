@@ -917,6 +917,7 @@ Public Class Administration_Employee
                oDT.Dispose()
             Res.Result = RESULTTYPE.SUCCESS
          End If
+            InsertRow.Clear()
 
        Catch ex As Exception
            Res.MessageException = ex.Message

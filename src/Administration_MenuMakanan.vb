@@ -651,6 +651,7 @@ ByVal pMO As Object) As ExecutionResult
                 dt.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED

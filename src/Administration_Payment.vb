@@ -835,6 +835,7 @@ Public Class Administration_Payment
                 xTable.Dispose()
                 xRes.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             xRes.MessageException = ex.Message

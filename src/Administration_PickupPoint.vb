@@ -1093,6 +1093,7 @@ Public Class Administration_PickupPoint
                 dt.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED

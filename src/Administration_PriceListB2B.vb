@@ -799,6 +799,7 @@ Public Class Administration_PriceListB2B
                 Administration_PriceListB2BDT.Dispose()
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED

@@ -767,6 +767,7 @@ Public Class Administration_PriceListPengirimanMotor
 				dt.Dispose()
 				oReturn.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 		Catch ex As Exception
 			oReturn.MessageException = ex.Message
 			oReturn.Result = RESULTTYPE.FAILED

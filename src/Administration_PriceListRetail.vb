@@ -782,6 +782,7 @@ Public Class Administration_PriceListRetail
         dt.Dispose()
         Result.Result = RESULTTYPE.SUCCESS
       End If
+      InsertRow.Clear()
     Catch ex As Exception
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED

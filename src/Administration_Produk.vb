@@ -712,6 +712,7 @@ Public Function BulkInsert() As ExecutionResult
                 End Using
                 Table.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
+                InsertRow.Clear()
                 Exit Try
             End Using
         End If
@@ -722,6 +723,7 @@ Public Function BulkInsert() As ExecutionResult
         End Using
         Table.Dispose()
         Result.Result = RESULTTYPE.SUCCESS
+        InsertRow.Clear()
     Catch ex As Exception
         Result.MessageException = ex.Message
         Result.Result = RESULTTYPE.FAILED

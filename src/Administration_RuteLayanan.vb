@@ -1438,6 +1438,7 @@ Public Class Administration_RuteLayanan
 
         Result.Result = RESULTTYPE.SUCCESS
       End If
+      InsertRow.Clear()
     Catch ex As Exception
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED

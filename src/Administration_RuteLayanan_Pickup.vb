@@ -1167,6 +1167,7 @@ Partial Public Class Administration_RuteLayanan_Pickup
 
 
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             ExecResult.MessageException = ex.Message

@@ -735,6 +735,7 @@ Public Class Administration_Status
                 DT.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED

@@ -844,6 +844,7 @@ Public Class Helper_SPJ
 				dt.Dispose()
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 		Catch ex As Exception
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED

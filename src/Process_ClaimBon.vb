@@ -978,6 +978,7 @@ Public Class Process_ClaimBon
                 table.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.FAILED

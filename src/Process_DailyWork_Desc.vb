@@ -699,6 +699,7 @@ Public Class Process_DailyWork_Desc
 				dt.Dispose()
 				Result.Result = RESULTTYPE.SUCCESS
 			End If	
+			InsertRow.Clear()
 		
 		Catch  ex as Exception
 			Result.MessageException = ex.Message

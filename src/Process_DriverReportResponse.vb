@@ -691,6 +691,7 @@ Public Class Process_DriverReportResponse
                 Dt.Dispose()
                 ReturnData.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             ReturnData.MessageException = ex.Message
             ReturnData.Result = RESULTTYPE.FAILED

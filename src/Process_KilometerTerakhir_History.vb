@@ -619,6 +619,7 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
                 Tabel.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Result.MessageException = ex.Message
             Result.Result = RESULTTYPE.Failed

@@ -776,6 +776,7 @@ Public Class Process_KonfirmasiSuratJalan
                 table.Dispose()
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             execResult.MessageException = ex.Message

@@ -679,6 +679,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 dt.Dispose()
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED

@@ -917,6 +917,7 @@ Public Class Process_LogPenumpang
                 Tbl.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             Result.MessageException = ex.Message

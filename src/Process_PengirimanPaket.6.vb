@@ -146,6 +146,7 @@ Partial Public Class Process_PengirimanPaket
                 newTable.Dispose()
                 Return_Value.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             Return_Value.MessageException = ex.Message

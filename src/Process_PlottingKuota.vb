@@ -689,6 +689,7 @@ Public Class Process_PlottingKuota
                 DT.Dispose()
                 ExecResult.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             ExecResult.MessageException = ex.Message

@@ -866,6 +866,7 @@ Public Class Process_Rekapitulasi
 
             dt.Dispose()
             ExecResult.Result = RESULTTYPE.SUCCESS
+            InsertRow.Clear()
         Catch ex As Exception
             ExecResult.MessageException = ex.Message
             ExecResult.Result = RESULTTYPE.FAILED

@@ -658,6 +658,7 @@ Public Class Process_Rekapitulasi_DetailTemp
 				oTable.Dispose()
 				oExecResult.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 		Catch ex As Exception
 			oExecResult.MessageException = ex.Message
 			oExecResult.Result = RESULTTYPE.FAILED

@@ -718,6 +718,7 @@ Public Class Process_RuteDestination
                 dtToInsert.Dispose()
                 execResult.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch exc As Exception
             execResult.MessageException = exc.Message
             execResult.Result = RESULTTYPE.FAILED

@@ -871,6 +871,7 @@ Try
         Dt.Dispose()
         Ret.Result = RESULTTYPE.SUCCESS
     End If
+    InsertRow.Clear()
 
 Catch Ex As Exception
     Ret.MessageException = Ex.Message

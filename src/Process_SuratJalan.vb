@@ -900,6 +900,7 @@ Public Class Process_SuratJalan
                 TempTable.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             Result.MessageException = ex.Message

@@ -603,6 +603,7 @@ Public Class Process_Test
                 Dt.Dispose()
                 Rslt.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Rslt.MessageException = ex.Message
             Rslt.Result = RESULTTYPE.FAILED

@@ -108,6 +108,7 @@ Partial Public Class Process_Tiket
                 dt.Dispose()
                 val.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             ' Only the message is kept. LastExecutionResult is set on both success and failure.
             val.MessageException = ex.Message

@@ -821,6 +821,7 @@ Public Class Process_TitipUang
 
                     dt.Dispose()
                     Result.Result = RESULTTYPE.SUCCESS
+                    InsertRow.Clear()
                     Exit Try
                 End Using
             Else
@@ -830,6 +831,7 @@ Public Class Process_TitipUang
                 End Using
                 dt.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
+                InsertRow.Clear()
                 Exit Try
             End If
 

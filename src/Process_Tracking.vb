@@ -784,6 +784,7 @@ Public Class Process_Tracking
 	            dt.Dispose()
     			R.Result = RESULTTYPE.SUCCESS
 		    End If
+			InsertRow.Clear()
         Catch ex as Exception
 			R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED

@@ -990,6 +990,7 @@ Public Class Process_VirtualAccount
                 dt.Dispose()
                 output.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             output.MessageException = ex.Message
             output.Result = RESULTTYPE.FAILED

@@ -820,6 +820,7 @@ Public Class Process_WorkOrder
                     End Using
                     Dt.Dispose()
                     R.Result = RESULTTYPE.SUCCESS
+                    InsertRow.Clear()
                     Exit Try
                 End Using
             End If
@@ -829,6 +830,7 @@ Public Class Process_WorkOrder
             End Using
             Dt.Dispose()
             R.Result = RESULTTYPE.SUCCESS
+            InsertRow.Clear()
         Catch ex As Exception
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED

@@ -663,6 +663,7 @@ Public Class Security_AbsensiDriver
             DT.Dispose()
             R.Result = RESULTTYPE.SUCCESS
          End If
+         InsertRow.Clear()
       Catch Ex As Exception
          R.MessageException = Ex.Message
          R.Result = RESULTTYPE.FAILED

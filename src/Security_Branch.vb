@@ -645,6 +645,7 @@ Public Class Security_Branch
                 lTbl.Dispose()
                 lRet.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             lRet.MessageException = ex.Message
             lRet.Result = RESULTTYPE.FAILED

@@ -777,6 +777,7 @@ Public Class Security_Company
 				dtSource.Dispose()
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 
 		Catch ex As Exception
 			Result.MessageException = ex.Message

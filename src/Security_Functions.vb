@@ -689,6 +689,7 @@ Public Class Security_Functions
 				Dt.Dispose()
 				ExResult.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 		Catch ex As Exception
 			ExResult.MessageException = ex.Message
 			ExResult.Result = RESULTTYPE.FAILED

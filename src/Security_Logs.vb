@@ -1134,6 +1134,7 @@ Public Class Security_Logs
                 dt.Dispose()
                 lEr.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             lEr.MessageException = ex.Message

@@ -580,6 +580,7 @@ Public Class Security_MobileLogin
 				dt.Dispose()
 				r.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 		Catch Ex As Exception
 			r.MessageException = Ex.Message
 			r.Result = RESULTTYPE.FAILED

@@ -762,6 +762,7 @@ Public Class Security_MobileUser
 
                     MyDT.Dispose()
                     Result.Result = RESULTTYPE.SUCCESS
+                    InsertRow.Clear()
                     Exit Try
                 End Using
             End If
@@ -773,6 +774,7 @@ Public Class Security_MobileUser
 
             MyDT.Dispose()
             Result.Result = RESULTTYPE.SUCCESS
+            InsertRow.Clear()
         Catch ex As Exception
 
             Result.MessageException = ex.Message

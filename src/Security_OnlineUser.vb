@@ -878,6 +878,7 @@ Public Class Security_OnlineUser
                 resTbl.Dispose()
                 Res.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Res.MessageException = ex.Message
             Res.Result = RESULTTYPE.FAILED

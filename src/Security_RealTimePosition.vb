@@ -559,6 +559,7 @@ Public Class Security_RealTimePosition
                 TableTemp.Dispose()
                 R.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED

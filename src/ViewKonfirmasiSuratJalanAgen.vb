@@ -968,6 +968,7 @@ Public Class ViewKonfirmasiSuratJalanAgen
                 DataTable.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             Result.MessageException = ex.Message

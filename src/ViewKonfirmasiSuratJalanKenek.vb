@@ -731,6 +731,7 @@ Public Class ViewKonfirmasiSuratJalanKenek
                 Dt.Dispose()
                 Ret.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Ret.MessageException = ex.Message
             Ret.Result = RESULTTYPE.FAILED

@@ -852,6 +852,7 @@ Public Class ViewPengirimanPaketHariIni
                 dt.Dispose()
                 ret.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             ret.MessageException = ex.Message
             ret.Result = RESULTTYPE.FAILED

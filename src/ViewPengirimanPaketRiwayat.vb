@@ -838,6 +838,7 @@ Public Class ViewPengirimanPaketRiwayat
 				dt.Dispose()
 				Result.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 		Catch ex As Exception
 			Result.MessageException = ex.Message
 			Result.Result = RESULTTYPE.FAILED

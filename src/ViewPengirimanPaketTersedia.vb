@@ -781,6 +781,7 @@ Public Class ViewPengirimanPaketTersedia
                 dt.Dispose()
                 Er.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
         Catch ex As Exception
             Er.MessageException = ex.Message
             Er.Result = RESULTTYPE.FAILED

@@ -964,6 +964,7 @@ Public Class ViewPerjalanan
 				DT.Dispose
 				ER.Result = RESULTTYPE.SUCCESS
 			End If
+			InsertRow.Clear()
 		Catch ex As Exception
 			ER.MessageException = ex.Message
 			ER.Result = RESULTTYPE.FAILED

@@ -899,6 +899,7 @@ Public Class ViewSuratJalan
                 Dt.Dispose()
                 Result.Result = RESULTTYPE.SUCCESS
             End If
+            InsertRow.Clear()
 
         Catch ex As Exception
             Result.MessageException = ex.Message

@@ -1271,6 +1271,7 @@ Public Class ViewTrackingPengirimanPaket
         Dt.Dispose()
         Result.Result = RESULTTYPE.SUCCESS
       End If
+      InsertRow.Clear()
     Catch ex As Exception
       Result.MessageException = ex.Message
       Result.Result = RESULTTYPE.FAILED

@@ -1499,6 +1499,7 @@ Public Class View_Jadwal
                     End Using
                     tmpDataTable.Dispose
                     R.Result = RESULTTYPE.SUCCESS
+                    InsertRow.Clear()
                     Exit Try
                 End Using
             End If
@@ -1508,6 +1509,7 @@ Public Class View_Jadwal
             End Using
             tmpDataTable.Dispose
             R.Result = RESULTTYPE.SUCCESS
+            InsertRow.Clear()
         Catch ex As Exception
             R.MessageException = ex.Message
             R.Result = RESULTTYPE.FAILED
