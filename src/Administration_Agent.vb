@@ -1503,7 +1503,7 @@ Public Class Administration_Agent
             End If
 
         Catch ex As Exception
-            Return False
+            Throw
         End Try
 
     End Function

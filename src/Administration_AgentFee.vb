@@ -926,7 +926,7 @@ Public Class Administration_AgentFee
 				Return False
 			End If
 		Catch ex As Exception
-			Return False
+			Throw
 		End Try
 	End Function
 

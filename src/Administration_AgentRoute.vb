@@ -858,7 +858,7 @@ Public Class Administration_AgentRoute
             End If
 
         Catch ex As Exception
-            Result = False
+            Throw
         End Try
 
         Return Result

@@ -1651,7 +1651,7 @@ Public Class Administration_Bus
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -718,7 +718,7 @@ Public Class Administration_Customer
             Dim Hasil As ExecutionResult = GetDataByKey(pNoHP)
             If Hasil.IsHasResult Then Return True Else Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

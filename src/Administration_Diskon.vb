@@ -680,7 +680,7 @@ Public Class Administration_Diskon
         Return False
       End If
     Catch ex As Exception
-      Return False
+      Throw
     End Try
   End Function
 

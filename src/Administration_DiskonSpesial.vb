@@ -794,7 +794,7 @@ Public Class Administration_DiskonSpesial
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

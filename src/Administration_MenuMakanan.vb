@@ -664,7 +664,7 @@ ByVal pMO As Object) As ExecutionResult
         Try
             If GetDataByKey(pKodeMenuId).IsHasResult = True Then Return True Else Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

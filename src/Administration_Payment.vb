@@ -860,7 +860,7 @@ Public Class Administration_Payment
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -1110,7 +1110,7 @@ Public Class Administration_PickupPoint
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -818,7 +818,7 @@ Public Class Administration_PriceListB2B
             End If
             Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -792,7 +792,7 @@ Public Class Administration_PriceListPengirimanMotor
 				Return False
 			End If
 		Catch ex As Exception
-			Return False
+			Throw
 		End Try
 	End Function
 	''' <summary>

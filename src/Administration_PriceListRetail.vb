@@ -800,7 +800,7 @@ Public Class Administration_PriceListRetail
         Return False
       End If
     Catch ex As Exception
-      Return False
+      Throw
     End Try
   End Function
 

@@ -742,7 +742,7 @@ Public Function IsKeyAvailable(pKodeProduk As String) As Boolean
             Return False
         End If
     Catch ex As Exception
-        Return False
+        Throw
     End Try
 End Function
 

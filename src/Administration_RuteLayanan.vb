@@ -1457,7 +1457,7 @@ Public Class Administration_RuteLayanan
         Return False
       End If
     Catch ex As Exception
-      Return False
+      Throw
     End Try
   End Function
 

@@ -1145,7 +1145,7 @@ Public Class Administration_RuteLayanan_Destination
             Dim dtAdministration_RuteLayanan_Destination As ExecutionResult = GetDataByKey(pKodeRuteDestinasi)
             If dtAdministration_RuteLayanan_Destination.IsHasResult Then Return True Else Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

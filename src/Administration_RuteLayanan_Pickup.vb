@@ -1187,7 +1187,7 @@ Partial Public Class Administration_RuteLayanan_Pickup
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -754,7 +754,7 @@ Public Class Administration_Status
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

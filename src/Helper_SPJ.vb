@@ -861,7 +861,7 @@ Public Class Helper_SPJ
 			End If
 			Return False
 		Catch ex As Exception
-			Return False
+			Throw
 		End Try
 	End Function
 

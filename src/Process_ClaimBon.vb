@@ -995,7 +995,7 @@ Public Class Process_ClaimBon
             End If
             Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

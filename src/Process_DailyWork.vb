@@ -627,7 +627,7 @@ Public Class Process_DailyWork
             Dim Result = GetDataByKey(pKodeKerjaHarian)
             If Result.IsHasResult Then Return True Else Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
     Public Function AssignResult(ByVal Dr As SqlDataReader) As Boolean

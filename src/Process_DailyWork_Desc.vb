@@ -720,7 +720,7 @@ Public Class Process_DailyWork_Desc
 				Return False
 			End If
 		Catch ex As Exception
-			Return False
+			Throw
 		End Try
 	End Function
 

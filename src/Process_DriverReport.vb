@@ -871,7 +871,7 @@ Public Class Process_DriverReport
                 Result = False
             End If
         Catch ex As Exception
-            Result = False
+            Throw
         End Try
 
         Return Result

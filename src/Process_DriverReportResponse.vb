@@ -709,7 +709,7 @@ Public Class Process_DriverReportResponse
                 Result = False
             End If
         Catch ex As Exception
-            Result = False
+            Throw
         End Try
         Return Result
     End Function

@@ -637,7 +637,7 @@ Public Rows As New List(Of Process_KilometerTerakhir_HistoryRow)
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 	

@@ -796,7 +796,7 @@ Public Class Process_KonfirmasiSuratJalan
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -698,7 +698,7 @@ Public Class Process_KonfirmasiSuratJalan_Kenek
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 #End Region 'IsKeyAvaiable()

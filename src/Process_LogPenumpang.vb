@@ -936,7 +936,7 @@ Public Class Process_LogPenumpang
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -160,7 +160,7 @@ Partial Public Class Process_PengirimanPaket
         Try
             If Not GetDataByKey(pNoPengiriman).IsHasResult = True Then Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
         Return True
     End Function

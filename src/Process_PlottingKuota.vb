@@ -707,7 +707,7 @@ Public Class Process_PlottingKuota
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -884,7 +884,7 @@ Public Class Process_Rekapitulasi
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -674,7 +674,7 @@ Public Class Process_Rekapitulasi_DetailTemp
 				Return False
 			End If
 		Catch ex As Exception
-			Return False
+			Throw
 		End Try
 	End Function
 	Public Function AssignResult(ByVal Dr As SqlDataReader) As Boolean

@@ -738,7 +738,7 @@ Public Class Process_RuteDestination
                 Return False
             End If
         Catch exc As Exception
-            Return False
+            Throw
         End Try
     End Function
 #End Region ' Check Availability

@@ -893,7 +893,7 @@ Public Function IsKeyAvailable(ByVal pKodeService As String) As Boolean
         End If
 
     Catch Ex As Exception
-        IsKeyAvailable = False
+        Throw
 
     End Try
 End Function

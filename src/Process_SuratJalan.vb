@@ -925,7 +925,7 @@ Public Class Process_SuratJalan
             End If
 
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -621,7 +621,7 @@ Public Class Process_Test
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 #End Region

@@ -126,7 +126,7 @@ Partial Public Class Process_Tiket
         Try
             If GetDataByKey(pKodePerjalanan,pNomorBangku).IsHasResult = True Then Return True Else Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

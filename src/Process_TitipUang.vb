@@ -853,7 +853,7 @@ Public Class Process_TitipUang
             End If
 
         Catch ex As Exception
-            IsKeyAvailable = False
+            Throw
         End Try
     End Function
 

@@ -807,7 +807,7 @@ Public Class Process_Tracking
         		Return False
         	end if
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 	

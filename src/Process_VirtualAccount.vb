@@ -1009,7 +1009,7 @@ Public Class Process_VirtualAccount
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -846,7 +846,7 @@ Public Class Process_WorkOrder
             End If
             Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

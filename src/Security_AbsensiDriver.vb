@@ -679,7 +679,7 @@ Public Class Security_AbsensiDriver
             Return False
          End If
       Catch Ex As Exception
-         Return False
+         Throw
       End Try
    End Function
    Public Function AssignResult(Dr As SqlDataReader) As Boolean

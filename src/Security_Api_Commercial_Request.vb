@@ -772,7 +772,7 @@ Public Class Security_Api_Commercial_Request
                 IsKeyAvailable = False
             End If
         Catch ex As Exception
-            IsKeyAvailable = False
+            Throw
         End Try
     End Function
 	    ''' <summary>

@@ -662,7 +662,7 @@ Public Class Security_Branch
             End If
             Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

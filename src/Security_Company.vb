@@ -796,7 +796,7 @@ Public Class Security_Company
 				Return False
 			End If
 		Catch ex As Exception
-			Return False
+			Throw
 		End Try
 	End Function
 	Public Function AssignResult(ByVal Dr As SqlClient.SqlDataReader) As Boolean

@@ -707,7 +707,7 @@ Public Class Security_Functions
 			End If
 			Return False
 		Catch ex As Exception
-			Return False
+			Throw
 		End Try
 	End Function
 

@@ -1156,7 +1156,7 @@ Public Class Security_Logs
             End If
 
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -598,7 +598,7 @@ Public Class Security_MobileLogin
 				r = False
 			End If
 		Catch Ex As Exception
-			r = False
+			Throw
 		End Try
 		Return r
 	End Function

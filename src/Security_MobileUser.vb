@@ -793,7 +793,7 @@ Public Class Security_MobileUser
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
     Public Function AssignResult(ByVal Dr As SqlDataReader) As Boolean

@@ -897,7 +897,7 @@ Public Class Security_OnlineUser
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -576,7 +576,7 @@ Public Class Security_RealTimePosition
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
     Public Function AssignResult(ByVal Dr As SqlDataReader) As Boolean

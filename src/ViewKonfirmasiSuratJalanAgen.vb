@@ -987,7 +987,7 @@ Public Class ViewKonfirmasiSuratJalanAgen
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -748,7 +748,7 @@ Public Class ViewKonfirmasiSuratJalanKenek
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -869,7 +869,7 @@ Public Class ViewPengirimanPaketHariIni
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
     Public Function AssignResult(ByVal Dr As SqlDataReader) As Boolean

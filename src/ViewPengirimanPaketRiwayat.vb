@@ -858,7 +858,7 @@ Public Class ViewPengirimanPaketRiwayat
 				Return False
 			End If
 		Catch ex As Exception
-			Return False
+			Throw
 		End Try
 	End Function
 	Public Function AssignResult(ByVal Dr As System.Data.SqlClient.SqlDataReader) As Boolean

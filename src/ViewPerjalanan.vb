@@ -981,7 +981,7 @@ Public Class ViewPerjalanan
 				IsKeyAvailable = False
 			End If
 		Catch ex As Exception
-			IsKeyAvailable = False
+			Throw
 		End Try
 	End Function
 

@@ -918,7 +918,7 @@ Public Class ViewSuratJalan
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 

@@ -1248,7 +1248,7 @@ Public Class ViewTicket
                 IsAvailable = False
             End If
         Catch ex As Exception
-            IsAvailable = False
+            Throw
         End Try
         Return IsAvailable
     End Function

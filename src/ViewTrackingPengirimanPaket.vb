@@ -1290,7 +1290,7 @@ Public Class ViewTrackingPengirimanPaket
         Result = False
       End If
     Catch ex As Exception
-      Result = False
+      Throw
     End Try
     Return Result
   End Function

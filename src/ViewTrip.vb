@@ -1473,7 +1473,7 @@ Public Class ViewTrip
                 Return False
             End If
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 #End Region

@@ -1590,7 +1590,7 @@ Public Class View_Jadwal
             End If
             Return False
         Catch ex As Exception
-            Return False
+            Throw
         End Try
     End Function
 End Class
