@@ -75,15 +75,16 @@ Partial Public Class Process_Tiket
         End If
 
         Try
+            Dim ParCmd As SqlClient.SqlCommand = If(SqlTransObj Is Nothing, sqlcmd, SqlTransObj.SqlCmd)
+            ParCmd.Parameters.Clear()
             For Each ItemSqlCmdParam As SqlCmdParam In SqlCmdParamList
-                sqlcmd.Parameters.Add(ItemSqlCmdParam.Name, ItemSqlCmdParam.DbType)
-                sqlcmd.Parameters(sqlcmd.Parameters.Count - 1).Value = ItemSqlCmdParam.Value
+                ParCmd.Parameters.Add(ItemSqlCmdParam.Name, ItemSqlCmdParam.DbType)
+                ParCmd.Parameters(ParCmd.Parameters.Count - 1).Value = ItemSqlCmdParam.Value
             Next
 
             If SqlTransObj Is Nothing Then
                 sqldatareader = sqlcmd.ExecuteReader(Me.CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear()
                 sqldatareader = SqlTransObj.SqlCmd.ExecuteReader()
             End If
 
@@ -194,15 +195,16 @@ Partial Public Class Process_Tiket
         End If
 
         Try
+            Dim ParCmd As SqlClient.SqlCommand = If(SqlTransObj Is Nothing, sqlcmd, SqlTransObj.SqlCmd)
+            ParCmd.Parameters.Clear()
             For Each ItemSqlCmdParam As SqlCmdParam In SqlCmdParamList
-                sqlcmd.Parameters.Add(ItemSqlCmdParam.Name, ItemSqlCmdParam.DbType)
-                sqlcmd.Parameters(sqlcmd.Parameters.Count - 1).Value = ItemSqlCmdParam.Value
+                ParCmd.Parameters.Add(ItemSqlCmdParam.Name, ItemSqlCmdParam.DbType)
+                ParCmd.Parameters(ParCmd.Parameters.Count - 1).Value = ItemSqlCmdParam.Value
             Next
 
             If SqlTransObj Is Nothing Then
                 sqldatareader = sqlcmd.ExecuteReader(Me.CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear()
                 sqldatareader = SqlTransObj.SqlCmd.ExecuteReader()
             End If
 

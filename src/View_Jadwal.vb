@@ -280,15 +280,16 @@ Public Class View_Jadwal
             SqlTransObj.SqlCmd.CommandText = Query
         End If
         Try 
+            Dim ParCmd As SqlCommand = If(SqlTransObj Is Nothing, Cm, SqlTransObj.SqlCmd)
+            ParCmd.Parameters.Clear()
             Dim ParItem As SqlCmdParam
             For Each ParItem In SqlCmdParamList
-                Cm.Parameters.Add(ParItem.Name, ParItem.DbType)
-                Cm.Parameters.Item(Cm.Parameters.Count - 1).Value = ParItem.Value
+                ParCmd.Parameters.Add(ParItem.Name, ParItem.DbType)
+                ParCmd.Parameters.Item(ParCmd.Parameters.Count - 1).Value = ParItem.Value
             Next
             If (SqlTransObj Is Nothing) Then
                 Dr = Cm.ExecuteReader(CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear
                 Dr = SqlTransObj.SqlCmd.ExecuteReader
             End If
             R.IsHasResult = AssignResult(Dr)
@@ -382,15 +383,16 @@ Public Class View_Jadwal
             SqlTransObj.SqlCmd.CommandText = String.Format(FView_JadwalSAF, Filter)
         End If
         Try 
+            Dim ParCmd As SqlCommand = If(SqlTransObj Is Nothing, Cm, SqlTransObj.SqlCmd)
+            ParCmd.Parameters.Clear()
             Dim ParItem As SqlCmdParam
             For Each ParItem In SqlCmdParamList
-                Cm.Parameters.Add(ParItem.Name, ParItem.DbType)
-                Cm.Parameters.Item(Cm.Parameters.Count - 1).Value = ParItem.Value
+                ParCmd.Parameters.Add(ParItem.Name, ParItem.DbType)
+                ParCmd.Parameters.Item(ParCmd.Parameters.Count - 1).Value = ParItem.Value
             Next
             If (SqlTransObj Is Nothing) Then
                 Dr = Cm.ExecuteReader(CommandBehaviour)
             Else
-                SqlTransObj.SqlCmd.Parameters.Clear
                 Dr = SqlTransObj.SqlCmd.ExecuteReader
             End If
             R.IsHasResult = AssignResult(Dr)
