@@ -37,6 +37,17 @@ Public Class DataAccessTests
             status.UpdateRow.NamaStatus = "B2"
             Assert.Equal(RESULTTYPE.SUCCESS, status.Update().Result)
             Assert.Equal("B2", db.Scalar("SELECT NamaStatus FROM Administration_Status WHERE KodeStatus = '02'"))
+            Assert.Equal(RESULTTYPE.EMPTY, status.BeginUpdate("09").Result)
+            Assert.Null(status.UpdateRow.NamaStatus)
+
+            ' An update that changes the key reads the row back by its new key and keeps that key for the next update.
+            status.BeginUpdate("01")
+            status.UpdateRow.KodeStatus = "04"
+            Assert.True(status.Update().IsHasResult)
+            Assert.Equal("04", status.Row.KodeStatus)
+            status.UpdateRow.NamaStatus = "A3"
+            status.Update()
+            Assert.Equal("A3", db.Scalar("SELECT NamaStatus FROM Administration_Status WHERE KodeStatus = '04'"))
 
             Assert.True(status.DeleteFilter("KodeStatus = '03'").IsHasResult)
             Assert.Equal(2L, db.Scalar("SELECT COUNT(*) FROM Administration_Status"))
