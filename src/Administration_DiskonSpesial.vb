@@ -134,7 +134,6 @@ Public Class Administration_DiskonSpesial
         End Try
 
         If SqlTransObj Is Nothing Then
-            If SqlDr IsNot Nothing Then SqlDr.Close()
             SqlCmd.Connection.Close()
             SqlCmd.Dispose()
         End If

@@ -142,7 +142,6 @@ Public Class Administration_PriceListRetail
       Result.Result = RESULTTYPE.FAILED
     End Try
     If SqlTransObj Is Nothing Then
-      If Dr IsNot Nothing Then Dr.Close()
       Cmd.Connection.Close()
       Cmd.Dispose()
     End If

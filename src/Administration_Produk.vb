@@ -125,7 +125,6 @@ Public Function GetData() As ExecutionResult
     End Try
 
     If SqlTransObj Is Nothing Then
-        If Dr IsNot Nothing Then Dr.Close()
         Cmd.Connection.Close()
         Cmd.Dispose()
     End If
@@ -350,7 +349,6 @@ Public Function Insert(pKodeProduk As Object, pNamaProduk As Object, pFlag As Ob
     End Try
 
     If SqlTransObj Is Nothing Then
-        If Dr IsNot Nothing Then Dr.Close()
         Cmd.Connection.Close()
         Cmd.Dispose()
     End If
@@ -634,7 +632,6 @@ Public Function Update() As ExecutionResult
     End Try
 
     If SqlTransObj Is Nothing Then
-        If Dr IsNot Nothing Then Dr.Close()
         Cmd.Connection.Close()
         Cmd.Dispose()
     End If

@@ -357,7 +357,6 @@ Partial Public Class Process_PengirimanPaket
         ' belongs to SqlTransObj and stays usable for later calls. On the transactional path sCmd
         ' is Nothing, so calling Dispose there would throw.
         If (SqlTransObj Is Nothing) Then
-            If (oReader IsNot Nothing) Then oReader.Close()
             sCmd.Connection.Close()
             sCmd.Dispose()
         End If
