@@ -16,6 +16,12 @@ Partial Public Class Service1
             _userController.Row.Suspended = CommonCode._No AndAlso _userController.Row.Active = CommonCode._Yes Then
 
             Dim _kodeAgen As String = _userController.Row.EmployeeCode
+            Dim ctlCekPaket As New Process_PengirimanPaket(Common.ConnectionString)
+            If ctlCekPaket.GetDataFilter(String.Format("NoSuratJalan = '{0}' and KodeAgenPenerima <> '{1}'", Replace(p_.NoSuratJalan, "'", "''"), Replace(_kodeAgen, "'", "''"))).IsHasResult Then
+                _result.Message = "Surat Jalan bukan tujuan ke Agen Anda. Silahkan periksa kembali"
+                _result.NoKonfirmasiSuratJalan = String.Empty
+                Return _result
+            End If
             Dim _noKonfirmasiSuratJalan As String = String.Empty
             Dim _noKonfirmasiSuratJalanPrefix As String = String.Format("KF{0}{1}", _kodeAgen.Substring(_kodeAgen.Length - 4), DateTime.Now.ToString("yyMMdd"))
             Dim ctlSj As New Process_KonfirmasiSuratJalan(Common.ConnectionString)
@@ -84,7 +90,7 @@ Partial Public Class Service1
             Dim _listOfData As New List(Of DaftarPengambilanPaket)
             Dim ctlPaket As New ViewTrackingPengirimanPaket(Common.ConnectionString)
             If ctlPaket.GetDataFilter(String.Format("KodeAgenPenerima = '{0}' and convert(varchar(20), TglStatus, 112) >= '{1}' and KodeStatus = '{2}' order by TglStatus desc", _
-                                                    Replace(KodeAgen, "'", "''"), DateTime.Now.ToString("yyyyMMdd"), CommonCode._Status_05)).IsHasResult Then
+                                                    Replace(_userController.Row.EmployeeCode, "'", "''"), DateTime.Now.ToString("yyyyMMdd"), CommonCode._Status_05)).IsHasResult Then
                 For Each row As ViewTrackingPengirimanPaketRow In ctlPaket.Rows
                     Dim _data As New DaftarPengambilanPaket
                     _data.NoPengiriman = row.NoPengiriman
@@ -242,6 +248,14 @@ Partial Public Class Service1
                 Return _result
             End If
 
+            Dim ctlCekPaket As New ViewTrackingPengirimanPaket(Common.ConnectionString)
+            If Not ctlCekPaket.GetDataFilterTopN(String.Format("NoPengiriman = '{0}' and KodeAgenPenerima = '{1}'", _
+                                                            Replace(p_.NoPengiriman, "'", "''"), Replace(_userController.Row.EmployeeCode, "'", "''")), 1).IsHasResult Then
+                _result.Result = CommonCode._Failed
+                _result.Message = String.Format("No Pengiriman {0} bukan tujuan ke Agen Anda. Silahkan periksa kembali", p_.NoPengiriman)
+                Return _result
+            End If
+
             Dim _trackingRemark As String = String.Empty
             If p_.NamaPenerima <> String.Empty Then
                 _trackingRemark = String.Format("Paket diterima oleh {0}", p_.NamaPenerima)
@@ -271,12 +285,15 @@ Partial Public Class Service1
                             Dim _fullUrl As String = String.Format("{0}{1}", GetSignaturePenerimaanPaketImageUrl(), _fileName)
                             Dim _byte As Byte() = Nothing
                             _byte = Convert.FromBase64String(p_.SignatureBase64String)
-                            Dim _mstream As New System.IO.MemoryStream(_byte, 0, _byte.Length)
-                            _mstream.Write(_byte, 0, _byte.Length)
-                            Dim _bitmap As Bitmap = New Bitmap(_mstream)
-                            _bitmap.Save(_fullUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+                            Using _mstream As New System.IO.MemoryStream(_byte, 0, _byte.Length)
+                                _mstream.Write(_byte, 0, _byte.Length)
+                                Using _bitmap As Bitmap = New Bitmap(_mstream)
+                                    _bitmap.Save(_fullUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+                                End Using
+                            End Using
                         End If
                     Catch ex As Exception
+                        _result.Message = "Paket diterima, namun tanda tangan gagal disimpan"
 
                     End Try
                 End If
@@ -288,18 +305,23 @@ Partial Public Class Service1
                             Dim _fullUrl As String = String.Format("{0}{1}", GetFotoPenerimaanPaketImageUrl(), _fileName)
                             Dim _byte As Byte() = Nothing
                             _byte = Convert.FromBase64String(p_.FotoBase64String)
-                            Dim _mstream As New System.IO.MemoryStream(_byte, 0, _byte.Length)
-                            _mstream.Write(_byte, 0, _byte.Length)
-                            Dim _bitmap As Bitmap = New Bitmap(_mstream)
-                            _bitmap.Save(_fullUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+                            Using _mstream As New System.IO.MemoryStream(_byte, 0, _byte.Length)
+                                _mstream.Write(_byte, 0, _byte.Length)
+                                Using _bitmap As Bitmap = New Bitmap(_mstream)
+                                    _bitmap.Save(_fullUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+                                End Using
+                            End Using
                         End If
                     Catch ex As Exception
+                        _result.Message = "Paket diterima, namun foto gagal disimpan"
 
                     End Try
                 End If
 
-                _result.Result = CommonCode._Success
-                _result.Message = String.Empty
+                If String.IsNullOrEmpty(_result.Message) Then
+                    _result.Result = CommonCode._Success
+                    _result.Message = String.Empty
+                End If
                 Return _result
             End If
         Else
@@ -323,8 +345,8 @@ Partial Public Class Service1
                 Return _result
             Else
                 ' Atur filter
-                p_.NamaPengirim = p_.NamaPengirim.Replace("'", "''")
-                p_.NamaPenerima = p_.NamaPenerima.Replace("'", "''")
+                p_.NamaPengirim = Replace(p_.NamaPengirim, "'", "''")
+                p_.NamaPenerima = Replace(p_.NamaPenerima, "'", "''")
 
                 Dim _filter As String = String.Format("NoPengiriman like '%{0}%' and convert(varchar(30), TglPengiriman, 126) like '%{1}%' and NamaCustomer like '%{2}%' and TelpCustomer like '%{3}%' and NamaPenerima like '%{4}%' and TelpPenerima like '%{5}%' and (KodeAgen = '{6}' or KodeAgenPenerima = '{6}') order by TglPengiriman",
                                                       Replace(p_.NoPengiriman, "'", "''"), Replace(p_.TglPengiriman, "'", "''"), p_.NamaPengirim, Replace(p_.TelpPengirim, "'", "''"), p_.NamaPenerima, Replace(p_.TelpPenerima, "'", "''"), _kodeAgen)
