@@ -119,9 +119,10 @@ Partial Public Class Service1
                     Dim FileSignaturePhysicalPath As String = $"{GetSignaturePenerimaanPaketImageUrl()}{ViewTrackingPengirimanPaket.Row.NoPengiriman}.jpg"
                     If File.Exists(FileSignaturePhysicalPath) Then
                         Try
-                            Dim FileSignatureContent = New BinaryReader(File.OpenRead(FileSignaturePhysicalPath))
+                            Using FileSignatureContent = New BinaryReader(File.OpenRead(FileSignaturePhysicalPath))
                             Dim FileBinaryString() As Byte = FileSignatureContent.ReadBytes(FileSignatureContent.BaseStream.Length)
                             RtnOutput.SignatureBase64String = Convert.ToBase64String(FileBinaryString, 0, FileBinaryString.Length)
+                            End Using
                         Catch ex As Exception
                         End Try
                     End If
@@ -129,9 +130,10 @@ Partial Public Class Service1
                     Dim FileFotoPhysicalPath As String = $"{GetFotoPenerimaanPaketImageUrl()}{ViewTrackingPengirimanPaket.Row.NoPengiriman}.jpg"
                     If File.Exists(FileFotoPhysicalPath) Then
                         Try
-                            Dim FileFotoContent = New BinaryReader(File.OpenRead(FileFotoPhysicalPath))
+                            Using FileFotoContent = New BinaryReader(File.OpenRead(FileFotoPhysicalPath))
                             Dim FileBinaryString() As Byte = FileFotoContent.ReadBytes(FileFotoContent.BaseStream.Length)
                             RtnOutput.FotoBase64String = Convert.ToBase64String(FileBinaryString, 0, FileBinaryString.Length)
+                            End Using
                         Catch ex As Exception
                         End Try
                     End If
