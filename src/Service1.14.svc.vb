@@ -82,7 +82,7 @@ Partial Public Class Service1
                                 Bus.WaktuTibaRestoran = row.WaktuTibaRestoran.Value.ToString("dd MMMM yyyy HH:mm")
                             End If
 
-                            If (row.WaktuTibaRestoran.Value.Date = DateTime.Now.Date) Then
+                            If (row.WaktuTibaRestoran.HasValue AndAlso row.WaktuTibaRestoran.Value.Date = DateTime.Now.Date) Then
                                 ListBus.Add(Bus)
                             End If
                         Next
@@ -257,12 +257,15 @@ Partial Public Class Service1
                             bytes = Convert.FromBase64String(p_.Photo)
                             Using stream As IO.Stream = New IO.MemoryStream(bytes, 0, bytes.Length)
                                 stream.Write(bytes, 0, bytes.Length)
+                                stream.Position = 0
                                 Using bmp As New Bitmap(stream)
                                     bmp.Save(ImageUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
                                 End Using
                             End Using
                         Catch ex As Exception
-
+                            ProcessClaimBonDS.DeleteByKey(Idx)
+                            Ret.Result = CommonCode._Failed
+                            Ret.Message = "Input Klaim Bon Perjalanan Gagal."
                         End Try
                     End If
 
@@ -345,7 +348,7 @@ Partial Public Class Service1
 
                 For Each rowTicket As ViewTicketRow In DataTicket.Rows
                     strPrice += rowTicket.Harga
-                    seatNo &= rowTicket.NomorBangku.Substring(1)
+                    seatNo &= If(seatNo = "", "", ", ") & rowTicket.NomorBangku.Substring(1)
                 Next
 
                 If TiketDS.UpdateFilter(String.Format("BookingId='{0}' AND BookingStatus='BOOKED'", bookingId.Replace("'", "''")), String.Format("BookingStatus='ISSUED', PaymentNo='{0}', PaymentDate='{1}'", If(paymentNo, "").Replace("'", "''"), paymentDate)).Result = RESULTTYPE.SUCCESS Then
