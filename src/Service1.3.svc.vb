@@ -56,6 +56,10 @@ Partial Public Class Service1
                 If __Administration_City.GetDataByKey(__Administration_RuteLayanan.Row.Destination).IsHasResult Then
                     _DestinationCity = __Administration_City.Row.NamaKota
                 End If
+            Else
+                _result.TotalFailed = p_.SeatNumberList.Count
+
+                Return _result
             End If
 
             'assign Kode Pickup point for Pulo gebang
@@ -90,7 +94,7 @@ Partial Public Class Service1
 
                     Return _result
                 Else
-                    If (jumlahBangkuStanding + p_.SeatNumberList.Count) > 10 Then
+                    If (jumlahBangkuStanding + p_.SeatNumberList.Where(Function(x) x.ToString.Contains("STAND")).Count) > 10 Then
                         _result.Result = _Failed & ", Sorry, only " & (10 - jumlahBangkuStanding) & " ticket(s) for standing available."
                         _result.TotalFailed = p_.SeatNumberList.Count
 
@@ -146,7 +150,7 @@ Partial Public Class Service1
                     Dim harga_value As String = "0"
 
                     'cek Harga data exist
-                    If __Administration_RuteLayanan.Row.KodeTipeBus = "EDD-36" Or __Administration_RuteLayanan.Row.KodeTipeBus = "EXE-20" Then
+                    If (__Administration_RuteLayanan.Row.KodeTipeBus = "EDD-36" Or __Administration_RuteLayanan.Row.KodeTipeBus = "EXE-20") AndAlso Not (p_.SeatNumberList(i) Like "STAND*") Then
                         nomorBangku = String.Format("{0}{1}", _KodeBangkuBus, GetNoBangkuBus(__Administration_RuteLayanan.Row.KodeTipeBus, p_.SeatNumberList(i), True))
 
                         Dim _posisiKursi As String = ""
@@ -205,7 +209,7 @@ Partial Public Class Service1
                      , p_.KodePickup, p_.KodeDestinasi, _userEmployee, _No, Nothing, Nothing, _No, Nothing, Nothing, _No, p_.UserId, GetDateNow, Nothing, Nothing, Nothing, Nothing _
                      , p_.IdentityNo, p_.IdentityType, p_.IdMenuMakanan, Nothing, Nothing)
 
-                    If p_.KodePerjalanan Like "BS*" Then
+                    If __execResult.Result = RESULTTYPE.SUCCESS AndAlso p_.KodePerjalanan Like "BS*" Then
                         Dim listPassenger As List(Of DipassPenumpang) = New List(Of DipassPenumpang)
                         Dim _dipassPenumpang As DipassPenumpang = New DipassPenumpang
 
