@@ -75,9 +75,9 @@ Partial Public Class Service1
 
         If JumlahBagasi > 0 Then
           For i As Integer = 0 To JumlahBagasi - 1
-            ' The code is "KT", the current time to the second, and the trip code with "BS"
-            ' removed.
-            Dim KodeTiket As String = String.Format("{0}{1}", "KT", DateTime.Now.ToString("yyMMddHHmmss")) & KodePerjalanan.Replace("BS", "")
+            ' The code is "KT", the current time to the second plus one second a ticket, and the
+            ' trip code with "BS" removed.
+            Dim KodeTiket As String = String.Format("{0}{1}", "KT", DateTime.Now.AddSeconds(i).ToString("yyMMddHHmmss")) & KodePerjalanan.Replace("BS", "")
             agenFinder.Insert(KodeTiket, KodePerjalanan, NomorBangku & i + 1, "BAGASI", "", HargaBagasi, CommonCode._No, Nothing, Nothing, "p_.KodePickup", "p_.KodeDestinasi", "KodeAgen", CommonCode._No, Nothing, _
                                 Nothing, CommonCode._No, Nothing, Nothing, CommonCode._No, UserId, Common.GetDateNow, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
           Next
@@ -119,7 +119,7 @@ Partial Public Class Service1
         fromTiket.SelectScript(String.Format(My.Resources.Resources.QuerySPJ_3, Replace(KodePerjalanan, "'", "''")))
         If fromTiket.RunnerDataSet.Tables(0).Rows.Count > 0 Then
           For i = 0 To fromTiket.RunnerDataSet.Tables(0).Rows.Count - 1
-            sDaftarAgen += String.Format("{0} ORG NAIK DARI {1}", fromTiket.RunnerDataSet.Tables(0).Rows(i)("TotalTiket"), fromTiket.RunnerDataSet.Tables(0).Rows(i)("PickupPoint"))
+            sDaftarAgen += String.Format("{0} ORG NAIK DARI {1}", fromTiket.RunnerDataSet.Tables(0).Rows(i)("TotalTiket"), fromTiket.RunnerDataSet.Tables(0).Rows(i)("PickupPoint")) & vbNewLine
           Next
         End If
 
