@@ -80,6 +80,7 @@ Partial Public Class Service1
         Dim EmployeeCode As String = ""
         If dataAgentBadan.GetDataFilter(String.Format("KodeAgen = '{0}'", QuoteSqlValue(KodeAgen))).IsHasResult Then
             EmployeeCode = dataAgentBadan.Row.KodePickup
+            Dim CommissionAgenTiket As Double = CommissionBadanAgen
             Dim TotalHargaSavana As Double = 0
             Dim TotalComissionSavana As Double = 0
             Dim TicketSoldSavana As Integer = 0
@@ -115,6 +116,8 @@ Partial Public Class Service1
                 End If
                 CommissionBadanAgen = CommissionBadanAgen * (FirstPriceSavana - TicketSoldSavana * AgentFee)
                 CommissionBadanAgen = CommissionBadanAgen + (TicketSoldSavana * HandlingPassenger)
+            Else
+                CommissionBadanAgen = CommissionAgenTiket
             End If
         End If
         Return CommissionBadanAgen
@@ -214,6 +217,7 @@ Partial Public Class Service1
                             Dim TotalHargaSavana As Double = 0
                             Dim TotalComissionSavana As Double = 0
                             Dim TicketSoldSavana As Integer = 0
+                            Dim NetIncomeAwal As Double = NetIncomeBagasi
 
                             CommissionBadanAgen = dataAgentBadan.Row.Komisi / 100
                             HandlingPassenger = dataAgentBadan.Row.HandlingPassenger
@@ -256,7 +260,7 @@ Partial Public Class Service1
                             If Details <> "" Then
                                 Details = Details + ","
                             End If
-                            Details = Details + dataAgentBadan.Row.KodeAgen + "-" + CommissionBadanAgen.ToString + "-" + NetIncomeBagasi.ToString + "-" + TicketSoldSavana.ToString
+                            Details = Details + dataAgentBadan.Row.KodeAgen + "-" + CommissionBadanAgen.ToString + "-" + (NetIncomeBagasi - NetIncomeAwal).ToString + "-" + TicketSoldSavana.ToString
                         End If
                     Next
                 End If

@@ -44,6 +44,8 @@ Public Class CommissionTests
             ' EXE fee row: 15% of (2 x 100000 - 2 x Sales 3000), plus handling 2 x 2000; no meal cut (PotonganMakanan No).
             Assert.Equal(33100.0, New Service1().GetKomisiAgen("J1", "AG01", komisi), 6)
             Assert.Equal(10.0, komisi)
+            ' J2 has no pooled tickets: the agent's own BAC tickets, 10% of (240000 - 2 x 10000 - 2 x 5000) - 2 x 2000.
+            Assert.Equal(17000.0, New Service1().GetKomisiAgen("J2", "AG01", komisi), 6)
         End Using
     End Sub
 
@@ -68,7 +70,7 @@ Public Class CommissionTests
             ' PK1 -> AG01: 15% of (200000 - 6000) + 4000 = 33100; PK2 -> AG02 (its own ticket too): 8% of 200000 + 2000 = 18000.
             Dim r = New Service1().GetKomisiAndNetIncomeAgen("J1", "AG0166", 100000, details, sold)
             Assert.Equal("18000-368900", r)
-            Assert.Equal("AG01-33100-186900-2,AG02-18000-368900-2", details)
+            Assert.Equal("AG01-33100-186900-2,AG02-18000-182000-2", details)
             Assert.Equal(4, sold)
         End Using
     End Sub
