@@ -84,7 +84,7 @@ Partial Public Class Service1
             vUser.Row.Suspended = _No AndAlso vUser.Row.Active = _Yes Then
 
             Dim vCustomer As New Administration_CustomerB2B(Common.ConnectionString)
-            If vCustomer.GetDataFilter($"KodeAgen = '{Replace(KodeAgen, "'", "''")}' and Status = '{_Aktif}' order by CO desc").IsHasResult Then
+            If KodeAgen = vUser.Row.EmployeeCode AndAlso vCustomer.GetDataFilter($"KodeAgen = '{Replace(KodeAgen, "'", "''")}' and Status = '{_Aktif}' order by CO desc").IsHasResult Then
                 For Each vData In vCustomer.Rows
                     Dim vAddData As New CustomerB2BList
                     vAddData.KodeCustomer = vData.KodeCustomer
