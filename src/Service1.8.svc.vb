@@ -36,7 +36,7 @@ Partial Public Class Service1
             '       Berat Final = Berat Real
             Dim BeratFinal As Decimal
             BeratFinal = p_.Berat * p_.Qty
-            If BeratDimensi > p_.Berat Then
+            If BeratDimensi > BeratFinal Then
                 BeratFinal = BeratDimensi
             End If
 
