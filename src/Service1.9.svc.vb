@@ -329,6 +329,9 @@ Partial Public Class Service1
             Dim _List_ As New List(Of PengirimanPaketHariIni)
 
             Dim ViewPengirimanPaketHariIni_ As New ViewPengirimanPaketHariIni(Common.ConnectionString)
+            If Not String.Equals(KodeAgen, Security_WebUser_.Row.EmployeeCode, StringComparison.OrdinalIgnoreCase) Then
+                Return Result_
+            End If
             If ViewPengirimanPaketHariIni_.GetDataFilter(String.Format("KodeAgen = '{0}' and FlagProduk <> '{1}' order by TglPengiriman desc", Replace(KodeAgen, "'", "''"), "M")).IsHasResult Then
                 For Each _Row As ViewPengirimanPaketHariIniRow In ViewPengirimanPaketHariIni_.Rows
                     Dim _Result As New PengirimanPaketHariIni
@@ -345,7 +348,7 @@ Partial Public Class Service1
                     _Result.KodeProduk = _Row.KodeProduk
                     _Result.NamaProduk = _Row.NamaProduk
                     _Result.Qty = _Row.Qty
-                    _Result.BeratFinal = _Row.BeratFinal.Value
+                    _Result.BeratFinal = _Row.BeratFinal.GetValueOrDefault()
                     _Result.PaketKonten = _Row.PaketKonten
                     _Result.TotalBiayaKirim = _Row.TotalBiayaKirim.Value
                     _Result.KodeAgen = _Row.KodeAgen
@@ -379,6 +382,9 @@ Partial Public Class Service1
             Dim _List_ As New List(Of PengirimanPaketRiwayat)
 
             Dim ViewPengirimanPaketRiwayat_ As New ViewPengirimanPaketRiwayat(Common.ConnectionString)
+            If Not String.Equals(KodeAgen, Security_WebUser_.Row.EmployeeCode, StringComparison.OrdinalIgnoreCase) Then
+                Return Result_
+            End If
             Dim _ExecutionResult As ExecutionResult = Nothing
 
             Dim _StartDate As String = CDate(StartDate).ToString("yyyyMMdd")
@@ -408,7 +414,7 @@ Partial Public Class Service1
                     _Result.KodeProduk = _Row.KodeProduk
                     _Result.NamaProduk = _Row.NamaProduk
                     _Result.Qty = _Row.Qty
-                    _Result.BeratFinal = _Row.BeratFinal.Value
+                    _Result.BeratFinal = _Row.BeratFinal.GetValueOrDefault()
                     _Result.PaketKonten = _Row.PaketKonten
                     _Result.TotalBiayaKirim = _Row.TotalBiayaKirim.Value
                     _Result.KodeAgen = _Row.KodeAgen
