@@ -362,7 +362,7 @@ Partial Public Class Service1
                         For Each dtTiket_Row As Process_TiketRow In dtTiket.Rows
                             If _KodeTipeBus = "EDD-36" Or _KodeTipeBus = "EXE-20" Then
                                 listAllSeatBus.Remove(GetNoBangkuBus(_KodeTipeBus, dtTiket_Row.NomorBangku.Substring(1), False))
-                            Else
+                            ElseIf Not dtTiket_Row.NomorBangku.StartsWith("STAND", StringComparison.OrdinalIgnoreCase) Then
                                 listAllSeatBus.Remove(RemoveNonNumericCharacters(dtTiket_Row.NomorBangku))
                             End If
                         Next
