@@ -119,8 +119,8 @@ Partial Public Class Process_Tiket
     End Function
 
     ''' <summary>
-    ''' Returns True when GetDataByKey finds a result for this trip and seat. Any exception also
-    ''' yields False, so an error looks the same as no match.
+    ''' Returns True when GetDataByKey finds a result for this trip and seat. Any exception is
+    ''' passed on to the caller, so an error is not taken as no match.
     ''' </summary>
     Public Function IsKeyAvailable(pKodePerjalanan As String,pNomorBangku As String) As Boolean
         Try
