@@ -42,7 +42,7 @@ Partial Public Class Service1
             retVal.TelpPenerima = View.Row.TelpPenerima
             retVal.PickupPoint = View.Row.PickupPoint
             retVal.DestinationPoint = View.Row.DestinationPoint
-            retVal.BeratFinal = View.Row.BeratFinal.Value
+            retVal.BeratFinal = View.Row.BeratFinal.GetValueOrDefault()
             If View.Row.TipeCustomer = _Retail Then
                 retVal.QtyOrKoli = View.Row.Qty
             Else
@@ -198,7 +198,7 @@ Partial Public Class Service1
                     newPengirimanHariIni.KodeProduk = row.KodeProduk
                     newPengirimanHariIni.NamaProduk = row.NamaProduk
                     newPengirimanHariIni.Qty = row.Qty
-                    newPengirimanHariIni.BeratFinal = row.BeratFinal.Value
+                    newPengirimanHariIni.BeratFinal = row.BeratFinal.GetValueOrDefault()
                     newPengirimanHariIni.PaketKonten = row.PaketKonten
                     newPengirimanHariIni.TotalBiayaKirim = row.TotalBiayaKirim.Value
                     newPengirimanHariIni.KodeAgen = row.KodeAgen

@@ -220,7 +220,7 @@ Partial Public Class Service1
                     row.DestinationPoint = row_PengirimanPaket.DestinationPoint
                     row.NamaProduk = row_PengirimanPaket.NamaProduk
                     row.Qty = row_PengirimanPaket.Qty
-                    row.BeratFinal = row_PengirimanPaket.BeratFinal.Value
+                    row.BeratFinal = row_PengirimanPaket.BeratFinal.GetValueOrDefault()
                     row.PaketKonten = row_PengirimanPaket.PaketKonten
                     row.TotalBiayaKirim = row_PengirimanPaket.TotalBiayaKirim.Value
                     row.KodeAgen = row_PengirimanPaket.KodeAgen
