@@ -345,7 +345,7 @@ Partial Public Class Service1
 
             Dim DaftarPengiriman As New List(Of DaftarPengirimanBelumDiambil)
             Dim ViewTrackingPengirimanPaket As New ViewTrackingPengirimanPaket(ConnectionString)
-            If Not ViewTrackingPengirimanPaket.GetDataFilter($"KodeAgenPenerima = '{KodeAgen?.Replace("'", "''")}' and convert(varchar(20), TglKonfirmasi, 112) < '{Date.Now.ToString("yyyyMMdd")}' and KodeStatus = '{_Status_04}' order by TglPengiriman").IsHasResult Then
+            If KodeAgen <> SecurityWebUser.Row.EmployeeCode OrElse Not ViewTrackingPengirimanPaket.GetDataFilter($"KodeAgenPenerima = '{KodeAgen?.Replace("'", "''")}' and convert(varchar(20), TglKonfirmasi, 112) < '{Date.Now.ToString("yyyyMMdd")}' and KodeStatus = '{_Status_04}' order by TglPengiriman").IsHasResult Then
                 Return RtnOutput
             End If
             For Each Row As ViewTrackingPengirimanPaketRow In ViewTrackingPengirimanPaket.Rows

@@ -206,7 +206,7 @@ Partial Public Class Service1
             Dim Result As New List(Of DataPengirimanTersediaSuratJalan)
 
             Dim PengirimanPaketTersedias As New ViewPengirimanPaketTersedia(Common.ConnectionString)
-            If PengirimanPaketTersedias.GetDataFilter("KodeDestinasi = '" & Replace(KodeDestinasi, "'", "''") & "' and KodeAgen = '" & Replace(KodeAgen, "'", "''") & "' order by TglPengiriman desc").IsHasResult Then
+            If KodeAgen = SecurityPOs.Row.EmployeeCode AndAlso PengirimanPaketTersedias.GetDataFilter("KodeDestinasi = '" & Replace(KodeDestinasi, "'", "''") & "' and KodeAgen = '" & Replace(KodeAgen, "'", "''") & "' order by TglPengiriman desc").IsHasResult Then
 
                 For Each row_PengirimanPaket As ViewPengirimanPaketTersediaRow In PengirimanPaketTersedias.Rows
                     Dim row As New DataPengirimanTersediaSuratJalan
