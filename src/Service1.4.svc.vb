@@ -243,10 +243,12 @@ Partial Public Class Service1
                 Dim imageBytes As Byte() = Nothing
                 Try
                     imageBytes = Convert.FromBase64String(p_.ImageBase64String)
-                    Dim _imageStream As New System.IO.MemoryStream(imageBytes, 0, imageBytes.Length)
-                    _imageStream.Write(imageBytes, 0, imageBytes.Length)
-                    Dim _bmpImage As Bitmap = New Bitmap(_imageStream)
-                    _bmpImage.Save(_imageUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+                    Using _imageStream As New System.IO.MemoryStream(imageBytes, 0, imageBytes.Length)
+                        _imageStream.Write(imageBytes, 0, imageBytes.Length)
+                        Using _bmpImage As Bitmap = New Bitmap(_imageStream)
+                            _bmpImage.Save(_imageUrl, System.Drawing.Imaging.ImageFormat.Jpeg)
+                        End Using
+                    End Using
                 Catch ex As Exception
                 End Try
             End If

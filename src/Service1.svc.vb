@@ -102,10 +102,12 @@ Partial Public Class Service1
                     Dim bmpImage As Byte() = Nothing
                     Try
                         bmpImage = Convert.FromBase64String(p_.Image1)
-                        Dim ms As New MemoryStream(bmpImage, 0, bmpImage.Length)
-                        ms.Write(bmpImage, 0, bmpImage.Length)
-                        Dim bmp As New System.Drawing.Bitmap(ms)
-                        bmp.Save(fFullName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                        Using ms As New MemoryStream(bmpImage, 0, bmpImage.Length)
+                            ms.Write(bmpImage, 0, bmpImage.Length)
+                            Using bmp As New System.Drawing.Bitmap(ms)
+                                bmp.Save(fFullName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                            End Using
+                        End Using
                     Catch ex As Exception
                     End Try
                 End If
@@ -114,10 +116,12 @@ Partial Public Class Service1
                     Dim bmpImage As Byte() = Nothing
                     Try
                         bmpImage = Convert.FromBase64String(p_.Image2)
-                        Dim ms As New MemoryStream(bmpImage, 0, bmpImage.Length)
-                        ms.Write(bmpImage, 0, bmpImage.Length)
-                        Dim bmp As New System.Drawing.Bitmap(ms)
-                        bmp.Save(fFullName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                        Using ms As New MemoryStream(bmpImage, 0, bmpImage.Length)
+                            ms.Write(bmpImage, 0, bmpImage.Length)
+                            Using bmp As New System.Drawing.Bitmap(ms)
+                                bmp.Save(fFullName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                            End Using
+                        End Using
                     Catch ex As Exception
                     End Try
                 End If
