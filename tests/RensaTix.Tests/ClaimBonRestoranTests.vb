@@ -54,6 +54,11 @@ Public Class ClaimBonRestoranTests
             p.Photo = ""
             Assert.Equal("Success", New Service1().InsertClaimBon(p).Result)
             Assert.Equal(DBNull.Value, db.Scalar("SELECT Photo FROM Process_ClaimBon WHERE Idx = 9"))
+            ' A photo that is no image keeps no claim.
+            p.Photo = "AAAA"
+            res = New Service1().InsertClaimBon(p)
+            Assert.Equal({"Failed", "Input Klaim Bon Perjalanan Gagal."}, {res.Result, res.Message})
+            Assert.Equal(0L, db.Scalar("SELECT COUNT(*) FROM Process_ClaimBon WHERE Idx > 9"))
         End Using
     End Sub
 

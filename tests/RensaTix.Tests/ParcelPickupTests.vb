@@ -110,6 +110,11 @@ Public Class ParcelPickupTests
             Assert.Equal(CommonCode._Failed, again.Result)
             Assert.StartsWith("Paket sudah diterima sebelumnya pada (", again.Message)
             Assert.Equal(1L, db.Scalar("SELECT COUNT(*) FROM Process_Tracking WHERE NoPengiriman = 'P1'"))
+
+            ' A parcel addressed to another agent is not picked up here.
+            Parcel(db, "P3", "AG02", "04")
+            Assert.Equal("No Pengiriman P3 bukan tujuan ke Agen Anda. Silahkan periksa kembali", Pickup(db, "P3").Message)
+            Assert.Equal("04", db.Scalar("SELECT KodeStatus FROM Process_PengirimanPaket WHERE NoPengiriman = 'P3'"))
         End Using
     End Sub
 

@@ -86,6 +86,8 @@ Public Class ParcelTariffTests
             Assert.Equal(210000D, svc.CekTarifRetail(Retail("PAKET", 25)).TotalBiayaTanpaAsuransi)  ' + 10 x 8000 + 5 x 6000
             Dim q = Retail("PAKET", 2) : q.Qty = 3
             Assert.Equal(60000D, svc.CekTarifRetail(q).TotalBiayaTanpaAsuransi)                    ' weight x qty
+            Dim d = Retail("PAKET", 10) : d.Qty = 2 : d.Panjang = 50 : d.Lebar = 40 : d.Tinggi = 45
+            Assert.Equal(180000D, svc.CekTarifRetail(d).TotalBiayaTanpaAsuransi)                   ' real 2 x 10 kg beats dimensional 15 kg
             Assert.Equal(15000D, svc.CekTarifRetail(Retail("DOKUMEN", 1)).TotalBiayaTanpaAsuransi)  ' document minimum
             Assert.Equal(123000D, svc.CekTarifRetail(Retail("DOKUMEN", 12)).TotalBiayaTanpaAsuransi) ' 15000 + 10 x 10000 + 1 x 8000
         End Using

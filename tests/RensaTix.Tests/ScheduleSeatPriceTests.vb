@@ -80,6 +80,9 @@ Public Class ScheduleSeatPriceTests
             Dim b = New Service1().JadwalPerjalananSettings("BJR001", "u1", TestDb.Auth, TestDb.Code)
             Assert.Equal(("JKT", "Jakarta"), (b.RLPickup.Single().KodePickup, b.RLPickup.Single().PickupPoint))
             Assert.Equal("Surabaya", b.RLDestination.Single().DestinationPoint)
+            ' A standing ticket takes no numbered seat: seat 6 stays free.
+            Ticket(db, "BS001", "STAND6")
+            Assert.Equal({"1", "4", "5", "6"}, New Service1().JadwalPerjalananSettings("BS001", "u1", TestDb.Auth, TestDb.Code).AvailableNumber)
         End Using
     End Sub
 

@@ -86,6 +86,10 @@ Public Class TicketTests
             r = svc.BeliTiket(Order("BS0002", {"7", "8"}, {"Budi", "O'Neil"}, {"0", "0"}))
             Assert.Equal({"Failed, Sorry, passsenger name contains apostrophe (') symbol.", "2"}, {r.Result, r.TotalFailed.ToString()})
             Assert.Equal(11L, db.Scalar("SELECT count(*) FROM Process_Tiket"))
+            ' Only the standing seats of an order count against the ten: 8 sold + 1 fits beside two numbered seats.
+            db.Exec("DELETE FROM Process_Tiket WHERE KodeTiket IN ('KTS10', 'KTS11')")
+            r = svc.BeliTiket(Order("BS0002", {"7", "8", "STAND9"}, {"A", "B", "C"}, {"0", "0", "0"}))
+            Assert.Equal({"Success", "3"}, {r.Result, r.TotalSuccess.ToString()})
         End Using
     End Sub
 
