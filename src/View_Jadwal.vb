@@ -1404,12 +1404,12 @@ Public Class View_Jadwal
             NewRow.KodeBus = IIf((Items(2) = vbNullChar),Nothing,Items(2))
             NewRow.KodeDriver = IIf((Items(3) = vbNullChar),Nothing,Items(3))
             NewRow.KodeKenek = IIf((Items(4) = vbNullChar),Nothing,Items(4))
-            If (Items(5) = vbNullChar) Then
+            If (vbNullChar.Equals(Items(5))) Then
                 NewRow.WaktuKeberangkatan = Nothing
             Else
                 NewRow.WaktuKeberangkatan = Items(5)
             End If
-            If (Items(6) = vbNullChar) Then
+            If (vbNullChar.Equals(Items(6))) Then
                 NewRow.WaktuSampai = Nothing
             Else
                 NewRow.WaktuSampai = Items(6)
@@ -1418,13 +1418,13 @@ Public Class View_Jadwal
             NewRow.KodeDriver2 = IIf((Items(8) = vbNullChar),Nothing,Items(8))
             NewRow.Status = IIf((Items(9) = vbNullChar),Nothing,Items(9))
             NewRow.CB = IIf((Items(10) = vbNullChar),Nothing,Items(10))
-            If (Items(11) = vbNullChar) Then
+            If (vbNullChar.Equals(Items(11))) Then
                 NewRow.CO = Nothing
             Else
                 NewRow.CO = Items(11)
             End If
             NewRow.MB = IIf((Items(12) = vbNullChar),Nothing,Items(12))
-            If (Items(13) = vbNullChar) Then
+            If (vbNullChar.Equals(Items(13))) Then
                 NewRow.MO = Nothing
             Else
                 NewRow.MO = Items(13)
@@ -1433,17 +1433,17 @@ Public Class View_Jadwal
             NewRow.KodeJadwalRute = IIf((Items(15) = vbNullChar),Nothing,Items(15))
             NewRow.Tripcode = IIf((Items(16) = vbNullChar),Nothing,Items(16))
             NewRow.KodeRestoran = IIf((Items(17) = vbNullChar),Nothing,Items(17))
-            If (Items(18) = vbNullChar) Then
+            If (vbNullChar.Equals(Items(18))) Then
                 NewRow.WaktuTibaRestoran = Nothing
             Else
                 NewRow.WaktuTibaRestoran = Items(18)
             End If
-            If (Items(19) = vbNullChar) Then
+            If (vbNullChar.Equals(Items(19))) Then
                 NewRow.Harga = Nothing
             Else
                 NewRow.Harga = Items(19)
             End If
-            If (Items(20) = vbNullChar) Then
+            If (vbNullChar.Equals(Items(20))) Then
                 NewRow.PotonganHarga = Nothing
             Else
                 NewRow.PotonganHarga = Items(20)
