@@ -1037,13 +1037,13 @@ Public Class Administration_PickupPoint
             r.CB = Items(5)
             r.CO = Items(6)
             r.MB = IIf(Items(7) = vbNullChar, Nothing, Items(7))
-            If Items(8) = vbNullChar Then
+            If vbNullChar.Equals(Items(8)) Then
                 r.MO = Nothing
             Else
                 r.MO = Items(8)
             End If
-            r.TargetPenumpang = IIf(Items(9) = vbNullChar, Nothing, Items(9))
-            If Items(10) = vbNullChar Then
+            r.TargetPenumpang = IIf(vbNullChar.Equals(Items(9)), Nothing, Items(9))
+            If vbNullChar.Equals(Items(10)) Then
                 r.TargetOccRate = Nothing
             Else
                 r.TargetOccRate = Items(10)

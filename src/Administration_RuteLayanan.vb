@@ -1340,13 +1340,13 @@ Public Class Administration_RuteLayanan
       newRow.Origin = Items(2)
       newRow.Destination = Items(3)
       
-      If Items(4) = vbNullChar Then
+      If vbNullChar.Equals(Items(4)) Then
         newRow.HargaRekomendasi = Nothing
       Else
         newRow.HargaRekomendasi = CDec(Items(4))
       End If
 
-      If Items(5) = vbNullChar Then
+      If vbNullChar.Equals(Items(5)) Then
         newRow.PotonganHarga = Nothing
       Else
         newRow.PotonganHarga = CDec(Items(5))
@@ -1354,19 +1354,19 @@ Public Class Administration_RuteLayanan
       newRow.Catatan = IIf(Items(6) = vbNullChar, Nothing, Items(6))
       newRow.Catatan2 = IIf(Items(7) = vbNullChar, Nothing, Items(7))
       
-      If Items(8) = vbNullChar Then
+      If vbNullChar.Equals(Items(8)) Then
         newRow.LamaPerjalanan = Nothing
       Else
         newRow.LamaPerjalanan = CDate(Items(8))
       End If
 
-      If Items(9) = vbNullChar Then
+      If vbNullChar.Equals(Items(9)) Then
         newRow.UangMakan = Nothing
       Else
         newRow.UangMakan = CDec(Items(9))
       End If
 
-      If Items(10) = vbNullChar Then
+      If vbNullChar.Equals(Items(10)) Then
         newRow.UangBekal = Nothing
       Else
         newRow.UangBekal = CDec(Items(10))
@@ -1375,7 +1375,7 @@ Public Class Administration_RuteLayanan
       newRow.CO = CDate(Items(12))
       newRow.MB = IIf(Items(13) = vbNullChar, Nothing, Items(13))
       
-      If Items(14) = vbNullChar Then
+      If vbNullChar.Equals(Items(14)) Then
         newRow.MO = Nothing
       Else
         newRow.MO = CDate(Items(14))

@@ -1073,7 +1073,7 @@ Public Class Administration_RuteLayanan_Destination
             n.KodeRute = Items(1)
             n.KodeDestinasi = Items(2)
             n.NoUrutan = Items(3)
-            If Items(4) = vbNullChar Then
+            If vbNullChar.Equals(Items(4)) Then
                 n.PotonganHarga = Nothing
             Else
                 n.PotonganHarga = CDec(Items(4))
@@ -1081,7 +1081,7 @@ Public Class Administration_RuteLayanan_Destination
             n.CB = Items(5)
             n.CO = CDate(Items(6))
             n.MB = IIf(Items(7) = vbNullChar, Nothing, Items(7))
-            If Items(8) = vbNullChar Then
+            If vbNullChar.Equals(Items(8)) Then
                 n.MO = Nothing
             Else
                 n.MO = CDate(Items(8))

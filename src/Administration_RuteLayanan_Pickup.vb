@@ -1086,7 +1086,7 @@ Partial Public Class Administration_RuteLayanan_Pickup
             NewRow.KodePickup = Items(2)
             NewRow.NoUrutan = Items(3)
 
-            If Items(4) = vbNullChar Then
+            If vbNullChar.Equals(Items(4)) Then
                 NewRow.PotonganHarga = Nothing
             Else
                 NewRow.PotonganHarga = CDec(Items(4))
@@ -1096,7 +1096,7 @@ Partial Public Class Administration_RuteLayanan_Pickup
             NewRow.CO = CDate(Items(6))
             NewRow.MB = IIf(Items(7) = vbNullChar, Nothing, Items(7))
 
-            If Items(8) = vbNullChar Then
+            If vbNullChar.Equals(Items(8)) Then
                 NewRow.MO = Nothing
             Else
                 NewRow.MO = CDate(Items(8))
