@@ -567,7 +567,7 @@ CREATE TABLE [Process_LogPenumpang] (
     PRIMARY KEY ([KodeLog])
 );
 
--- Process_PengirimanPaket.2.vb (key NoPengiriman)
+-- Process_PengirimanPaket.Fields.vb (key NoPengiriman)
 CREATE TABLE [Process_PengirimanPaket] (
     [NoPengiriman] varchar(255) COLLATE NOCASE,
     [TglPengiriman] datetime,
