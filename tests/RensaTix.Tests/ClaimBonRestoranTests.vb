@@ -1,4 +1,4 @@
-''' <summary>Issue 16: meal-receipt claims (claim bon) and the restaurant app.</summary>
+''' <summary>Meal-receipt claims (claim bon) and the restaurant app.</summary>
 Public Class ClaimBonRestoranTests
 
     ' A 1x1 PNG; InsertClaimBon re-saves it as JPEG.

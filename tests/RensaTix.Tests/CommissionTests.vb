@@ -1,4 +1,4 @@
-''' <summary>Issue 14: commissions of ticket agents, kenek and parcel agents (Service1.5, Service1.6, Service1.13).</summary>
+''' <summary>Commissions of ticket agents, kenek and parcel agents.</summary>
 Public Class CommissionTests
 
     ''' <summary>

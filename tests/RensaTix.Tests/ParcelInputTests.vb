@@ -1,4 +1,4 @@
-''' <summary>Issue 10: parcel input, lists, print and B2B customers. The signed-in user is agent AG0007.</summary>
+''' <summary>Parcel input, lists, print and B2B customers. The signed-in user is agent AG0007.</summary>
 Public Class ParcelInputTests
 
     Private Shared ReadOnly Today As String = Date.Now.ToString("yyMMdd")

@@ -1,4 +1,4 @@
-''' <summary>Issue 13: parcel pickup by the consignee, tracking and overdue lists (Service1.12, Service1.13).</summary>
+''' <summary>Parcel pickup by the consignee, tracking and overdue lists.</summary>
 Public Class ParcelPickupTests
 
     Private Const Png As String = "iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mP8z8DwHwAFBQIAX8jx0gAAAABJRU5ErkJggg=="

@@ -1,4 +1,4 @@
-''' <summary>Issue 9: parcel set-up and tariffs (PengirimanPaketSetting, PengirimanMotorSetting, CekTarifRetail, CekTarifB2B, CekTarifPengirimanMotor).</summary>
+''' <summary>Parcel set-up and tariffs (PengirimanPaketSetting, PengirimanMotorSetting, CekTarifRetail, CekTarifB2B, CekTarifPengirimanMotor).</summary>
 Public Class ParcelTariffTests
 
     ' Agent AG01 (pickup PP01) serves route R1 (pickups PP01, PP02; destinations DP01, DP02); AG02 serves R2.

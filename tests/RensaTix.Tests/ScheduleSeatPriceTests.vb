@@ -1,4 +1,4 @@
-''' <summary>Issue 5: JadwalPerjalanan, JadwalPerjalananSettings, SeatSettings, CheckPrice, CheckSeatNumbers.</summary>
+''' <summary>JadwalPerjalanan, JadwalPerjalananSettings, SeatSettings, CheckPrice, CheckSeatNumbers.</summary>
 Public Class ScheduleSeatPriceTests
 
     Private Shared ReadOnly Tomorrow As Date = Date.Today.AddDays(1)

@@ -1,4 +1,4 @@
-''' <summary>Rows shared by the surat jalan tests (issues 11 and 12).</summary>
+''' <summary>Rows shared by the surat jalan tests.</summary>
 Public Module SuratJalanSeed
 
     ''' <summary>Agents AG01 (pickup PK01) .. AG04, destinations DP01..DP03, route R1 PK01→DP02, trip J1 tomorrow.</summary>

@@ -1,4 +1,4 @@
-''' <summary>Issue 15: cash deposits (titip uang).</summary>
+''' <summary>Cash deposits (titip uang).</summary>
 Public Class TitipUangTests
 
     Private Shared Sub Deposit(db As TestDb, kode As String, penitip As String, penerima As String, perjalanan As String, referensi As String, nominal As Decimal)
