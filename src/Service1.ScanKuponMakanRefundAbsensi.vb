@@ -166,7 +166,7 @@ Partial Public Class Service1
                     Dim kr As String = pr.Row.KodeRefund
                     Dim vl As String = CDbl(pr.Row.RefundValue.Value).ToString()
 
-                    If pr.UpdateFilter(String.Format("KodeRefund = '{0}'", EscapeSqlValue(kr)), String.Format("Confirmed = '{0}', ConfirmedBy = '{1}', ConfirmedOn = '{2}'", CommonCode._Yes, EscapeSqlValue(p_.UserId), Date.Now.ToString(CommonCode._yyyyMMddHHmmss))).Result = 0 Then
+                    If pr.UpdateFilter(String.Format("KodeRefund = '{0}'", EscapeSqlValue(kr)), String.Format("Confirmed = '{0}', ConfirmedBy = '{1}', ConfirmedOn = '{2}'", CommonCode._Yes, EscapeSqlValue(p_.UserId), Date.Now.ToString(CommonCode._yyyyMMddHHmmss))).Result = RESULTTYPE.SUCCESS Then
                         If Not p.Row.BookingIdIsNull Then
                             p = New Process_Tiket(Common.ConnectionString)
                             p.BeginUpdate(kp, nb)

@@ -95,8 +95,7 @@ Partial Public Class Service1
             End If
 
             oProcess_DriverReport = New Process_DriverReport(ConnectionString)
-            Dim xR As Int32 = oProcess_DriverReport.Insert(inc, p_.TanggalLaporan, p_.KodeKaryawan, KodePerjalanan, p_.UraianLaporan, p_.Lintang, p_.Bujur, Nothing, "Pending", p_.Teratasi, p_.TipeMasalah, fIm1, fIm2, p_.UserId, GetDateNow, Nothing, Nothing).Result
-            If xR = 0 Then
+            If oProcess_DriverReport.Insert(inc, p_.TanggalLaporan, p_.KodeKaryawan, KodePerjalanan, p_.UraianLaporan, p_.Lintang, p_.Bujur, Nothing, "Pending", p_.Teratasi, p_.TipeMasalah, fIm1, fIm2, p_.UserId, GetDateNow, Nothing, Nothing).Result = RESULTTYPE.SUCCESS Then
                 If fIm1 IsNot Nothing Then
                     Dim fFullName As String = String.Format("{0}{1}", GetDriverReportImageUrl, fIm1)
                     Dim bmpImage As Byte() = Nothing
@@ -222,8 +221,7 @@ Partial Public Class Service1
             End If
 
             oProcess_LogPenumpang = New Process_LogPenumpang(ConnectionString)
-            Dim xR As Int32 = oProcess_LogPenumpang.Insert(inc, p_.TanggalLog, KodeKaryawan, p_.KodeBus, p_.KodePerjalanan, p_.JumlahPenumpang, p_.Asal, p_.Tujuan, p_.Note, p_.Lintang, p_.Bujur, p_.UserId, GetDateNow, Nothing, Nothing).Result
-            If xR = 0 Then
+            If oProcess_LogPenumpang.Insert(inc, p_.TanggalLog, KodeKaryawan, p_.KodeBus, p_.KodePerjalanan, p_.JumlahPenumpang, p_.Asal, p_.Tujuan, p_.Note, p_.Lintang, p_.Bujur, p_.UserId, GetDateNow, Nothing, Nothing).Result = RESULTTYPE.SUCCESS Then
                 N.Result = _Success
                 N.KodeLog = inc
                 Return N
@@ -314,8 +312,7 @@ Partial Public Class Service1
             End If
 
             oProcess_TitipUang = New Process_TitipUang(ConnectionString)
-            Dim xR As Int32 = oProcess_TitipUang.Insert(inc, p_.TanggalTitip, KodePetugas, incPerjalanan, p_.NominalTitip, p_.Note, p_.KodePenerima, p_.KodeReferensiTitip, p_.Lintang, p_.Bujur, p_.UserId, GetDateNow, Nothing, Nothing).Result
-            If xR = 0 Then
+            If oProcess_TitipUang.Insert(inc, p_.TanggalTitip, KodePetugas, incPerjalanan, p_.NominalTitip, p_.Note, p_.KodePenerima, p_.KodeReferensiTitip, p_.Lintang, p_.Bujur, p_.UserId, GetDateNow, Nothing, Nothing).Result = RESULTTYPE.SUCCESS Then
                 N.Result = _Success
                 N.KodeTitip = inc
                 Return N
