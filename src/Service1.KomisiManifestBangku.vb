@@ -57,8 +57,7 @@ Partial Public Class Service1
                 TicketSold = dataTiket.RowCount
                 TotalTicketSold += dataTiket.RowCount
                 For Each rowTiket As Process_TiketRow In dataTiket.Rows
-                    Dim price As Double = TotalHarga
-                    TotalHarga = price + Convert.ToDouble(rowTiket.Harga)
+                    TotalHarga += Convert.ToDouble(rowTiket.Harga)
                 Next
                 Dim FirstPrice As Double = 0
                 If FoodFee = "Yes" Then
@@ -105,8 +104,7 @@ Partial Public Class Service1
                 TicketSoldSavana = dataTiket.RowCount
                 TotalTicketSold += dataTiket.RowCount
                 For Each rowTiket As Process_TiketRow In dataTiket.Rows
-                    Dim price As Double = TotalHargaSavana
-                    TotalHargaSavana = price + Convert.ToDouble(rowTiket.Harga)
+                    TotalHargaSavana += Convert.ToDouble(rowTiket.Harga)
                 Next
                 Dim FirstPriceSavana As Double = 0
                 If FoodFee = "Yes" Then
@@ -181,8 +179,7 @@ Partial Public Class Service1
                     TicketSoldAgen = dataTiket.RowCount
                     TotalTicketSold += dataTiket.RowCount
                     For Each rowTiket As Process_TiketRow In dataTiket.Rows
-                        Dim price As Double = TotalHarga
-                        TotalHarga = price + Convert.ToDouble(rowTiket.Harga)
+                        TotalHarga += Convert.ToDouble(rowTiket.Harga)
                     Next
                     Dim FirstPrice As Double = 0
                     If FoodFee = "Yes" Then
@@ -203,8 +200,7 @@ Partial Public Class Service1
                 End If
                 If dataTiket.GetDataFilter(String.Format("KodePerjalanan = '{0}' and KodeAgen = '{1}' and len(NomorBangku) < 8 and NamaPenumpang='BAGASI'", QuoteSqlValue(KodePerjalanan), rowAgenBadan.KodeAgen)).IsHasResult Then
                     For Each rowTiket As Process_TiketRow In dataTiket.Rows
-                        Dim price As Double = NetIncomeBagasi
-                        NetIncomeBagasi = price + Convert.ToDouble(rowTiket.Harga)
+                        NetIncomeBagasi += Convert.ToDouble(rowTiket.Harga)
                     Next
                 End If
             Next
@@ -238,8 +234,7 @@ Partial Public Class Service1
                                 TicketSoldSavana = dataTiket.RowCount
                                 TotalTicketSold += dataTiket.RowCount
                                 For Each rowTiket As Process_TiketRow In dataTiket.Rows
-                                    Dim price As Double = TotalHargaSavana
-                                    TotalHargaSavana = price + Convert.ToDouble(rowTiket.Harga)
+                                    TotalHargaSavana += Convert.ToDouble(rowTiket.Harga)
                                 Next
                                 Dim FirstPriceSavana As Double = 0
                                 If FoodFee = "Yes" Then
@@ -253,8 +248,7 @@ Partial Public Class Service1
                             End If
                             If dataTiket.GetDataFilter(String.Format("KodePerjalanan = '{0}' and len(NomorBangku) < 8 and NamaPenumpang = 'BAGASI' and (KodeAgen = '{1}' or (KodeAgen = '{2}' and KodePickup = '{3}'))", QuoteSqlValue(KodePerjalanan), dataAgentBadan.Row.KodeAgen, QuoteSqlValue(KodeAgen), objTemp("KodePickup"))).IsHasResult Then
                                 For Each rowTiket As Process_TiketRow In dataTiket.Rows
-                                    Dim price As Double = NetIncomeBagasi
-                                    NetIncomeBagasi = price + Convert.ToDouble(rowTiket.Harga)
+                                    NetIncomeBagasi += Convert.ToDouble(rowTiket.Harga)
                                 Next
                             End If
                             If Details <> "" Then

@@ -259,7 +259,7 @@ Partial Public Class Service1
                 For Each rowPengirimanPaket As Process_PengirimanPaketRow In viewPengirimanPaket.Rows
                     Dim noPengiriman As String = rowPengirimanPaket.NoPengiriman
                     Dim totalBiayaTanpaAsuransi As Decimal = rowPengirimanPaket.TotalBiayaTanpaAsuransi.Value
-                    Dim totalNilaiKomisiKenek As Decimal = CDec(persentaseKomisiKenek / 100) * totalBiayaTanpaAsuransi
+                    Dim totalNilaiKomisiKenek As Decimal = (persentaseKomisiKenek / 100) * totalBiayaTanpaAsuransi
                     ctrPengirimanPaket.BeginUpdate(noPengiriman)
                     ctrPengirimanPaket.UpdateRow.KodeStatus = CommonCode._Status_03
                     ctrPengirimanPaket.UpdateRow.KodeKenek = kodeKenek

@@ -87,14 +87,14 @@ Partial Public Class Service1
                 jumlahBangkuStanding = __Process_Tiket_sa.Rows.Count
             End If
 
-            If (p_.SeatNumberList.ToArray.Any(Function(x) x.ToString.Contains("STAND"))) Then
+            If (p_.SeatNumberList.Any(Function(x) x.Contains("STAND"))) Then
                 If jumlahBangkuStanding = 10 Then
                     _result.Result = _Failed & ", Sorry, ticket(s) for standing has sold out."
                     _result.TotalFailed = p_.SeatNumberList.Count
 
                     Return _result
                 Else
-                    If (jumlahBangkuStanding + p_.SeatNumberList.Where(Function(x) x.ToString.Contains("STAND")).Count) > 10 Then
+                    If (jumlahBangkuStanding + p_.SeatNumberList.Where(Function(x) x.Contains("STAND")).Count) > 10 Then
                         _result.Result = _Failed & ", Sorry, only " & (10 - jumlahBangkuStanding) & " ticket(s) for standing available."
                         _result.TotalFailed = p_.SeatNumberList.Count
 

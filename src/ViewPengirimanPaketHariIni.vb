@@ -600,7 +600,7 @@ Public Class ViewPengirimanPaketHariIni
                     .NamaProduk = CType(Dr.Item(11), String)
                     .FlagProduk = CType(Dr.Item(12), String)
                     If Dr.IsDBNull(13) Then
-                        .Qty = CType(Nothing, Integer)
+                        .Qty = 0
                     Else
                         .Qty = CType(Dr.Item(13), Integer)
                     End If
@@ -621,7 +621,7 @@ Public Class ViewPengirimanPaketHariIni
                     .NamaAgenPenerima = CType(Dr.Item(20), String)
                     .FlagKoli = CType(IIf(Dr.IsDBNull(21), Nothing, Dr.Item(21)), String)
                     If Dr.IsDBNull(22) Then
-                        .KoliAkhir = CType(Nothing, Integer)
+                        .KoliAkhir = 0
                     Else
                         .KoliAkhir = CType(Dr.Item(22), Integer)
                     End If
@@ -890,7 +890,7 @@ Public Class ViewPengirimanPaketHariIni
             r.NamaProduk = CType(Dr.Item(11), String)
             r.FlagProduk = CType(Dr.Item(12), String)
             If Dr.IsDBNull(13) Then
-                r.Qty = CType(Nothing, Integer)
+                r.Qty = 0
             Else
                 r.Qty = CType(Dr.Item(13), Integer)
             End If
@@ -911,7 +911,7 @@ Public Class ViewPengirimanPaketHariIni
             r.NamaAgenPenerima = CType(Dr.Item(20), String)
             r.FlagKoli = CType(IIf(Dr.IsDBNull(21), Nothing, Dr.Item(21)), String)
             If Dr.IsDBNull(22) Then
-                r.KoliAkhir = CType(Nothing, Integer)
+                r.KoliAkhir = 0
             Else
                 r.KoliAkhir = CType(Dr.Item(22), Integer)
             End If
