@@ -98,8 +98,8 @@ Partial Public Class Process_PengirimanPaket
                 SQLcmd.Parameters(16).Value = IIf(UpdateRow.KodeLayanan Is Nothing, Convert.DBNull, UpdateRow.KodeLayanan)
                 SQLcmd.Parameters.Add("@pPaketKonten", SqlDbType.VarChar)
                 SQLcmd.Parameters(17).Value = IIf(UpdateRow.PaketKonten Is Nothing, Convert.DBNull, UpdateRow.PaketKonten)
-                ' Qty and Koli are nullable here. Nothing stores NULL, which is not the same as an
-                ' explicit 0.
+                ' Qty and Koli are plain Integers, so the Nothing test never holds: they are always
+                ' stored as numbers, 0 when unset.
                 SQLcmd.Parameters.Add("@pQty", SqlDbType.Int)
                 SQLcmd.Parameters(18).Value = IIf(CObj(UpdateRow.Qty) Is Nothing, Convert.DBNull, UpdateRow.Qty)
                 SQLcmd.Parameters.Add("@pKoli", SqlDbType.Int)
