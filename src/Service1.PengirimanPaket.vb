@@ -20,18 +20,6 @@ Partial Public Class Service1
                 rQty = p_.Qty
             End If
 
-            Dim rNilaiBarang As Object = 0
-            Dim rPersenDiskon As Object = Nothing
-            Dim rDiskon As Object = String.Empty
-            Dim rPersenDiskonSpesial As Object = 0
-            Dim rDiskonSpesial As Object = Nothing
-            Dim rBeratOrder As Object = Nothing
-            Dim rMitraAsal As Object = Nothing
-            Dim rHargaKoli As Object = Nothing
-
-            Dim rKodeAgenAsal As Object
-            rKodeAgenAsal = 0
-
             Dim rUserId As String = SecurityPOs.Row.EmployeeCode
             Dim rNamaAgenAsal As String = rUserId
 
