@@ -175,7 +175,7 @@ Namespace Global.System.Data.SqlClient
         Private Shared Function RewritePlus(ByVal pSql As String) As String
             Dim Mask As Byte() = Scan(pSql)
             Dim Chars As Char() = pSql.ToCharArray()
-            Dim Plus As New List(Of Integer)
+            Dim PlusPositions As New List(Of Integer)
             For i As Integer = 0 To Chars.Length - 1
                 If Chars(i) <> "+"c OrElse Mask(i) <> 0 Then Continue For
                 Dim p As Integer = i - 1
@@ -186,10 +186,10 @@ Namespace Global.System.Data.SqlClient
                 While n < Chars.Length AndAlso Char.IsWhiteSpace(Chars(n))
                     n += 1
                 End While
-                If (p >= 0 AndAlso Mask(p) = 1) OrElse (n < Chars.Length AndAlso Mask(n) = 1) Then Plus.Add(i)
+                If (p >= 0 AndAlso Mask(p) = 1) OrElse (n < Chars.Length AndAlso Mask(n) = 1) Then PlusPositions.Add(i)
             Next
-            For k As Integer = Plus.Count - 1 To 0 Step -1
-                pSql = pSql.Substring(0, Plus(k)) & "||" & pSql.Substring(Plus(k) + 1)
+            For k As Integer = PlusPositions.Count - 1 To 0 Step -1
+                pSql = pSql.Substring(0, PlusPositions(k)) & "||" & pSql.Substring(PlusPositions(k) + 1)
             Next
             Return pSql
         End Function

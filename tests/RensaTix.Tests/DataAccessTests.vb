@@ -1,5 +1,5 @@
 ''' <summary>
-''' The generated data-access methods the jobs rest on, through first-commit classes on the SQLite stand-in.
+''' The generated data-access methods the jobs rest on, through the project's own data-access classes on the SQLite stand-in.
 ''' </summary>
 Public Class DataAccessTests
 

@@ -123,10 +123,10 @@ Public Class ParcelTariffTests
     Public Sub CekTarifRetailWithoutPriceListOrDestinationAgent()
         Using db = Seed()
             Dim svc As New Service1()
-            Dim none = svc.CekTarifRetail(Retail("PAKET", 5, pickup:="PP03"))
-            Assert.Equal({"Failed", "Maaf. Price List belum tersedia", "", ""}, {none.Result, none.Message, none.KodeProduk, none.KodeAgenTujuan})
-            Assert.Equal({0D, 0D}, {none.BeratFinal, none.TotalBiayaKirim})
-            Assert.Equal({"J1", "J4"}, none.daftarPerjalananTersediaList.Select(Function(x) x.KodePerjalanan))
+            Dim noPriceList = svc.CekTarifRetail(Retail("PAKET", 5, pickup:="PP03"))
+            Assert.Equal({"Failed", "Maaf. Price List belum tersedia", "", ""}, {noPriceList.Result, noPriceList.Message, noPriceList.KodeProduk, noPriceList.KodeAgenTujuan})
+            Assert.Equal({0D, 0D}, {noPriceList.BeratFinal, noPriceList.TotalBiayaKirim})
+            Assert.Equal({"J1", "J4"}, noPriceList.daftarPerjalananTersediaList.Select(Function(x) x.KodePerjalanan))
             Dim noAgent = svc.CekTarifRetail(Retail("PAKET", 5, dest:="DP02"))
             Assert.Equal({"Tidak Ada Agen Tujuan", "Belum ada Agent yang meng-handle di Destinasi Point", "PAKET", ""}, {noAgent.Result, noAgent.Message, noAgent.KodeProduk, noAgent.KodeAgenTujuan})
             Assert.Equal({5D, 0D}, {noAgent.BeratFinal, noAgent.TotalBiayaKirim})
@@ -152,8 +152,8 @@ Public Class ParcelTariffTests
                                                                                 Return svc.CekTarifB2B(p).PengaliKoli
                                                                             End Function))
             p.KodeCustomer = "CS9"
-            Dim none = svc.CekTarifB2B(p)
-            Assert.Equal({"Failed", "Maaf. Price List belum tersedia"}, {none.Result, none.Message})
+            Dim noPriceList = svc.CekTarifB2B(p)
+            Assert.Equal({"Failed", "Maaf. Price List belum tersedia"}, {noPriceList.Result, noPriceList.Message})
         End Using
     End Sub
 

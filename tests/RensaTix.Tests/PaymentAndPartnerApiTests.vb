@@ -57,8 +57,8 @@ Public Class PaymentAndPartnerApiTests
     Public Sub PaymentResultFailsOnWrongTokenOrUnknownBooking()
         Using db As New TestDb()
             InsertBookings(db)
-            For Each call_ As String() In {New String() {"bad", "RTX-001"}, New String() {"tok", "RTX-777"}}
-                Dim reply As String = PostPayment(call_(0), call_(1))
+            For Each tokenAndBooking As String() In {New String() {"bad", "RTX-001"}, New String() {"tok", "RTX-777"}}
+                Dim reply As String = PostPayment(tokenAndBooking(0), tokenAndBooking(1))
                 Assert.Contains("""Message"":""Payment Process Failed""", reply)
                 Assert.Contains("""Result"":""Failed""", reply)
             Next

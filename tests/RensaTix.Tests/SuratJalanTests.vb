@@ -128,8 +128,8 @@ Public Class SuratJalanTests
                          {r.Result, r.NoSuratJalan, r.TglSuratJalan, r.DestinationPoint, r.KodePerjalanan, r.TipeBus, r.NoPlatKendaraan, r.CatatanJadwal, r.AgenPembuat, r.AgenPenerima, r.CatatanSuratJalan, CStr(r.JumlahSTT), CStr(r.SJYangKe)})
             Assert.Equal({"P1 Siti P1 Jl. P1", "P2 Siti P2 Jl. P2"}, r.DaftarPengirimanDiSJ.Select(Function(x) x.NoPengiriman & " " & x.NamaPenerima & " " & x.AlamatPenerima).OrderBy(Function(x) x).ToArray())
             Assert.Equal(1, svc.PrintSuratJalanPengiriman("SJ-B", "u1", TestDb.Auth, TestDb.Code).SJYangKe)
-            Dim nf = svc.PrintSuratJalanPengiriman("SJ-X", "u1", TestDb.Auth, TestDb.Code)
-            Assert.Equal({CommonCode._Failed, "No Surat Jalan tidak ditemukan"}, {nf.Result, nf.Message})
+            Dim notFound = svc.PrintSuratJalanPengiriman("SJ-X", "u1", TestDb.Auth, TestDb.Code)
+            Assert.Equal({CommonCode._Failed, "No Surat Jalan tidak ditemukan"}, {notFound.Result, notFound.Message})
         End Using
     End Sub
 
