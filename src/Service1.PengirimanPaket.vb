@@ -266,6 +266,7 @@ Partial Public Class Service1
 
             For Each NoPengiriman As String In p_.NoPengiriman
                 Pengirimans.BeginUpdate(NoPengiriman)
+                If Pengirimans.UpdateRow.KodeAgen <> rUserId Then Continue For
                 Pengirimans.UpdateRow.NoSuratJalan = rNoSuratJalan
                 Pengirimans.UpdateRow.KodeAgenPenerima = p_.KodeAgenPenerima
                 Pengirimans.UpdateRow.KodeStatus = CommonCode._Status_02

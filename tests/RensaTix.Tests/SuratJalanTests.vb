@@ -83,13 +83,14 @@ Public Class SuratJalanTests
             SuratJalanSeed.Paket(db, "P1", "AG01", "DP02", Date.Now)
             SuratJalanSeed.Paket(db, "P2", "AG01", "DP02", Date.Now)
             SuratJalanSeed.Paket(db, "P3", "AG01", "DP02", Date.Now)
+            SuratJalanSeed.Paket(db, "P4", "AG03", "DP02", Date.Now)
             Dim svc As New Service1()
             Dim r = svc.InputSuratJalanPengirimanPaket(New InputSuratJalanPengirimanPaket With {.KodeDestinasi = "DP02", .KodePerjalanan = "J1", .KodeAgenPenerima = "AG02", .Catatan = "hati-hati",
-                .NoPengiriman = New List(Of String) From {"P1", "P2"}, .Lintang = "-6.2", .Bujur = "106.9", .UserId = "u1", .Authentication = TestDb.Auth, .Code = TestDb.Code})
+                .NoPengiriman = New List(Of String) From {"P1", "P2", "P4"}, .Lintang = "-6.2", .Bujur = "106.9", .UserId = "u1", .Authentication = TestDb.Auth, .Code = TestDb.Code})
             Dim no As String = "SJAG01" & Date.Now.ToString("yyMMdd") & "001"
             Assert.Equal({CommonCode._Success, no}, {r.Result, r.NoSuratJalan})
             Assert.Equal("DP02|J1|AG01|AG02|hati-hati|No|No|u1", db.Scalar("SELECT KodeDestinasi||'|'||KodePerjalanan||'|'||KodeAgenPembuat||'|'||KodeAgenPenerima||'|'||Catatan||'|'||StatusKonfirmasiKenek||'|'||StatusKonfirmasi||'|'||CB FROM Process_SuratJalan WHERE NoSuratJalan=@p0", no))
-            Assert.Equal("P1 02 " & no & ",P2 02 " & no & ",P3 01 ", db.Scalar("SELECT group_concat(NoPengiriman||' '||KodeStatus||' '||COALESCE(NoSuratJalan,''), ',') FROM (SELECT * FROM Process_PengirimanPaket ORDER BY NoPengiriman)"))
+            Assert.Equal("P1 02 " & no & ",P2 02 " & no & ",P3 01 ,P4 01 ", db.Scalar("SELECT group_concat(NoPengiriman||' '||KodeStatus||' '||COALESCE(NoSuratJalan,''), ',') FROM (SELECT * FROM Process_PengirimanPaket ORDER BY NoPengiriman)"))
             Assert.Equal("P1 02 Surat Jalan : " & no & " -6.2,P2 02 Surat Jalan : " & no & " -6.2", db.Scalar("SELECT group_concat(NoPengiriman||' '||KodeStatus||' '||Catatan||' '||Lintang, ',') FROM Process_Tracking"))
             Assert.Equal({"P3"}, svc.DataPengirimanTersediaSuratJalan("AG01", "DP02", "u1", TestDb.Auth, TestDb.Code).Select(Function(x) x.NoPengiriman).ToArray())
         End Using
