@@ -87,6 +87,17 @@ Partial Public Class Service1
                     For Each lc_GoSeat As String In ld_GoSeat
                         ld_FullSeat.Remove(lc_GoSeat)
                     Next
+                Else
+                    lo_Tiket.AddParam("Trip", SqlDbType.VarChar, p_.KodePerjalanan)
+                    If lo_Tiket.GetDataByParam("KodePerjalanan = @Trip and NomorBangku <> KodeTiket and NomorBangku not like 'STAND%'").IsHasResult Then
+                        For Each lo_BindTiket As Process_TiketRow In lo_Tiket.Rows
+                            If lc_KodeBus = "EDD-36" Or lc_KodeBus = "EXE-20" Then
+                                ld_FullSeat.Remove(GetNoBangkuBus(lc_KodeBus, lo_BindTiket.NomorBangku, False))
+                            Else
+                                ld_FullSeat.Remove(RemoveNonNumericCharacters(lo_BindTiket.NomorBangku))
+                            End If
+                        Next
+                    End If
                 End If
                 For Each lc_No As Integer In ld_FullSeat.Values
                     ld_List.Add(lc_No.ToString)

@@ -116,6 +116,10 @@ Public Class ScheduleSeatPriceTests
             Dim taken = svc.CheckSeatNumbers(New CheckSeatNumbers With {.KodePerjalanan = "BS005", .SeatNumberList = New List(Of String) From {"1", "2", "3", "4"},
                                              .KodePickup = "D2", .KodeDestinasi = "D3", .UserId = "u1", .Authentication = TestDb.Auth, .Code = TestDb.Code})
             Assert.Equal({"2"}, taken)
+            ' On a trip that is no short trip a sold seat is taken for the whole way; a standing ticket takes no seat.
+            Ticket(db, "BS001", "A2", pickup:="P2", dest:="D2")
+            Ticket(db, "BS001", "STAND1")
+            Assert.Equal({"1", "3", "5", "6"}, svc.SeatSettings(New SeatSettings With {.KodePerjalanan = "BS001", .KodePickup = "P1", .KodeDestinasi = "D3", .UserId = "u1", .Authentication = TestDb.Auth, .Code = TestDb.Code}).AvailableNumber)
             ' The settings of a short trip offer every destination but the last as a pickup too.
             Assert.Equal({"P1", "P2", "D1", "D2"}, svc.JadwalPerjalananSettings("BS005", "u1", TestDb.Auth, TestDb.Code).RLPickup.Select(Function(p) p.KodePickup))
         End Using
