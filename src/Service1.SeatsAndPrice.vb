@@ -182,33 +182,39 @@ Partial Public Class Service1
                     lo_Tiket.AddParam("Trip", SqlDbType.VarChar, p_.KodePerjalanan)
                     lo_Tiket.AddParam("Seat", SqlDbType.VarChar, lo_NoBangku)
                     If lo_Tiket.GetDataByParam("KodePerjalanan = @Trip And NomorBangku like @Seat + '%' and NomorBangku <> KodeTiket").IsHasResult Then
-                        Dim lo_EnterPnp As Integer = (From x In lo_PassSeat Where x.PointCode = lo_Tiket.Row.KodePickup Select x.No).FirstOrDefault
-                        Dim lo_ExitPnp As Integer = (From x In lo_PassSeat Where x.PointCode = lo_Tiket.Row.KodeDestinasi Select x.No).FirstOrDefault
-                        If lo_EnterPickup = -1 And lo_EnterPickup = lo_EnterPnp Then
-                            If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
-                                result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_Tiket.Row.NomorBangku, False))
-                            Else
-                                result.Add(RemoveNonNumericCharacters(lo_Tiket.Row.NomorBangku))
+                        For Each lo_BindTiket As Process_TiketRow In lo_Tiket.Rows
+                            Dim lo_EnterPnp As Integer = (From x In lo_PassSeat Where x.PointCode = lo_BindTiket.KodePickup Select x.No).FirstOrDefault
+                            Dim lo_ExitPnp As Integer = (From x In lo_PassSeat Where x.PointCode = lo_BindTiket.KodeDestinasi Select x.No).FirstOrDefault
+                            If lo_EnterPickup = -1 And lo_EnterPickup = lo_EnterPnp Then
+                                If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
+                                    result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_BindTiket.NomorBangku, False))
+                                Else
+                                    result.Add(RemoveNonNumericCharacters(lo_BindTiket.NomorBangku))
+                                End If
+                                Exit For
+                            ElseIf lo_EnterPnp <= lo_NoPickup And lo_ExitPnp > lo_EnterPickup Then
+                                If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
+                                    result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_BindTiket.NomorBangku, False))
+                                Else
+                                    result.Add(RemoveNonNumericCharacters(lo_BindTiket.NomorBangku))
+                                End If
+                                Exit For
+                            ElseIf lo_EnterPnp < lo_ExitPickup And lo_ExitPnp >= lo_ExitPickup Then
+                                If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
+                                    result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_BindTiket.NomorBangku, False))
+                                Else
+                                    result.Add(RemoveNonNumericCharacters(lo_BindTiket.NomorBangku))
+                                End If
+                                Exit For
+                            ElseIf lo_EnterPnp >= lo_EnterPickup And lo_ExitPnp <= lo_ExitPickup Then
+                                If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
+                                    result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_BindTiket.NomorBangku, False))
+                                Else
+                                    result.Add(RemoveNonNumericCharacters(lo_BindTiket.NomorBangku))
+                                End If
+                                Exit For
                             End If
-                        ElseIf lo_EnterPnp <= lo_NoPickup And lo_ExitPnp > lo_EnterPickup Then
-                            If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
-                                result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_Tiket.Row.NomorBangku, False))
-                            Else
-                                result.Add(RemoveNonNumericCharacters(lo_Tiket.Row.NomorBangku))
-                            End If
-                        ElseIf lo_EnterPnp < lo_ExitPickup And lo_ExitPnp >= lo_ExitPickup Then
-                            If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
-                                result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_Tiket.Row.NomorBangku, False))
-                            Else
-                                result.Add(RemoveNonNumericCharacters(lo_Tiket.Row.NomorBangku))
-                            End If
-                        ElseIf lo_EnterPnp >= lo_EnterPickup And lo_ExitPnp <= lo_ExitPickup Then
-                            If lo_Rute.Row.KodeTipeBus = "EDD-36" Or lo_Rute.Row.KodeTipeBus = "EXE-20" Then
-                                result.Add(GetNoBangkuBus(lo_Rute.Row.KodeTipeBus, lo_Tiket.Row.NomorBangku, False))
-                            Else
-                                result.Add(RemoveNonNumericCharacters(lo_Tiket.Row.NomorBangku))
-                            End If
-                        End If
+                        Next
 
                     End If
 

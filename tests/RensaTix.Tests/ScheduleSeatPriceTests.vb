@@ -113,9 +113,11 @@ Public Class ScheduleSeatPriceTests
             Dim svc As New Service1()
             Dim r = svc.SeatSettings(New SeatSettings With {.KodePerjalanan = "BS005", .KodePickup = "D1", .KodeDestinasi = "D3", .UserId = "u1", .Authentication = TestDb.Auth, .Code = TestDb.Code})
             Assert.Equal({"1", "4"}, r.AvailableNumber)
+            ' A seat sold on two segments is taken when any of its tickets overlaps, not only the first.
+            Ticket(db, "BS005", "B1b", pickup:="D1", dest:="D3")
             Dim taken = svc.CheckSeatNumbers(New CheckSeatNumbers With {.KodePerjalanan = "BS005", .SeatNumberList = New List(Of String) From {"1", "2", "3", "4"},
                                              .KodePickup = "D2", .KodeDestinasi = "D3", .UserId = "u1", .Authentication = TestDb.Auth, .Code = TestDb.Code})
-            Assert.Equal({"2"}, taken)
+            Assert.Equal({"1", "2"}, taken)
             ' On a trip that is no short trip a sold seat is taken for the whole way; a standing ticket takes no seat.
             Ticket(db, "BS001", "A2", pickup:="P2", dest:="D2")
             Ticket(db, "BS001", "STAND1")
